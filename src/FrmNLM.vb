@@ -31,8 +31,8 @@ Public Class FrmNLM
 
     Private Sub FrmNLM_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         tmrServerPing.Enabled = False
-        WinsockTCP.Close()
-        WinsockUDP.Close()
+        WinsockTCP.Disconnect()
+        WinsockUDP.Disconnect()
     End Sub
 
     Private Sub FrmNLM_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
@@ -61,7 +61,7 @@ Public Class FrmNLM
 
         If ServerHostName <> "" Then
             strMessage = WaitForTCPMessage("NCP_LICENSE_REFRESH:" & KeySerial, 5000)
-            WinsockTCP.Close()
+            WinsockTCP.Disconnect()
             If strMessage = "REFRESH_SUCCESS" Then LicenseRefresh = 0
         End If
 
@@ -167,10 +167,10 @@ Public Class FrmNLM
         TPrint("Requesting license...")
 
         strVSN = GetVolumeSN()
-        strHost = WinsockTCP.LocalHostName & " : " & WinsockTCP.LocalIP 'hostname of client
+        strHost = WinsockTCP.LocalHost & " : " & WinsockTCP.GetMyIPAddress() 'hostname of client
         strMessage = WaitForTCPMessage("NCP_LICENSE_REQUEST: " & strProductString & ": " & strVSN & ": " & strHost, 5000)
 
-        WinsockTCP.Close()
+        WinsockTCP.Disconnect()
 
         If strMessage = "" Then
             TPrint("No response from license manager...")
@@ -208,7 +208,7 @@ Public Class FrmNLM
 
         If ServerHostName <> "" Then
             strMessage = WaitForTCPMessage("NCP_LICENSE_RELEASE:" & KeySerial, 1000)
-            WinsockTCP.Close()
+            WinsockTCP.Disconnect()
         End If
 
         tmrServerPing.Enabled = False
@@ -229,7 +229,7 @@ Public Class FrmNLM
 
         If ServerHostName <> "" Then
             sReturn = WaitForTCPMessage("NCP_LICENSE_CHECKOUT: " & strSerial, 5000)
-            WinsockTCP.Close()
+            WinsockTCP.Disconnect()
             If sReturn = "CHECKOUT_SUCCESS" Then tmrServerPing.Enabled = False
         End If
 
@@ -250,9 +250,9 @@ ErrHandler:
         End If
 
         If ServerHostName <> "" Then
-            strHost = WinsockTCP.LocalHostName & " : " & WinsockTCP.LocalIP
+            strHost = WinsockTCP.LocalHost & " : " & WinsockTCP.GetMyIPAddress()
             strMessage = WaitForTCPMessage("NCP_LICENSE_CHECKIN: " & strKeyFile & ": " & strSeed & ": " & strHost, 5000)
-            WinsockTCP.Close()
+            WinsockTCP.Disconnect()
         End If
 
         If strMessage = "CHECKIN_SUCCESS" Then
@@ -285,7 +285,7 @@ ErrHandler:
                 WinsockUDP.RemotePort = 50002
             End If
         Catch ex As Exception
-            WinsockUDP.Close()
+            WinsockUDP.Disconnect()
             Return ""
         End Try
 
@@ -321,7 +321,7 @@ ErrHandler:
             End While
         End If
 
-        WinsockUDP.Close()
+        WinsockUDP.Disconnect()
 
         Return ServerHostName
 
@@ -333,7 +333,7 @@ ErrHandler:
 
         If ServerHostName = "" Then Return ""
 
-        If WinsockTCP.IsConnected Then WinsockTCP.Close()
+        If WinsockTCP.IsConnected Then WinsockTCP.Disconnect()
 
         WinsockTCP.Connect(ServerHostName, 50000)
 

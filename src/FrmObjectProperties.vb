@@ -525,10 +525,10 @@ ERROR_HANDLER:
         If GetSelectionCount(gFile) = 0 Then Exit Sub
 
         ' PickedColor is shared with the picker. It is seeded with the current swatch colour, and
-        ' cUNDEFINED on return means no colour was chosen.
+        ' -1000 on return means no colour was chosen.
         PickedColor = ColorToLong(lblObjectColor.BackColor)
         frmColorPicker.ShowDialog()
-        If PickedColor = cUNDEFINED Then Exit Sub
+        If PickedColor = -1000 Then Exit Sub
 
         lblObjectColor.BackColor = LongToColor(PickedColor)
 

@@ -321,7 +321,7 @@ GTNError:                   'Errors brought here
         ' A negative colour is an index into DXFColors: -1 reads DXFColors(0) and -n reads
         ' DXFColors(n - 1).
         If c < 0 Then
-            lblLayerColor.BackColor = LongToColor(DXFColors(Abs(c) - 1))
+            lblLayerColor.BackColor = LongToColor(DXFColors(Math.Abs(c) - 1))
         Else
             lblLayerColor.BackColor = LongToColor(c)
         End If

@@ -102,7 +102,7 @@ Partial Public Class frmMain
             ' Only entities on enabled layers are considered.
             If DXFLayers(E.Layer).Enable Then
                 Select Case E.Type
-                    Case entType.Arc, entType.Circle
+                    Case entType.CWArc, entType.CCWArc
                         If Math.Abs(E.StartRadius() - E.EndRadius()) > 0.0001 Then
                             ' The arc is changed as well as selected: its end point is moved onto
                             ' the start radius at the same end angle, so the entity no longer
@@ -172,7 +172,7 @@ Partial Public Class frmMain
             If DXFLayers(gFile(ii).Layer).Enable Then
                 E = gFile(ii)
                 Select Case E.Type
-                    Case entType.Point, entType.Line, entType.Arc, entType.Circle
+                    Case entType.Point, entType.Feed, entType.CWArc, entType.CCWArc
                         ' Either end with a count of 1 from NumMatchingPoints selects the entity.
                         ' Both checks only ever set Selected and never clear it, so any earlier
                         ' selection is kept.
@@ -718,7 +718,7 @@ Partial Public Class frmMain
 
         If NObjs > 0 Then
             'require 1 selected circle/arc
-            If gFile(PObj(1)).Type < entType.Arc Then UnselectAll(gFile)
+            If gFile(PObj(1)).Type < entType.CWArc Then UnselectAll(gFile)
         End If
 
         Form_Resize()
@@ -809,6 +809,31 @@ Partial Public Class frmMain
         TerminateCommand(False)
         DrawViewport(VP, Pic1, Nothing)
 
+    End Sub
+    Private Sub CMDArcFitOld()
+        'create an arc through the selected points: first, middle and last in drawing order
+
+        Dim ii As Integer, kk As Integer = 0
+        ReDim PPoints(0 To 0)
+        For ii = 1 To UBound(gFile)
+            If gFile(ii).Selected And gFile(ii).Type = entType.Point Then
+                kk += 1
+                ReDim Preserve PPoints(0 To kk)
+                PPoints(kk) = gFile(ii).StartPt
+            End If
+        Next ii
+        If kk < 3 Then
+            stMessage.Text = "Select 3 or more points!"
+            Exit Sub
+        End If
+
+        Dim sPt As dPoint = PPoints(1), mPt As dPoint = PPoints((kk + 1) \ 2), ePt As dPoint = PPoints(kk)
+        Dim tmpArc As GeometryEntity = GetArc3Point(sPt, mPt, ePt)
+        ' GetArc3Point types every arc CW; a left turn at the middle point makes it CCW.
+        If tmpArc.Type = entType.CWArc And (mPt.X - sPt.X) * (ePt.Y - mPt.Y) - (mPt.Y - sPt.Y) * (ePt.X - mPt.X) > 0 Then tmpArc.Type = entType.CCWArc
+        tmpArc.SetDefaultProperties()
+        AddEntity(tmpArc)
+        ReDim PPoints(0 To 0)
     End Sub
 
 #End Region

@@ -66,16 +66,16 @@ Partial Module modCommands_Draw
                 ' The four edges run first corner, (first X, corner Y), corner, (corner X, first
                 ' Y), then back to the first corner, so each edge starts where the previous one
                 ' ends.
-                TempGeom = New GeometryEntity(entType.eLine, PPoints(1), New dPoint(PPoints(1).X, cP.Y, 0), Nothing, 0, CommandGroup, -1)
+                TempGeom = New GeometryEntity(entType.Feed, PPoints(1), New dPoint(PPoints(1).X, cP.Y, 0), Nothing, 0, CommandGroup, -1)
                 AddEntity(TempGeom)
 
-                TempGeom = New GeometryEntity(entType.eLine, New dPoint(PPoints(1).X, cP.Y, 0), cP, Nothing, 0, CommandGroup, -1)
+                TempGeom = New GeometryEntity(entType.Feed, New dPoint(PPoints(1).X, cP.Y, 0), cP, Nothing, 0, CommandGroup, -1)
                 AddEntity(TempGeom)
 
-                TempGeom = New GeometryEntity(entType.eLine, cP, New dPoint(cP.X, PPoints(1).Y, 0), Nothing, 0, CommandGroup, -1)
+                TempGeom = New GeometryEntity(entType.Feed, cP, New dPoint(cP.X, PPoints(1).Y, 0), Nothing, 0, CommandGroup, -1)
                 AddEntity(TempGeom)
 
-                TempGeom = New GeometryEntity(entType.eLine, New dPoint(cP.X, PPoints(1).Y, 0), PPoints(1), Nothing, 0, CommandGroup, -1)
+                TempGeom = New GeometryEntity(entType.Feed, New dPoint(cP.X, PPoints(1).Y, 0), PPoints(1), Nothing, 0, CommandGroup, -1)
                 AddEntity(TempGeom)
 
                 If CurCFG.MarkCenter = True Then
@@ -191,7 +191,7 @@ Partial Module modCommands_Draw
 
                 NewCommandGroup()
 
-                TempGeom = New GeometryEntity(entType.eLine, PPoints(1), PPoints(2), Nothing, 0, CommandGroup, -1)
+                TempGeom = New GeometryEntity(entType.Feed, PPoints(1), PPoints(2), Nothing, 0, CommandGroup, -1)
                 AddEntity(TempGeom)
                 ' The foot of the perpendicular from the click onto the first edge gives the width
                 ' (dR) and, through its direction to the click, the side. With edge (0,0)-(10,0)
@@ -202,13 +202,13 @@ Partial Module modCommands_Draw
                 TempCirc1 = CreateLineAtAngle(PPoints(1), GetAngle(TempPt, cP), dR)
                 TempCirc2 = CreateLineAtAngle(PPoints(2), GetAngle(TempPt, cP), dR)
 
-                TempGeom = New GeometryEntity(entType.eLine, TempCirc2.StartPt, TempCirc2.EndPt, Nothing, 0, CommandGroup, -1)
+                TempGeom = New GeometryEntity(entType.Feed, TempCirc2.StartPt, TempCirc2.EndPt, Nothing, 0, CommandGroup, -1)
                 AddEntity(TempGeom)
 
-                TempGeom = New GeometryEntity(entType.eLine, TempCirc2.EndPt, TempCirc1.EndPt, Nothing, 0, CommandGroup, -1)
+                TempGeom = New GeometryEntity(entType.Feed, TempCirc2.EndPt, TempCirc1.EndPt, Nothing, 0, CommandGroup, -1)
                 AddEntity(TempGeom)
 
-                TempGeom = New GeometryEntity(entType.eLine, TempCirc1.EndPt, PPoints(1), Nothing, 0, CommandGroup, -1)
+                TempGeom = New GeometryEntity(entType.Feed, TempCirc1.EndPt, PPoints(1), Nothing, 0, CommandGroup, -1)
                 AddEntity(TempGeom)
 
                 If CurCFG.MarkCenter = True Then
@@ -353,16 +353,16 @@ Partial Module modCommands_Draw
 
                 NewCommandGroup()
 
-                TempGeom = New GeometryEntity(entType.eLine, p1, New dPoint(p1.X, P2.Y, 0), Nothing, 0, CommandGroup, -1)
+                TempGeom = New GeometryEntity(entType.Feed, p1, New dPoint(p1.X, P2.Y, 0), Nothing, 0, CommandGroup, -1)
                 AddEntity(TempGeom)
 
-                TempGeom = New GeometryEntity(entType.eLine, New dPoint(p1.X, P2.Y, 0), P2, Nothing, 0, CommandGroup, -1)
+                TempGeom = New GeometryEntity(entType.Feed, New dPoint(p1.X, P2.Y, 0), P2, Nothing, 0, CommandGroup, -1)
                 AddEntity(TempGeom)
 
-                TempGeom = New GeometryEntity(entType.eLine, P2, New dPoint(P2.X, p1.Y, 0), Nothing, 0, CommandGroup, -1)
+                TempGeom = New GeometryEntity(entType.Feed, P2, New dPoint(P2.X, p1.Y, 0), Nothing, 0, CommandGroup, -1)
                 AddEntity(TempGeom)
 
-                TempGeom = New GeometryEntity(entType.eLine, New dPoint(P2.X, p1.Y, 0), p1, Nothing, 0, CommandGroup, -1)
+                TempGeom = New GeometryEntity(entType.Feed, New dPoint(P2.X, p1.Y, 0), p1, Nothing, 0, CommandGroup, -1)
                 AddEntity(TempGeom)
 
                 If CurCFG.MarkCenter = True Then

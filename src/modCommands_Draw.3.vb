@@ -38,7 +38,7 @@ Partial Module modCommands_Draw
             ' keeps waiting for a second point.
             If PPoints(1) <> cP Then
 
-                Dim line1 As GeometryEntity = New GeometryEntity(entType.Line, PPoints(1), cP, Nothing, 0, 0, -1)
+                Dim line1 As GeometryEntity = New GeometryEntity(entType.Feed, PPoints(1), cP, Nothing, 0, 0, -1)
                 ' Offsetting the centre line by half the width each way gives the two long sides.
                 ' The picked points lie midway between them.
                 Dim line2 As GeometryEntity = OffsetEntity(line1, CurCFG.RectangleWidth / 2)
@@ -47,13 +47,13 @@ Partial Module modCommands_Draw
                 NewCommandGroup()
                 ' The sides run along one long edge, across, back along the other and across
                 ' again, so each line starts where the previous one ended and the outline closes.
-                LVEntity = New GeometryEntity(entType.Line, line1.StartPt, line1.EndPt, Nothing, 0, CommandGroup, -1)
+                LVEntity = New GeometryEntity(entType.Feed, line1.StartPt, line1.EndPt, Nothing, 0, CommandGroup, -1)
                 AddEntity(LVEntity)
-                LVEntity = New GeometryEntity(entType.Line, line1.EndPt, line2.EndPt, Nothing, 0, CommandGroup, -1)
+                LVEntity = New GeometryEntity(entType.Feed, line1.EndPt, line2.EndPt, Nothing, 0, CommandGroup, -1)
                 AddEntity(LVEntity)
-                LVEntity = New GeometryEntity(entType.Line, line2.EndPt, line2.StartPt, Nothing, 0, CommandGroup, -1)
+                LVEntity = New GeometryEntity(entType.Feed, line2.EndPt, line2.StartPt, Nothing, 0, CommandGroup, -1)
                 AddEntity(LVEntity)
-                LVEntity = New GeometryEntity(entType.Line, line2.StartPt, line1.StartPt, Nothing, 0, CommandGroup, -1)
+                LVEntity = New GeometryEntity(entType.Feed, line2.StartPt, line1.StartPt, Nothing, 0, CommandGroup, -1)
                 AddEntity(LVEntity)
                 ' line1.StartPt and line2.EndPt are opposite corners, so their midpoint is the
                 ' rectangle centre. A centre line (0,0)-(10,0) with width 4 puts the corners at
@@ -210,7 +210,7 @@ Partial Module modCommands_Draw
             ' the command still ends below.
             If polyrad > 0 Then
                 NewCommandGroup()
-                LVEntity = New GeometryEntity(entType.Line, New dPoint(PPoints(1).X + Math.Cos(polyang) * polyrad, PPoints(1).Y + Math.Sin(polyang) * polyrad, 0), ZeroPt, Nothing, 0, CommandGroup, -1)
+                LVEntity = New GeometryEntity(entType.Feed, New dPoint(PPoints(1).X + Math.Cos(polyang) * polyrad, PPoints(1).Y + Math.Sin(polyang) * polyrad, 0), ZeroPt, Nothing, 0, CommandGroup, -1)
                 ' Each pass advances one sector and adds the side from the previous vertex. After
                 ' n passes the angle has turned a full circle and the last side ends at the first
                 ' vertex.

@@ -199,7 +199,7 @@ Partial Module modCommands_Draw
             If PPoints(1) <> cP Then
 
                 ' This entity is created with group 0, unlike the slot, which uses CommandGroup.
-                Dim nEnt = New GeometryEntity(entType.LeaderArrow, cP, PPoints(1), Nothing, 0, 0, -1)
+                Dim nEnt = New GeometryEntity(entType.Feed, cP, PPoints(1), Nothing, 0, 0, -1)
                 Dim gNew() = CreateLeaderArrowGeometry(nEnt, LeaderArrowAutoSize)
 
                 ' Copy geometry to drawing file:

@@ -53,15 +53,15 @@ Partial Module modCommands_Draw
             ElseIf LineConstrainAngle Then
                 'Constrain to angle
                 gCirc.Center = PPoints(1)
-                ' Angle constraint is entered in degrees and converted with D2R; the cursor
+                ' Angle constraint is entered in degrees and converted with RadCnvt; the cursor
                 ' distance still sets the length.
-                cP = GetPointOnCircle(gCirc, (LineConstrainedAngle * D2R), gCirc.Center.DistanceTo(cP))
+                cP = GetPointOnCircle(gCirc, (LineConstrainedAngle * RadCnvt), gCirc.Center.DistanceTo(cP))
             End If
 
             Dim gLine As GeometryEntity
             ' A zero-length segment is not added and the point is not advanced.
             If PPoints(1) <> cP Then
-                gLine = New GeometryEntity(entType.Line, PPoints(1), cP, Nothing, 0, 0, -1)
+                gLine = New GeometryEntity(entType.Feed, PPoints(1), cP, Nothing, 0, 0, -1)
                 AddEntity(gLine)
                 pColor = DXFLayers(gLine.Layer).Color
                 ' A negative layer colour marks a hidden layer; Abs minus one gives the DXFColors
@@ -179,7 +179,7 @@ Partial Module modCommands_Draw
                 ' picked line.
                 Pe = PointPerp(gPerp, Pe)
 
-                Dim myLine As New GeometryEntity(entType.Line, Pi, Pe, Nothing, 0, 0, -1)
+                Dim myLine As New GeometryEntity(entType.Feed, Pi, Pe, Nothing, 0, 0, -1)
                 ' A zero-length line is skipped but the command still ends.
                 If myLine.Length > 0 Then
                     AddEntity(myLine)
@@ -257,9 +257,9 @@ Partial Module modCommands_Draw
             If GetLATangent(g, cP0, Pi1, Pi2) Then
                 'Select the tangent closest to the last click point
                 If (PPoints(1).DistanceTo(Pi1) < PPoints(1).DistanceTo(Pi2)) Then
-                    gLine = New GeometryEntity(entType.Line, Pi1, cP0, Nothing, 0, 0, -1)
+                    gLine = New GeometryEntity(entType.Feed, Pi1, cP0, Nothing, 0, 0, -1)
                 Else
-                    gLine = New GeometryEntity(entType.Line, Pi2, cP0, Nothing, 0, 0, -1)
+                    gLine = New GeometryEntity(entType.Feed, Pi2, cP0, Nothing, 0, 0, -1)
                 End If
                 If gLine.StartPt <> gLine.EndPt Then
                     AddEntity(gLine)

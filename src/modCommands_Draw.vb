@@ -85,14 +85,7 @@ Partial Module modCommands_Draw
 
                 Select Case .Type
 
-                    Case entType.Pocket, entType.Profile
-
-                        ' Pocket and Profile get the midpoint of their start and end points, so
-                        ' (0,0)-(10,4) gives (5,2). Other types add nothing, but the viewport is
-                        ' still redrawn.
-                        Ent = New GeometryEntity(entType.Point, New dPoint((.StartPt.X + .EndPt.X) / 2, (.StartPt.Y + .EndPt.Y) / 2, 0), Nothing, Nothing, 0, 0, -1) : AddEntity(Ent)
-
-                    Case entType.Arc, entType.Circle
+                    Case entType.CWArc, entType.CCWArc
 
                         Ent = New GeometryEntity(entType.Point, .Center, Nothing, Nothing, 0, 0, -1) : AddEntity(Ent)
 
@@ -115,13 +108,7 @@ Partial Module modCommands_Draw
             Dim ent As GeometryEntity = gFile(I)
             If ent.Selected Then
                 Select Case ent.Type
-                    Case entType.Pocket, entType.Profile
-
-                        ' Unlike the click version, these points carry the command group so the
-                        ' whole batch is grouped.
-                        Dim pointEnt As GeometryEntity = New GeometryEntity(entType.Point, New dPoint((ent.StartPt.X + ent.EndPt.X) / 2, (ent.StartPt.Y + ent.EndPt.Y) / 2, 0), Nothing, Nothing, 0, CommandGroup, -1) : AddEntity(pointEnt)
-
-                    Case entType.Arc, entType.Circle
+                    Case entType.CWArc, entType.CCWArc
 
                         Dim pointEnt As GeometryEntity = New GeometryEntity(entType.Point, ent.Center, Nothing, Nothing, 0, CommandGroup, -1) : AddEntity(pointEnt)
 

@@ -438,7 +438,7 @@ Module modCommands_Edit
             Current = gFile(Index)
             If Current.Selected Then
                 Select Case Current.Type
-                    Case entType.Infinite, entType.Feed, entType.CCWArc, entType.CWArc
+                    Case entType.Feed, entType.CCWArc, entType.CWArc
                         ' Entities of length 0.01 or less are copied across unsplit.
                         If Current.Length > 0.01 Then
 
@@ -975,7 +975,7 @@ Module modCommands_Edit
                 If Len(cmdStr) > 1 Then
                     NewLen = Val(Mid(cmdStr, 2))
                     Select Case tmpf.Type
-                        Case entType.Feed, entType.Infinite
+                        Case entType.Feed
                             ' The new length is measured from the fixed end. When the start is
                             ' being extended, the entity is reversed first so the point is
                             ' measured from its end point.

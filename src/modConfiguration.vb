@@ -228,6 +228,31 @@ Module modConfiguration
         CW
         CCW
     End Enum
+
+    ''' <summary>CurCFG.VCarveWhichSide: the chain direction codes of GetChainDirection.</summary>
+    Public Enum VCarveWhichSideEnum
+        OUTSIDE = 2
+        INSIDE = 3
+    End Enum
+
+    ''' <summary>CurCFG.ProfileBoolean: 0 is split.</summary>
+    Public Enum gBoolean
+        BOOLEAN_UNION = 1
+        BOOLEAN_INTERSECTION = 2
+        BOOLEAN_DIFFERENCE = 3
+    End Enum
+
+    ''' <summary>Indexes of CurCFG.ScriptColors.</summary>
+    Public Enum ElementType
+        [NOTHING] = 0
+        FUNCTION_KEYWORD
+        FUNCTION_NAME
+        STRING_LITERAL
+        NUMBERS
+        COMMENT
+        VARIABLES
+        BRACKETS
+    End Enum
 #Region "Connexion Space Navigator"
     ''' <summary>
     ''' One entry of device settings. Axis and Speed are stored as plain integers with no range

@@ -2415,7 +2415,7 @@ Module modGeometry
             ' first go through and get a point
             For I = 1 To UBound(gFile)
                 If Not SelectedOnly Or gFile(I).Selected Then
-                    If DXFLayers.Item(gFile(I).Layer).Enable Then
+                    If DXFLayers(gFile(I).Layer).Enable Then
                         lExtents.mP = gFile(I).StartPt
                         Exit For
                     End If
@@ -2429,7 +2429,7 @@ Module modGeometry
         For I = 1 To UBound(gFile)
             eObj = gFile(I)
             If Not SelectedOnly Or gFile(I).Selected Then
-                If DXFLayers.Item(eObj.Layer).Enable Then
+                If DXFLayers(eObj.Layer).Enable Then
                     Select Case eObj.Type
                         Case entType.Rapid, entType.Feed
                             CheckPointExtents(eObj.StartPt, lExtents)
@@ -2468,7 +2468,7 @@ Module modGeometry
             ' first go through and get a point
             For I = 1 To UBound(iFile)
                 If Not SelectedOnly Or iFile(I).Selected Then
-                    If DXFLayers.Item(iFile(I).Layer).Enable Then
+                    If DXFLayers(iFile(I).Layer).Enable Then
                         lExtents.mP = iFile(I).StartPt
                         Exit For
                     End If
@@ -2482,7 +2482,7 @@ Module modGeometry
         For I = 1 To UBound(iFile)
             eObj = iFile(I)
             If Not SelectedOnly Or iFile(I).Selected Then
-                If DXFLayers.Item(eObj.Layer).Enable Then
+                If DXFLayers(eObj.Layer).Enable Then
                     Select Case eObj.Type
                         Case entType.Rapid, entType.Feed
                             CheckPointExtents(eObj.StartPt, lExtents)

@@ -473,9 +473,9 @@ Module modGeometryShapes
                     mCen = mW.MidPoint
                     mTxt = mExt.MidPoint
                 End If
-                ' The radian angle is divided by dtr because RotateGeometry is given degrees, as
+                ' The radian angle is divided by RadCnvt because RotateGeometry is given degrees, as
                 ' the 90 and 270 above show.
-                RotateGeometry(mEnts, mTxt, dA / dtr)
+                RotateGeometry(mEnts, mTxt, dA / RadCnvt)
                 ShiftGeometry(mEnts, New dPoint(mCen.X - mTxt.X, mCen.Y - mTxt.Y))
                 CopyGeometry(mEnts, dObj)
                 nCnt = UBound(dObj)
@@ -591,10 +591,10 @@ Module modGeometryShapes
                     AddEntity(dObj, mArc, nCnt)
                     ReDim Preserve dObj(nCnt)
                     'add arrows
-                    dL = dL / mArc.StartRadius / dtr * 0.5
-                    mEnts = CreateArrowGeometry(mp4, GetArcDirectionAtEnd(mArc) / dtr - dL, CurCFG.LeadArrowWidth, CurCFG.LeadArrowLength)
+                    dL = dL / mArc.StartRadius / RadCnvt * 0.5
+                    mEnts = CreateArrowGeometry(mp4, GetArcDirectionAtEnd(mArc) / RadCnvt - dL, CurCFG.LeadArrowWidth, CurCFG.LeadArrowLength)
                     CopyGeometry(mEnts, dObj)
-                    mEnts = CreateArrowGeometry(mTxt, (GetArcDirectionAtStart(mArc) + PI) / dtr + dL, CurCFG.LeadArrowWidth, CurCFG.LeadArrowLength)
+                    mEnts = CreateArrowGeometry(mTxt, (GetArcDirectionAtStart(mArc) + PI) / RadCnvt + dL, CurCFG.LeadArrowWidth, CurCFG.LeadArrowLength)
                     CopyGeometry(mEnts, dObj)
                 ElseIf NPoints = 2 Then
                     mPt1 = PPoints(1)
@@ -618,10 +618,10 @@ Module modGeometryShapes
                     AddEntity(dObj, mArc, nCnt)
                     ReDim Preserve dObj(nCnt)
                     'add arrows
-                    dL = dL / mArc.StartRadius / dtr * 0.5
-                    mEnts = CreateArrowGeometry(mp4, GetArcDirectionAtEnd(mArc) / dtr - dL, CurCFG.LeadArrowWidth, CurCFG.LeadArrowLength)
+                    dL = dL / mArc.StartRadius / RadCnvt * 0.5
+                    mEnts = CreateArrowGeometry(mp4, GetArcDirectionAtEnd(mArc) / RadCnvt - dL, CurCFG.LeadArrowWidth, CurCFG.LeadArrowLength)
                     CopyGeometry(mEnts, dObj)
-                    mEnts = CreateArrowGeometry(mTxt, (GetArcDirectionAtStart(mArc) + PI) / dtr + dL, CurCFG.LeadArrowWidth, CurCFG.LeadArrowLength)
+                    mEnts = CreateArrowGeometry(mTxt, (GetArcDirectionAtStart(mArc) + PI) / RadCnvt + dL, CurCFG.LeadArrowWidth, CurCFG.LeadArrowLength)
                     CopyGeometry(mEnts, dObj)
                 ElseIf NPoints = 3 Then
                     mPt1 = PPoints(1)
@@ -645,10 +645,10 @@ Module modGeometryShapes
                     AddEntity(dObj, mArc, nCnt)
                     ReDim Preserve dObj(nCnt)
                     'add arrows
-                    dL = dL / mArc.StartRadius / dtr * 0.5
-                    mEnts = CreateArrowGeometry(mp4, GetArcDirectionAtEnd(mArc) / dtr - dL, CurCFG.LeadArrowWidth, CurCFG.LeadArrowLength)
+                    dL = dL / mArc.StartRadius / RadCnvt * 0.5
+                    mEnts = CreateArrowGeometry(mp4, GetArcDirectionAtEnd(mArc) / RadCnvt - dL, CurCFG.LeadArrowWidth, CurCFG.LeadArrowLength)
                     CopyGeometry(mEnts, dObj)
-                    mEnts = CreateArrowGeometry(mTxt, (GetArcDirectionAtStart(mArc) + PI) / dtr + dL, CurCFG.LeadArrowWidth, CurCFG.LeadArrowLength)
+                    mEnts = CreateArrowGeometry(mTxt, (GetArcDirectionAtStart(mArc) + PI) / RadCnvt + dL, CurCFG.LeadArrowWidth, CurCFG.LeadArrowLength)
                     CopyGeometry(mEnts, dObj)
                 End If
                 'add text
@@ -657,7 +657,7 @@ Module modGeometryShapes
                 vText.Location = New dPoint
                 vText.Mirror = 0
                 vText.Spacing = 1
-                vText.Text = Format(dA / dtr, dimFormat) & Chr(96)
+                vText.Text = Format(dA / RadCnvt, dimFormat) & Chr(96)
                 LoadCharacters(AppPath & "\dim.chr")
                 mEnts = StringToGeometry(vText)
                 mExt = GetExtents(mEnts)
@@ -665,7 +665,7 @@ Module modGeometryShapes
                 ' beyond that midpoint. Rotating about its own midpoint keeps that point where the
                 ' shift expects it.
                 dA = GetAngle(mPt1, mCen) - PI / 2
-                RotateGeometry(mEnts, mExt.MidPoint, dA / dtr)
+                RotateGeometry(mEnts, mExt.MidPoint, dA / RadCnvt)
                 mL = New GeometryEntity(entType.Feed, mPt1, mCen)
                 mCen = GetPointOnLine(mL, mL.Length + dW * 1.5)
                 ShiftGeometry(mEnts, New dPoint(mCen.X - mExt.MidPoint.X, mCen.Y - mExt.MidPoint.Y))

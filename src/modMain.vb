@@ -72,6 +72,8 @@ Module modMain
     Public CommonFolderUser As String = ""
     Public CancelOperation As Boolean = False
     Public myDataFolder As String = "C:\EvnoLio Software LLC\SketchNC v1"
+    ' The license manager's address, as FrmNLMSetup saves it.
+    Public LicenseManagerIP As String = GetSetting(RegTLM, "Settings", "License Manager IP", "")
     ''' <summary>
     ''' Indexes 0 to 30, for 31 entries.
     ''' </summary>
@@ -153,6 +155,7 @@ Module modMain
             Directory.CreateDirectory(CommonFolderRoot)
         If Not Directory.Exists(CommonFolderUser) Then _
             Directory.CreateDirectory(CommonFolderUser)
+        myDataFolder = DataFolderUser
 
         errLogFile = myDataFolder & "\SketchNC Error Log.txt"
 
@@ -311,6 +314,19 @@ Module modMain
 L0:
         SpaceNavigatorPluggedIn = False
         Exit Function
+    End Function
+
+    ''' <summary>
+    ''' Serial (UUID) of the volume the program runs from, as findmnt reports it; "" where none is reported.
+    ''' </summary>
+    Public Function GetVolumeSN() As String
+        Try
+            Dim p As Process = Process.Start(New ProcessStartInfo("findmnt", "-n -o UUID -T """ & AppPath & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            GetVolumeSN = p.StandardOutput.ReadToEnd().Trim()
+            p.WaitForExit()
+        Catch ex As Exception
+            GetVolumeSN = ""
+        End Try
     End Function
 
     Public Sub MakeFolder(iFolder As String)

@@ -726,7 +726,7 @@ Public Sub DrawChainStart(VP As dViewport, g As Graphics, gObj As GeometryEntity
 
     ' Arrow direction runs from (zX, zY) to the mid point. For lines, zX and zY hold the start
     ' point, so the arrow follows the line.
-    Ang = GetAngle(pX - zX, pY - zY) / DtoR
+    Ang = GetAngle(pX - zX, pY - zY) / RadCnvt
 
     sPt.X = pX
     sPt.Y = pY

@@ -149,8 +149,8 @@ Module modPocket
 		pPath = AppPath & "\Pocket\pocket.exe"
 
 		' arguments for argument list
-		pArgs = "-f " & DQ & iFile & DQ & " "
-		pArgs &= "-o " & DQ & oFile & DQ & " "
+		pArgs = "-f " & _QS & iFile & _QS & " "
+		pArgs &= "-o " & _QS & oFile & _QS & " "
 		pArgs &= "-r 1.0 "
 		pArgs &= "-m " & Format(CurCFG.PocketFinishAmount * sf, vF) & " "
 		pArgs &= "-s " & Format(CurCFG.PocketStepover * sf, vF) & " "

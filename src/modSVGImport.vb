@@ -32,7 +32,7 @@ Module modSVGImport
         s = linescan.ToUpper.Trim
         idx = InStr(s, "<LINE", CompareMethod.Text)
         If idx > 0 Then
-            ent = New GeometryEntity(entType.LINE, ZeroPt, Nothing, Nothing, 0, 0, -1)
+            ent = New GeometryEntity(entType.Feed, ZeroPt, Nothing, Nothing, 0, 0, -1)
             idx = InStr(s, "X1", CompareMethod.Text)
             If idx > 0 Then
                 ent.StartPt.X = GetValue(s, idx + 3)
@@ -75,14 +75,14 @@ Module modSVGImport
                 ' Zero builds a CIRCLE with start and end taken in reverse field order and dVal as
                 ' read; otherwise an ARC with dVal negated.
                 If symLen = 0 Then
-                    ent = New GeometryEntity(entType.CIRCLE, ZeroPt, Nothing, Nothing, 0, 0, -1)
+                    ent = New GeometryEntity(entType.CWArc, ZeroPt, Nothing, Nothing, 0, 0, -1)
                     ent.StartPt.X = GetValue(geodata(3), 2)
                     ent.StartPt.Y = -GetValue(geodata(4), 1)
                     ent.EndPt.X = GetValue(geodata(0), 1)
                     ent.EndPt.Y = -GetValue(geodata(1), 1)
                     GetArcCenterP(ent, dVal)
                 Else
-                    ent = New GeometryEntity(entType.ARC, ZeroPt, Nothing, Nothing, 0, 0, -1)
+                    ent = New GeometryEntity(entType.CCWArc, ZeroPt, Nothing, Nothing, 0, 0, -1)
                     ent.StartPt.X = GetValue(geodata(0), 1)
                     ent.StartPt.Y = -GetValue(geodata(1), 1)
                     ent.EndPt.X = GetValue(geodata(3), 2)

@@ -180,13 +180,13 @@ ErrorHandler:
             ' lies on a type below Arc, the character is still placed at its start point;
             ' otherwise it is centred on the half-width sample.
             If Not gLoc1.dDir = gLoc2.dDir Then
-                If gLoc1.gType < entType.Arc Then
-                    TranslateChar(gLoc1.Pt, ((gLoc1.dDir / ONEDEG) - 90))
+                If gLoc1.gType < entType.CWArc Then
+                    TranslateChar(gLoc1.Pt, ((gLoc1.dDir / RadCnvt) - 90))
                 Else
                     TranslateCharVector(gLoc2, charWidth)
                 End If
             Else
-                TranslateChar(gLoc1.Pt, ((gLoc1.dDir / ONEDEG) - 90))
+                TranslateChar(gLoc1.Pt, ((gLoc1.dDir / RadCnvt) - 90))
             End If
 
             For Loop2 = 1 To UBound(CharFile)
@@ -463,7 +463,7 @@ ErrorHandler:
             End With
         Next Loop1
 
-        sAngle = (iVector.dDir / ONEDEG) - 90
+        sAngle = (iVector.dDir / RadCnvt) - 90
 
         ' rotate entire profile at once...
         For Loop2 = 1 To UBound(CharFile)
@@ -523,7 +523,7 @@ ErrorHandler:
                 .EndPt.X = -.EndPt.X
                 ' A reflection reverses the direction of travel, so arcs swap between clockwise
                 ' and counter-clockwise and their centres are mirrored too.
-                If .Type > entType.Line Then
+                If .Type > entType.Feed Then
                     .Center.X = (-.Center.X)
                     If .Type = entType.CWArc Then .Type = entType.CCWArc Else .Type = entType.CWArc
                 End If
@@ -544,7 +544,7 @@ ErrorHandler:
                 .StartPt.Y = -.StartPt.Y
                 .EndPt.Y = (yMirrorPoint * 2) - .EndPt.Y
 
-                If .Type > entType.Line Then
+                If .Type > entType.Feed Then
                     .Center.Y = (-.Center.Y)
                     If .Type = entType.CWArc Then .Type = entType.CCWArc Else .Type = entType.CWArc
                 End If

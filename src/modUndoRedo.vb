@@ -233,9 +233,9 @@ Module modUndoRedo
                 'Only check spatial parameters, don't check selection status
                 If ent1.StartPt.DistanceTo(ent2.StartPt) > 0 Then Exit For
                 If ent1.EndPt.DistanceTo(ent2.EndPt) > 0 Then Exit For
-                ' Points must match exactly; Center is compared only for types that follow LINE in
+                ' Points must match exactly; Center is compared only for types that follow Feed in
                 ' entType.
-                If ent1.Type > entType.LINE Then
+                If ent1.Type > entType.Feed Then
                     If ent1.Center.DistanceTo(ent2.Center) > 0 Then Exit For
                 End If
             Next ptr

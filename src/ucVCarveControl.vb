@@ -98,7 +98,7 @@ Public Class ucVCarveControl
     Private Sub GenerateProfileVectorList(ByVal iFile() As GeometryEntity, ByRef pFile() As dVector)
         Dim pObj As GeometryEntity
         Dim nextObj As GeometryEntity
-        Dim pCVec As New dVector(0, ZeroPt)
+        Dim pCVec As New dVector(0, ZeroPt, 0)
         Dim CLen As Double = GetTotalLength(iFile)
         Dim i As Integer
         Dim ii, slen, segStep As Double
@@ -123,7 +123,7 @@ Public Class ucVCarveControl
             If i > 1 And GetDistance(pObj.EndPt, iFile(i).StartPt) > 0.0001 Then
                 AddVector(pFile, pFile(nextIndex), iCount)
                 'add a blank point so we know its jump here
-                AddVector(pFile, New dVector(4, ZeroPt), iCount)
+                AddVector(pFile, New dVector(4, ZeroPt, 0), iCount)
                 ' sPrevIndex is the first entity of the current shape and nextIndex its first
                 ' vector; both are needed to close the shape later.
                 sPrevIndex = i
