@@ -93,47 +93,48 @@ ErrorHandler:
     End Function
 
     Public Sub File_Print()
+        frmMain.MnuPrint.PerformClick()
     End Sub
 #End Region
 #Region "Edit Menu Function Wrappers"
     Public Sub Edit_Cut()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuEditCut.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Edit_Copy()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuEditCopy.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Edit_Paste()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuEditPaste.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Edit_Delete()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuEditDelete.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Edit_Group()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuEditGroupSelected.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Edit_Ungroup()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuEditUngroupSelected.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
@@ -178,6 +179,7 @@ ErrorHandler:
     End Sub
     Public Sub Edit_SelectInsideProfile()
         On Error GoTo ErrorHandler
+        frmMain.MnuEditSelectInsideProfile.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
@@ -321,7 +323,7 @@ ErrorHandler:
 #Region "Geometry Clean Up Function Wrappers"
     Public Sub Cleanup_HealGaps()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuCleanupHealGaps.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
@@ -329,7 +331,7 @@ ErrorHandler:
 
     Public Sub Cleanup_JoinColinear()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuCleanupJoinColinear.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
@@ -337,7 +339,7 @@ ErrorHandler:
 
     Public Sub Cleanup_JoinCocircular()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuEditJoinColinearCocircularSegments.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
@@ -345,7 +347,7 @@ ErrorHandler:
 
     Public Sub Cleanup_RemoveZeroLength()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuCleanupRemoveZeroLengthEntities.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
@@ -353,7 +355,7 @@ ErrorHandler:
 
     Public Sub Cleanup_RemoveDuplicate()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuCleanupRemoveDuplicateEntities.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
@@ -361,7 +363,7 @@ ErrorHandler:
 
     Public Sub Cleanup_Chain()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuCleanupChainTheDrawing.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
@@ -401,7 +403,7 @@ ErrorHandler:
 
     Public Sub Draw_PointsOnEntity()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawPointsOnLineOrArc.PerformClick()
         Exit Sub
 ErrorHandler:
     End Sub
@@ -415,7 +417,7 @@ ErrorHandler:
         pt2 = New dPoint(x2, y2, 0#)
 
         Dim lType As entType
-        lType = entType.Line
+        lType = entType.Feed
         ' A single line gets command group 0. The multi-line shapes call NewCommandGroup so their
         ' lines share one group.
         tmpEnt = New GeometryEntity(lType, pt1, pt2, Nothing, 0, 0, -1)
@@ -427,28 +429,28 @@ ErrorHandler:
     End Sub
     Public Sub Draw_LinePerpendicular()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawLinePerpendicular.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Draw_LineTangent()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawLineTangent.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Draw_LineBisector()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawBisectorLine.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Draw_LineBestFit()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawLineBestFit.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
@@ -461,13 +463,13 @@ ErrorHandler:
         NewCommandGroup()
         ' The four lines share one command group and run (x1,y1) to (x1,y2) to (x2,y2) to (x2,y1)
         ' and back. Each line starts at the previous line's end.
-        tmpEnt = New GeometryEntity(entType.Line, New dPoint(x1, y1, 0#), New dPoint(x1, y2, 0#), Nothing, 0, CommandGroup, -1)
+        tmpEnt = New GeometryEntity(entType.Feed, New dPoint(x1, y1, 0#), New dPoint(x1, y2, 0#), Nothing, 0, CommandGroup, -1)
         AddEntity(tmpEnt)
-        tmpEnt = New GeometryEntity(entType.Line, New dPoint(x1, y2, 0#), New dPoint(x2, y2, 0#), Nothing, 0, CommandGroup, -1)
+        tmpEnt = New GeometryEntity(entType.Feed, New dPoint(x1, y2, 0#), New dPoint(x2, y2, 0#), Nothing, 0, CommandGroup, -1)
         AddEntity(tmpEnt)
-        tmpEnt = New GeometryEntity(entType.Line, New dPoint(x2, y2, 0#), New dPoint(x2, y1, 0#), Nothing, 0, CommandGroup, -1)
+        tmpEnt = New GeometryEntity(entType.Feed, New dPoint(x2, y2, 0#), New dPoint(x2, y1, 0#), Nothing, 0, CommandGroup, -1)
         AddEntity(tmpEnt)
-        tmpEnt = New GeometryEntity(entType.Line, New dPoint(x2, y1, 0#), New dPoint(x1, y1, 0#), Nothing, 0, CommandGroup, -1)
+        tmpEnt = New GeometryEntity(entType.Feed, New dPoint(x2, y1, 0#), New dPoint(x1, y1, 0#), Nothing, 0, CommandGroup, -1)
         AddEntity(tmpEnt)
         Exit Sub
 ErrorHandler:
@@ -488,7 +490,7 @@ ErrorHandler:
         ' Get distance from pt3 to base line
         NewCommandGroup()
 
-        tmpEnt = New GeometryEntity(entType.Line, pt1, pt2, Nothing, 0, CommandGroup, -1)
+        tmpEnt = New GeometryEntity(entType.Feed, pt1, pt2, Nothing, 0, CommandGroup, -1)
         AddEntity(tmpEnt)
         ' The height is the distance from pt3 to its foot on the base line. Both side lines use
         ' the same angle and length, so they are parallel and equal. For example, base
@@ -499,13 +501,13 @@ ErrorHandler:
         aLine1 = CreateLineAtAngle(pt2, GetAngle(ptTop, pt3), d)
         ' The edges continue from pt2 up, across and back down to pt1, so each line starts where
         ' the previous one ended and the chain closes.
-        LineEnt = New GeometryEntity(entType.Line, aLine1.StartPt, aLine1.EndPt, Nothing, 0, CommandGroup, -1)
+        LineEnt = New GeometryEntity(entType.Feed, aLine1.StartPt, aLine1.EndPt, Nothing, 0, CommandGroup, -1)
         AddEntity(LineEnt)
 
-        LineEnt = New GeometryEntity(entType.Line, aLine1.EndPt, aLine0.EndPt, Nothing, 0, CommandGroup, -1)
+        LineEnt = New GeometryEntity(entType.Feed, aLine1.EndPt, aLine0.EndPt, Nothing, 0, CommandGroup, -1)
         AddEntity(LineEnt)
 
-        LineEnt = New GeometryEntity(entType.Line, aLine0.EndPt, pt1, Nothing, 0, CommandGroup, -1)
+        LineEnt = New GeometryEntity(entType.Feed, aLine0.EndPt, pt1, Nothing, 0, CommandGroup, -1)
         AddEntity(LineEnt)
         Exit Sub
 ErrorHandler:
@@ -531,16 +533,16 @@ ErrorHandler:
         ptMin.X = pt0.X - Math.Abs(pt1.X - pt0.X)
         ptMin.Y = pt0.Y - Math.Abs(pt1.Y - pt0.Y)
 
-        tmpEnt = New GeometryEntity(entType.Line, ptMax, New dPoint(ptMax.X, ptMin.Y, 0#), Nothing, 0, CommandGroup, -1)
+        tmpEnt = New GeometryEntity(entType.Feed, ptMax, New dPoint(ptMax.X, ptMin.Y, 0#), Nothing, 0, CommandGroup, -1)
         AddEntity(tmpEnt)
 
-        tmpEnt = New GeometryEntity(entType.Line, New dPoint(ptMax.X, ptMin.Y, 0), ptMin, Nothing, 0, CommandGroup, -1)
+        tmpEnt = New GeometryEntity(entType.Feed, New dPoint(ptMax.X, ptMin.Y, 0), ptMin, Nothing, 0, CommandGroup, -1)
         AddEntity(tmpEnt)
 
-        tmpEnt = New GeometryEntity(entType.Line, ptMin, New dPoint(ptMin.X, ptMax.Y, 0), Nothing, 0, CommandGroup, -1)
+        tmpEnt = New GeometryEntity(entType.Feed, ptMin, New dPoint(ptMin.X, ptMax.Y, 0), Nothing, 0, CommandGroup, -1)
         AddEntity(tmpEnt)
 
-        tmpEnt = New GeometryEntity(entType.Line, New dPoint(ptMin.X, ptMax.Y, 0), ptMax, Nothing, 0, CommandGroup, -1)
+        tmpEnt = New GeometryEntity(entType.Feed, New dPoint(ptMin.X, ptMax.Y, 0), ptMax, Nothing, 0, CommandGroup, -1)
         AddEntity(tmpEnt)
         Exit Sub
 ErrorHandler:
@@ -561,20 +563,20 @@ ErrorHandler:
         ' This centre line is built with command group 0 and is never added. It only serves as the
         ' source of the two offsets, w/2 to each side. For example, (0,0)-(10,0) with w = 4 gives
         ' long sides 2 units either side of it.
-        tmpEnt = New GeometryEntity(entType.Line, pt0, pt1, Nothing, 0, 0, -1)
+        tmpEnt = New GeometryEntity(entType.Feed, pt0, pt1, Nothing, 0, 0, -1)
         oEnt1 = OffsetEntity(tmpEnt, w / 2)
         oEnt2 = OffsetEntity(tmpEnt, -w / 2)
 
         ' The four edges run end to start in order, so the rectangle is one closed chain in the
         ' command group.
-        tmpEnt = New GeometryEntity(entType.Line, oEnt2.StartPt, oEnt2.EndPt, Nothing, 0, CommandGroup, -1)
+        tmpEnt = New GeometryEntity(entType.Feed, oEnt2.StartPt, oEnt2.EndPt, Nothing, 0, CommandGroup, -1)
         AddEntity(tmpEnt)
-        tmpEnt = New GeometryEntity(entType.Line, oEnt2.EndPt, oEnt1.EndPt, Nothing, 0, CommandGroup, -1)
+        tmpEnt = New GeometryEntity(entType.Feed, oEnt2.EndPt, oEnt1.EndPt, Nothing, 0, CommandGroup, -1)
         AddEntity(tmpEnt)
 
-        tmpEnt = New GeometryEntity(entType.Line, oEnt1.EndPt, oEnt1.StartPt, Nothing, 0, CommandGroup, -1)
+        tmpEnt = New GeometryEntity(entType.Feed, oEnt1.EndPt, oEnt1.StartPt, Nothing, 0, CommandGroup, -1)
         AddEntity(tmpEnt)
-        tmpEnt = New GeometryEntity(entType.Line, oEnt1.StartPt, oEnt2.StartPt, Nothing, 0, CommandGroup, -1)
+        tmpEnt = New GeometryEntity(entType.Feed, oEnt1.StartPt, oEnt2.StartPt, Nothing, 0, CommandGroup, -1)
         AddEntity(tmpEnt)
         Exit Sub
 ErrorHandler:
@@ -583,14 +585,14 @@ ErrorHandler:
 
     Public Sub Draw_RectangleBounding(ByVal x1, ByVal y1, ByVal x2, ByVal y2)
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawBoundingRectangle.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Draw_Polygon()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawPolygon.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
@@ -598,63 +600,63 @@ ErrorHandler:
 
     Public Sub Draw_StraightSlot()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawStraightSlot.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Draw_CircularSlot()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawCircularSlot.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Draw_DimLeader()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawLeaderArrow.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Draw_DimHorizontal()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawDimensionHorizontal.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Draw_DimVertical()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawDimensionVertical.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Draw_DimParallel()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawDimensionParallel.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Draw_DimRadius()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawDimensionRadius.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Draw_DimDiameter()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawDimensionDiameter.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Draw_DimAngle()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawDimensionAngle.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
@@ -730,28 +732,28 @@ ErrorHandler:
     End Sub
     Public Sub Draw_CircleTangent2()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawCircleTangentToTwoEntities.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Draw_CircleInsideProfile()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawCircleFitInsideProfile.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Draw_EllipseFromCenter()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawEllipseFromCenter.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Draw_EllipseFromCorner()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawEllipseFromCorner.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
@@ -844,7 +846,7 @@ ErrorHandler:
     End Sub
     Public Sub Draw_ArcThroughPoints()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawArcThroughPoints.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
@@ -852,7 +854,7 @@ ErrorHandler:
 
     Public Sub Draw_Text()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuDrawText.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
@@ -918,98 +920,98 @@ ErrorHandler:
     End Sub
     Public Sub Tools_MoveChainStart()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuToolsMoveChainStart.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Tools_JoinEntities()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuToolsJoinEntities.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Tools_FilletEntities()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuToolsFilletEntities.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Tools_ExtendEntity()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuToolsExtendEntity.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Tools_AdjustRadius()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuToolsAdjustRadius.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Tools_TrimEntity()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuToolsTrimEntity.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Tools_SplitEntity()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuToolsSplitEntity.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Tools_SplitAtMidPoint()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuToolsSplitAtMidpoint.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Tools_BreakArcs()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuToolsBreakArcs.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Tools_MovePoint()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuToolsMovePoint.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Tools_BooleanUnion()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuToolsBooleanUnion.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Tools_BooleanIntersection()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuToolsBooleanIntersection.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Tools_BooleanDifference()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuToolsBooleanDifference.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Tools_UnifyChainDirection()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuToolsUnifyChainDirections.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
@@ -1018,42 +1020,42 @@ ErrorHandler:
 #Region "Translate Menu Function Wrappers"
     Public Sub Translate_Move()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuTranslateMove.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Translate_Copy()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuTranslateCopy.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Translate_Offset()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuTranslateOffset.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Translate_Mirror()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuTranslateMirror.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Translate_Rotate()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuTranslateRotate.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub Translate_Scale()
         On Error GoTo ErrorHandler
-
+        frmMain.MnuTranslateScale.PerformClick()
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
@@ -1417,7 +1419,7 @@ ErrorHandler:
         ' padding, rounded down, and the right takes the rest. For example, "ab" at length 7 with
         ' "*" gives "**ab***".
         If intPad > 1 Then
-            CenterString = StrDup(intPad \ 2, padChar) & iString
+            CenterString = StrDup(CInt(intPad \ 2), padChar) & iString
             If CenterString.Length < iLength Then CenterString = CenterString & StrDup(iLength - CenterString.Length, padChar)
         End If
         Exit Function

@@ -22,9 +22,11 @@ Public Class frmFind
     End Sub
 
     Private Sub BtnReplace_Click(sender As Object, e As EventArgs) Handles btnReplace.Click
+        ReplaceNext(FrmEdit.rtPgm)
     End Sub
 
     Private Sub BtnReplaceAll_Click(sender As Object, e As EventArgs) Handles btnReplaceAll.Click
+        ReplaceAll(FrmEdit.rtPgm)
     End Sub
 
     Private Sub BtnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click

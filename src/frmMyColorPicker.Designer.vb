@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class frmMyColorPicker
+Partial Class FrmColorPicker
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -22,7 +22,7 @@ Partial Class frmMyColorPicker
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmMyColorPicker))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmColorPicker))
         Me.btnLoadPal = New System.Windows.Forms.Button()
         Me.btnSavePal = New System.Windows.Forms.Button()
         Me.cmboSysColors = New System.Windows.Forms.ComboBox()
@@ -44,6 +44,8 @@ Partial Class frmMyColorPicker
         Me.txtG = New System.Windows.Forms.TextBox()
         Me.txtB = New System.Windows.Forms.TextBox()
         Me.btnOk = New System.Windows.Forms.Button()
+        Me.btnCancel = New System.Windows.Forms.Button()
+        Me.btnCustomColor = New System.Windows.Forms.Button()
         Me.gbColorSettings.SuspendLayout()
         CType(Me.trkR, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.trkB, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -78,7 +80,7 @@ Partial Class frmMyColorPicker
         '
         'gbSavedColors
         '
-        Me.gbSavedColors.Location = New System.Drawing.Point(10, 190)
+        Me.gbSavedColors.Location = New System.Drawing.Point(10, 225)
         Me.gbSavedColors.Name = "gbSavedColors"
         Me.gbSavedColors.Size = New System.Drawing.Size(595, 320)
         Me.gbSavedColors.TabIndex = 107
@@ -102,7 +104,7 @@ Partial Class frmMyColorPicker
         Me.gbColorSettings.Controls.Add(Me.trkG)
         Me.gbColorSettings.Controls.Add(Me.txtG)
         Me.gbColorSettings.Controls.Add(Me.txtB)
-        Me.gbColorSettings.Location = New System.Drawing.Point(10, 45)
+        Me.gbColorSettings.Location = New System.Drawing.Point(10, 80)
         Me.gbColorSettings.Name = "gbColorSettings"
         Me.gbColorSettings.Size = New System.Drawing.Size(595, 140)
         Me.gbColorSettings.TabIndex = 106
@@ -253,11 +255,31 @@ Partial Class frmMyColorPicker
         Me.btnOk.Text = "Ok"
         Me.btnOk.UseVisualStyleBackColor = True
         '
+        'btnCancel
+        '
+        Me.btnCancel.Location = New System.Drawing.Point(515, 45)
+        Me.btnCancel.Name = "btnCancel"
+        Me.btnCancel.Size = New System.Drawing.Size(90, 30)
+        Me.btnCancel.TabIndex = 109
+        Me.btnCancel.Text = "Cancel"
+        Me.btnCancel.UseVisualStyleBackColor = True
+        '
+        'btnCustomColor
+        '
+        Me.btnCustomColor.Location = New System.Drawing.Point(10, 45)
+        Me.btnCustomColor.Name = "btnCustomColor"
+        Me.btnCustomColor.Size = New System.Drawing.Size(225, 30)
+        Me.btnCustomColor.TabIndex = 110
+        Me.btnCustomColor.Text = "Custom Color..."
+        Me.btnCustomColor.UseVisualStyleBackColor = True
+        '
         'frmMyColorPicker
         '
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
-        Me.ClientSize = New System.Drawing.Size(615, 513)
+        Me.ClientSize = New System.Drawing.Size(615, 548)
         Me.Controls.Add(Me.btnOk)
+        Me.Controls.Add(Me.btnCancel)
+        Me.Controls.Add(Me.btnCustomColor)
         Me.Controls.Add(Me.btnLoadPal)
         Me.Controls.Add(Me.btnSavePal)
         Me.Controls.Add(Me.cmboSysColors)
@@ -296,4 +318,6 @@ Partial Class frmMyColorPicker
     Friend WithEvents txtG As TextBox
     Friend WithEvents txtB As TextBox
     Friend WithEvents btnOk As Button
+    Friend WithEvents btnCancel As Button
+    Friend WithEvents btnCustomColor As Button
 End Class

@@ -1,6 +1,6 @@
 Option Compare Text
 
-Public Class frmMyColorPicker
+Public Class FrmColorPicker
   Dim CurrentColor As System.Drawing.Color
   Dim blnPickOk As Boolean
   Dim UpdateInhibit As Boolean
@@ -34,9 +34,14 @@ Public Class frmMyColorPicker
   End Sub
 
   Private Sub FrmMyColorPicker_Shown(sender As Object, e As EventArgs) _
-      Handles MyBase.Shown
-    ' The form is hidden rather than disposed, so each showing starts as not picked.
+      Handles MyBase.VisibleChanged
+    ' The form is hidden rather than disposed, so each showing (Shown is raised only the first
+    ' time) starts as not picked, from the colour the caller passed in PickedColor.
+    If Not Visible Then Exit Sub
     blnPickOk = False
+    trkR.Value = Red(PickedColor)
+    trkG.Value = Green(PickedColor)
+    trkB.Value = Blue(PickedColor)
   End Sub
 
   Private Sub FrmMyColorPicker_FormClosing(sender As Object, e As FormClosingEventArgs) _
@@ -49,7 +54,7 @@ Public Class frmMyColorPicker
     If blnPickOk = False Then PickedColor = -1000
     ' Unless the application is closing, the close is cancelled and the form hidden, so the same
     ' instance can be shown again.
-    If Not myAppClosing Then
+    If Not AppClosing Then
       Me.Hide()
       e.Cancel = True
     End If
@@ -82,6 +87,21 @@ Public Class frmMyColorPicker
     ' Set before Close so FormClosing keeps PickedColor.
     blnPickOk = True
     Me.Close()
+  End Sub
+
+  Private Sub BtnCancel_Click(sender As Object, e As EventArgs) _
+      Handles btnCancel.Click
+    Me.Close()
+  End Sub
+
+  Private Sub BtnCustomColor_Click(sender As Object, e As EventArgs) _
+      Handles btnCustomColor.Click
+    Dim bCancel As Boolean
+    Dim tColor As Long = SelectColor("Color Picker", ColorToLong(CurrentColor), bCancel)
+    If bCancel Then Exit Sub
+    trkR.Value = Red(tColor)
+    trkG.Value = Green(tColor)
+    trkB.Value = Blue(tColor)
   End Sub
 
   Private Sub TrackBar_ValueChanged(sender As Object, e As EventArgs) _

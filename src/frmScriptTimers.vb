@@ -9,7 +9,7 @@ Public Class frmScriptTimers
 
     Private Sub FrmScriptTimers_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        chkTopMost.Checked = VariableDisplayStayOnTop
+        chkTopMost.Checked = TimerDisplayStayOnTop
         TopMost = chkTopMost.Checked
 
         With CurCFG.ScriptEditorStyle
@@ -76,7 +76,7 @@ Public Class frmScriptTimers
             If SelectedTimer = tid Then SelLine = tid
             ' Elapsed milliseconds shown as seconds in a 9-wide column, e.g. 1234 ms gives "
             ' 1.234".
-            TimerValue = PadStringBefore(Format(scriptTimer(tid).ElapsedMilliseconds / 1000, "####0.000"), 9)
+            TimerValue = PadStringBefore(Format(scriptTimer(tid).ElapsedMilliseconds / 1000, "####0.000"), 9, " ")
             cnt += 1
             ReDim Preserve ListLines(cnt)
             ListLines(cnt) = TimerID & " = " & TimerValue

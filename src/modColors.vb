@@ -779,4 +779,183 @@ L0:
       AddToErrorLog("Error in modColors::SaveCustomColors!  " & Err.Number & ", " & Err.Description)
    End Sub
 
+   ''' <summary>
+   ''' A named colour and its value, for the picker's list of system colours.
+   ''' </summary>
+   Public Structure SystemColorEntry
+      Public Name As String
+      Public Color As Color
+   End Structure
+
+   ' 1-based; filled by GetSystemColors.
+   Public MySystemColors() As SystemColorEntry
+
+   ' The last colour the picker showed, kept in the settings.
+   Public Property RedValue() As Integer
+      Get
+         RedValue = Val(GetSetting(RegT, "Color Picker", "Red", "0"))
+      End Get
+      Set(value As Integer)
+         SaveSetting(RegT, "Color Picker", "Red", CStr(value))
+      End Set
+   End Property
+
+   Public Property GreenValue() As Integer
+      Get
+         GreenValue = Val(GetSetting(RegT, "Color Picker", "Green", "0"))
+      End Get
+      Set(value As Integer)
+         SaveSetting(RegT, "Color Picker", "Green", CStr(value))
+      End Set
+   End Property
+
+   Public Property BlueValue() As Integer
+      Get
+         BlueValue = Val(GetSetting(RegT, "Color Picker", "Blue", "0"))
+      End Get
+      Set(value As Integer)
+         SaveSetting(RegT, "Color Picker", "Blue", CStr(value))
+      End Set
+   End Property
+
+   Public ReadOnly Property strPaletteFolder() As String
+      Get
+         strPaletteFolder = myDataFolder & "\Palettes"
+      End Get
+   End Property
+
+   ''' <summary>
+   ''' Two hex digits for a channel value 0 to 255, 10 gives "0A".
+   ''' </summary>
+   Public Function AsHex(iValue As Integer) As String
+      Return Right("0" & Hex(iValue), 2)
+   End Function
+
+   ''' <summary>
+   ''' Perceived brightness 0 to 255 of a packed RGB colour, weighting green most and blue least.
+   ''' </summary>
+   Public Function ColorBrightness(iColor As Long) As Integer
+      Return (Red(iColor) * 299 + Green(iColor) * 587 + Blue(iColor) * 114) \ 1000
+   End Function
+
+   ''' <summary>
+   ''' The name of the first system colour with the same R, G and B, else "RRGGBB" in hex.
+   ''' </summary>
+   Public Function ColorName(iColor As Color) As String
+      Dim idx As Integer = IsSystemColor(iColor)
+      If idx > 0 Then Return MySystemColors(idx).Name
+      Return AsHex(iColor.R) & AsHex(iColor.G) & AsHex(iColor.B)
+   End Function
+
+   ''' <summary>
+   ''' Fills MySystemColors from 1 with the named opaque colours (AliceBlue to YellowGreen);
+   ''' the desktop theme colours (Control, Window ...) are left out.
+   ''' </summary>
+   Public Sub GetSystemColors()
+      Dim tColor As Color
+
+      ReDim MySystemColors(0)
+      For Each kc As KnownColor In [Enum].GetValues(GetType(KnownColor))
+         tColor = Color.FromKnownColor(kc)
+         If Not tColor.IsSystemColor And tColor.A = 255 Then
+            ReDim Preserve MySystemColors(UBound(MySystemColors) + 1)
+            MySystemColors(UBound(MySystemColors)).Name = tColor.Name
+            MySystemColors(UBound(MySystemColors)).Color = tColor
+         End If
+      Next
+   End Sub
+
+   ''' <summary>
+   ''' Index in MySystemColors of the first entry with the same R, G and B, or 0 when none.
+   ''' </summary>
+   Public Function IsSystemColor(iColor As Color) As Integer
+      For i As Integer = 1 To UBound(MySystemColors)
+         With MySystemColors(i).Color
+            If .R = iColor.R And .G = iColor.G And .B = iColor.B Then Return i
+         End With
+      Next
+      Return 0
+   End Function
+
+   ''' <summary>
+   ''' Names of the saved colours from index 1 (element 0 unused), or with IncludeValue their values
+   ''' ("RR,GG,BB").
+   ''' </summary>
+   Public Function GetSavedColors(IncludeValue As Boolean) As String()
+      Dim allsettings(,) As String
+      Dim tList(0) As String
+
+      allsettings = GetAllSettings(RegT, "Saved Colors")
+      If Not IsNothing(allsettings) Then
+         ReDim tList(UBound(allsettings) + 1)
+         For i As Integer = 0 To UBound(allsettings)
+            tList(i + 1) = allsettings(i, If(IncludeValue, 1, 0))
+         Next
+      End If
+      Return tList
+   End Function
+
+   Public Sub CreateSavedColor(strName As String, strValue As String)
+      SaveSetting(RegT, "Saved Colors", strName, strValue)
+   End Sub
+
+   Public Sub DeleteSavedColor(strName As String)
+      ' DeleteSetting raises an error for a missing key, so existence is checked first.
+      If modMain.RegSettingExists(RegT, "Saved Colors", strName) Then DeleteSetting(RegT, "Saved Colors", strName)
+   End Sub
+
+   Public Sub DeleteAllSavedColors()
+      Dim tNames() As String = GetSavedColors(False)
+      For i As Integer = 1 To UBound(tNames)
+         DeleteSetting(RegT, "Saved Colors", tNames(i))
+      Next
+   End Sub
+
+   ''' <summary>
+   ''' Reads a JASC-PAL text palette (a "JASC-PAL" line, a version line, a count line, then one
+   ''' "R G B" line per colour) into the saved colours, after removing the saved ones when
+   ''' ReplaceSaved is True.
+   ''' </summary>
+   Public Sub LoadColorPalette(strFileName As String, ReplaceSaved As Boolean)
+      On Error GoTo L0
+
+      Dim tLines() As String
+      Dim tRGB() As String
+      Dim tColor As Color
+      Dim i As Integer
+
+      tLines = System.IO.File.ReadAllLines(strFileName)
+      If ReplaceSaved Then DeleteAllSavedColors()
+      For i = 3 To UBound(tLines)
+         tRGB = Split(Trim(tLines(i)), " ")
+         If UBound(tRGB) >= 2 Then
+            tColor = Color.FromArgb(Val(tRGB(0)), Val(tRGB(1)), Val(tRGB(2)))
+            CreateSavedColor(ColorName(tColor), AsHex(tColor.R) & "," & AsHex(tColor.G) & "," & AsHex(tColor.B))
+         End If
+      Next
+      Exit Sub
+L0:
+      AddToErrorLog("Error in modColors::LoadColorPalette!  " & Err.Number & ", " & Err.Description)
+   End Sub
+
+   ''' <summary>
+   ''' Writes the saved colours as a JASC-PAL text palette, the format LoadColorPalette reads.
+   ''' </summary>
+   Public Sub SaveColorPalette(strFileName As String)
+      On Error GoTo L0
+
+      Dim tValues() As String = GetSavedColors(True)
+      Dim tStr As String
+      Dim i As Integer
+
+      tStr = "JASC-PAL" & vbCrLf & "0100" & vbCrLf & UBound(tValues) & vbCrLf
+      For i = 1 To UBound(tValues)
+         tStr = tStr & Val("&H" & Mid(tValues(i), 1, 2)) & " " & Val("&H" & Mid(tValues(i), 4, 2)) & " " & Val("&H" & Mid(tValues(i), 7, 2)) & vbCrLf
+      Next
+      System.IO.File.WriteAllText(strFileName, tStr)
+      Exit Sub
+L0:
+      AddToErrorLog("Error in modColors::SaveColorPalette!  " & Err.Number & ", " & Err.Description)
+   End Sub
+
 End Module

@@ -24,7 +24,7 @@ Module modPlotCommandPreview
         Dim tR As dExtents
         Dim s1 As Double, s2 As Double
         Dim mX As Single
-        Dim mY As Single
+        Dim mYpos As Single
         Dim sMsg As String
 
         'Initialise temp bmp for drawing
@@ -68,11 +68,11 @@ Module modPlotCommandPreview
                 mX = X
             End If
             If Y > ZoomCorner.Y Then
-                mY = ZoomCorner.Y
+                mYpos = ZoomCorner.Y
             Else
-                mY = Y
+                mYpos = Y
             End If
-            gr.DrawRectangle(MyPen, mX, mY, Math.Abs(X - ZoomCorner.X), Math.Abs(Y - ZoomCorner.Y))
+            gr.DrawRectangle(MyPen, mX, mYpos, Math.Abs(X - ZoomCorner.X), Math.Abs(Y - ZoomCorner.Y))
             frmMain.Pic1.Image = tmpBMP
             frmMain.Pic1.Refresh()
             tmpBMP = Nothing
@@ -95,11 +95,11 @@ Module modPlotCommandPreview
                 mX = X
             End If
             If Y > selCorner.Y Then
-                mY = selCorner.Y
+                mYpos = selCorner.Y
             Else
-                mY = Y
+                mYpos = Y
             End If
-            gr.DrawRectangle(MyPen, mX, mY, Math.Abs(X - selCorner.X), Math.Abs(Y - selCorner.Y))
+            gr.DrawRectangle(MyPen, mX, mYpos, Math.Abs(X - selCorner.X), Math.Abs(Y - selCorner.Y))
             frmMain.Pic1.Image = tmpBMP
             frmMain.Pic1.Refresh()
             tmpBMP = Nothing
@@ -134,34 +134,6 @@ Module modPlotCommandPreview
 
         'Draw command preview
         Select Case ActiveCommand
-            Case cmdType.CMD_ARCCW_CENPTPT
-                If NPoints = 0 Then
-                    PPt = New dPoint(MouseX, MouseY, 0)
-                    lEntity.Type = entType.Point
-                    lEntity.StartPt = PPt
-                    lEntity.EndPt = PPt
-                    ' Colouring is checked only when gFile holds more than slot 0. The point turns
-                    ' red when it lies within 0.1 of the arc at index 1.
-                    If UBound(gFile) > 0 Then
-                        If IsPointOnArc(gFile(1), PPt, 0.1) = True Then
-                            MyPen.Color = Color.Red
-                        Else
-                            MyPen.Color = LongToColor(PREFS.clPreview)
-                        End If
-                    End If
-                    GrDrawPoint(VP, gr, lEntity, MyPen)
-                    ShowEntityInfo(lEntity, False)
-                End If
-                DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
-
-            ' Empty cases draw nothing, not even the crosshair. The clean copy is still shown
-            ' below, so any old preview is cleared.
-            Case cmdType.CMD_ARCCCW_CENPTPT
-            Case cmdType.CMD_CIRCLE3PT
-            Case cmdType.CMD_CIRCLETR
-            Case cmdType.CMD_CIRCLE2PT
-            Case cmdType.CMD_CIRCLE3PT_FIT
-
             Case cmdType.CMD_LINE 'Draw line with two points
                 If NPoints = 1 Then
                     DrawPointMarker(VP, gr, PPoints(1), MyPen)
@@ -197,7 +169,7 @@ Module modPlotCommandPreview
                 End If
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
 
-            Case cmdType.CMD_PERP 'Draw line perp to other
+            Case cmdType.CMD_LINE_PERP 'Draw line perp to other
                 If NObjs = 1 Then 'select second point for line
                     If NPoints = 0 Then
                         tL.StartPt = gFile(PObj(1)).StartPt
@@ -230,10 +202,7 @@ Module modPlotCommandPreview
                     DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
                 End If
 
-            Case cmdType.CMD_TANLINE
-
-
-            Case cmdType.CMD_LATLINE 'Draw line tangent other object
+            Case cmdType.CMD_LINE_TAN 'Draw line tangent other object
                 If NObjs = 1 Then 'select point tangent to for line
                     tC = gFile(PObj(1))
                     PPt = New dPoint(MouseX, MouseY, 0)
@@ -254,7 +223,7 @@ Module modPlotCommandPreview
                     DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
                 End If
 
-            Case cmdType.CMD_BISECTOR 'Draw bisector line of angle between two lines
+            Case cmdType.CMD_LINE_BISECTOR 'Draw bisector line of angle between two lines
                 If NObjs = 2 Then
                     ' GetBisectorLine fills tL. The preview runs from the bisector start to the
                     ' mouse's foot on it.
@@ -278,7 +247,7 @@ Module modPlotCommandPreview
                 ShowEntityInfo(lEntity, False)
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
 
-            Case cmdType.CMD_RECT2PT 'Select second point for rectangle
+            Case cmdType.CMD_RECTANGLE 'Select second point for rectangle
                 If NPoints = 1 Then
                     DrawPointMarker(VP, gr, PPoints(1), MyPen)
                     If snapped = False And (Shift And 1) <> 0 Then
@@ -346,7 +315,7 @@ Module modPlotCommandPreview
                 End If
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
 
-            Case cmdType.CMD_RECT3PT 'Select first point for rectangle grow
+            Case cmdType.CMD_RECTANGLE_3PT 'Select first point for rectangle grow
                 If NPoints = 1 Then
                     DrawPointMarker(VP, gr, PPoints(1), MyPen)
                     If snapped = False And (Shift And 1) <> 0 Then
@@ -385,7 +354,7 @@ Module modPlotCommandPreview
                 End If
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
 
-            Case cmdType.CMD_RECT3PT_CENTRE 'Select edge point for rectangle
+            Case cmdType.CMD_RECTANGLE_FROM_CENTER 'Select edge point for rectangle
                 If NPoints = 1 Then
                     DrawPointMarker(VP, gr, PPoints(1), MyPen)
                     If snapped = False And (Shift And 1) <> 0 Then
@@ -428,7 +397,7 @@ Module modPlotCommandPreview
                 End If
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
 
-            Case cmdType.CMD_SQUARE 'Select edge point for square
+            Case cmdType.CMD_RECTANGLE_FROM_END 'Select edge point for square
                 If NPoints = 1 Then
                     DrawPointMarker(VP, gr, PPoints(1), MyPen)
                     If snapped = False And (Shift And 1) <> 0 Then
@@ -452,7 +421,7 @@ Module modPlotCommandPreview
                 End If
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
 
-            Case cmdType.CMD_COMBINE 'Show boundaries of selection
+            Case cmdType.CMD_BOUNDING_RECTANGLE 'Show boundaries of selection
                 PPt = New dPoint(MouseX, MouseY, 0)
                 If GetSelectionCount(gFile) > 0 Then  'Draw bounding box rotated to fit length
                     tR = GetExtents(gFile, True)
@@ -559,7 +528,7 @@ Module modPlotCommandPreview
                 ' this frame.
                 CMD_Polygon_SetCMDMessage(lss)
 
-            Case cmdType.CMD_SLOT 'Select edge point for slot
+            Case cmdType.CMD_LINEAR_SLOT 'Select edge point for slot
                 If NPoints = 1 Then
                     DrawPointMarker(VP, gr, PPoints(1), MyPen)
                     If snapped = False And (Shift And 1) <> 0 Then
@@ -573,7 +542,7 @@ Module modPlotCommandPreview
                 End If
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
 
-            Case cmdType.CMD_STABLE 'Select edge point for 2 point circle
+            Case cmdType.CMD_CIRCULAR_SLOT 'Select edge point for 2 point circle
                 If NPoints = 1 Then         'Draw circle radius to mouse position
                     If snapped = False And (Shift And 1) <> 0 Then
                         SnapToOrtho(PPoints(1).X, PPoints(1).Y, MouseX, MouseY)
@@ -610,7 +579,7 @@ Module modPlotCommandPreview
                 End If
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
 
-            Case cmdType.CMD_TEXTLEADER 'leader with text
+            Case cmdType.CMD_LEADER_ARROW 'leader with text
                 If NPoints = 1 Then
                     DrawPointMarker(VP, gr, PPoints(1), MyPen)
                     If snapped = False And (Shift And 1) <> 0 Then
@@ -625,9 +594,9 @@ Module modPlotCommandPreview
                 End If
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
 
-            Case cmdType.cmd_DIMENSION_HORIZ, _
-                 cmdType.cmd_DIMENSION_VERT, _
-                 cmdType.cmd_DIMENSION_PARA
+            Case cmdType.CMD_DIMENSION_HORIZONTAL, _
+                 cmdType.CMD_DIMENSION_VERTICAL, _
+                 cmdType.CMD_DIMENSION_PARALLEL
                 If NPoints = 1 Then
                     DrawPointMarker(VP, gr, PPoints(1), MyPen)
                 ElseIf NPoints = 2 Then
@@ -641,13 +610,13 @@ Module modPlotCommandPreview
                         If snapped = False And (Shift And 1) <> 0 Then SnapToOrtho(PPoints(1).X, PPoints(1).Y, MouseX, MouseY)
                     End If
                     Select Case ActiveCommand
-                        Case cmdType.cmd_DIMENSION_HORIZ
+                        Case cmdType.CMD_DIMENSION_HORIZONTAL
                             tFile1 = CreateDimensionGeometry(PPt, dimType.Horizontal)
                             DrawPreviewShape(gr, tFile1)
-                        Case cmdType.cmd_DIMENSION_VERT
+                        Case cmdType.CMD_DIMENSION_VERTICAL
                             tFile1 = CreateDimensionGeometry(PPt, dimType.Vertical)
                             DrawPreviewShape(gr, tFile1)
-                        Case cmdType.cmd_DIMENSION_PARA
+                        Case cmdType.CMD_DIMENSION_PARALLEL
                             tFile1 = CreateDimensionGeometry(PPt, dimType.Parallel)
                             DrawPreviewShape(gr, tFile1)
                     End Select
@@ -688,7 +657,7 @@ Module modPlotCommandPreview
                 End If
                 DrawCrossHair(VP, gr, CSng(PPt.X), CSng(PPt.Y), snapped)
 
-            Case cmdType.CMD_CIRCLECENTRE 'Select centre point for circle
+            Case cmdType.CMD_CIRCLE 'Select centre point for circle
                 If NPoints = 1 Then
                     If snapped = False And (Shift And 1) <> 0 Then
                         SnapToOrtho(PPoints(1).X, PPoints(1).Y, MouseX, MouseY)
@@ -705,7 +674,7 @@ Module modPlotCommandPreview
                 End If
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
 
-            Case cmdType.CMD_CIRCLECENTRERAD
+            Case cmdType.CMD_CIRCLE_DIAMETER
                 If NPoints > 0 Then
                     If snapped = False And (Shift And 1) <> 0 Then
                         SnapToOrtho(PPoints(1).X, PPoints(1).Y, MouseX, MouseY)
@@ -729,7 +698,7 @@ Module modPlotCommandPreview
                 End If
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
 
-            Case cmdType.CMD_CIRCLERADCIRCLE 'Select first point for radius
+            Case cmdType.CMD_CIRCLE_3PT 'Select first point for radius
                 If NPoints > 0 Then
                     If snapped = False And (Shift And 1) <> 0 Then
                         SnapToOrtho(PPoints(1).X, PPoints(1).Y, MouseX, MouseY)
@@ -778,7 +747,7 @@ Module modPlotCommandPreview
                 End If
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
 
-            Case cmdType.CMD_CIRCLE_TT 'Select first object to tangent to
+            Case cmdType.CMD_CIRCLE_TANTAN_RADIUS 'Select first object to tangent to
                 If NObjs = 2 Then
                     PPt = New dPoint(MouseX, MouseY, 0)
 
@@ -794,7 +763,7 @@ Module modPlotCommandPreview
                     DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
                 End If
 
-            Case cmdType.CMD_CIRCLE_TTT
+            Case cmdType.CMD_CIRCLE_TAN3
                 If NObjs = 3 Then
                     PPt = New dPoint(MouseX, MouseY, 0)
                     n = GetCircleTangent3(gFile(PObj(1)), gFile(PObj(2)), gFile(PObj(3)), tP1)
@@ -808,7 +777,7 @@ Module modPlotCommandPreview
                     DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
                 End If
 
-            Case cmdType.cmd_VCIRCLE
+            Case cmdType.CMD_CIRCLE_FIT
                 MyPen.Color = LongToColor(PREFS.clPreview)
                 PPt = New dPoint(MouseX, MouseY, 0)
                 If NObjs > 0 Then       'Draw largest circle fitting inside the selected profile
@@ -830,7 +799,7 @@ Module modPlotCommandPreview
                     DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
                 End If
 
-            Case cmdType.CMD_ELLIPSECENTRE
+            Case cmdType.CMD_ELLIPSE
                 If NPoints = 1 Then
                     DrawPointMarker(VP, gr, PPoints(1), MyPen)
                     If snapped = False And (Shift And 1) <> 0 Then
@@ -855,7 +824,7 @@ Module modPlotCommandPreview
                 End If
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
 
-            Case cmdType.CMD_ELLIPSE3PT
+            Case cmdType.CMD_ELLIPSE_FROM_CORNER
                 If NPoints = 1 Then
                     DrawPointMarker(VP, gr, PPoints(1), MyPen)
                     If snapped = False And (Shift And 1) <> 0 Then
@@ -966,15 +935,12 @@ Module modPlotCommandPreview
                 End If
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
 
-            Case cmdType.CMD_SPLINE_OPEN
+            Case cmdType.CMD_SPLINE
                 MyPen.Color = LongToColor(PREFS.clPreview)
                 GrDrawSpline(VP, gr, MyPen)
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
 
-            Case cmdType.cmd_POLYLINE_OPEN,
-                 cmdType.cmd_POLYLINE_CLOSED
-
-            Case cmdType.CMD_THREEDSHAPE
+            Case cmdType.CMD_VCARVE
                 If NObjs = 1 Then
                     tFile1 = CreateVCarvePreview()
                     DrawPreviewShape(gr, tFile1)
@@ -1033,48 +999,21 @@ Module modPlotCommandPreview
                 End If
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
 
-            Case cmdType.CMD_INSERTTEXT
-
-            Case cmdType.CMD_SNAP  'Show cross hair if over object
-                DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
-
             Case cmdType.CMD_TRIM
-
-            Case cmdType.CMD_TRIMREF
-
-            Case cmdType.CMD_HEAL
 
             Case cmdType.CMD_SPLIT
 
-            Case cmdType.CMD_SPLITDUAL
-
-            Case cmdType.CMD_OPENGAP
-
-            Case cmdType.CMD_OPENGAPDUAL
-
-            Case cmdType.CMD_DRILL 'Show point at mouse position
-                If NPoints = 0 Then
-                    PPt = New dPoint(MouseX, MouseY, 0)
-                    lEntity.Type = entType.Point
-                    lEntity.StartPt = PPt
-                    lEntity.EndPt = PPt
-                    MyPen.Color = LongToColor(PREFS.clPreview)
-                    GrDrawPoint(VP, gr, lEntity, MyPen)
-                    ShowEntityInfo(lEntity, False)
-                End If
-                DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
-
-            Case cmdType.CMD_SHOWENTITY 'Highlight the entity nearest the mouse and the next visible one
+            Case cmdType.CMD_SHOW_SEQUENCE 'Highlight the entity nearest the mouse and the next visible one
                 MyPen.Color = LongToColor(PREFS.clPreview)
                 MyPen.Width = 3
                 n = GetNextVisibleEntity(1)
                 If n > 0 Then
                     ' An 8-pixel box with a cross marks the start of the next visible entity after
                     ' index 1.
-                    GrTranslate(VP, gFile(n).StartPt, mX, mY)
-                    gr.DrawRectangle(MyPen, mX - 4, mY - 4, 8, 8)
-                    gr.DrawLine(MyPen, mX - 4, mY, mX + 4, mY)
-                    gr.DrawLine(MyPen, mX, mY - 4, mX, mY + 4)
+                    GrTranslate(VP, gFile(n).StartPt, mX, mYpos)
+                    gr.DrawRectangle(MyPen, mX - 4, mYpos - 4, 8, 8)
+                    gr.DrawLine(MyPen, mX - 4, mYpos, mX + 4, mYpos)
+                    gr.DrawLine(MyPen, mX, mYpos - 4, mX, mYpos + 4)
                 End If
                 PPt = New dPoint(MouseCurrentX, MouseCurrentY, 0)
                 ' MouseCurrentX/Y is used here, not the snapped position. A result below 1 is
@@ -1118,34 +1057,6 @@ Module modPlotCommandPreview
                 frmMain.stMessage.Text = sMsg
                 frmMain.sBar.Refresh()
 
-            Case cmdType.CMD_LINEJOIN 'show point over line end
-                If NObjs = 1 Then
-                    Select Case gFile(PObj(1)).Type
-                        Case entType.CCWArc, entType.CWArc
-                            If (snapped = False) And (Shift And 1) <> 0 Then
-                                SnapToOrtho(gFile(PObj(1)).Center.X, gFile(PObj(1)).Center.Y, MouseX, MouseY)
-                            End If
-                            tArc = gFile(PObj(1))
-                            PPt = New dPoint(MouseX, MouseY, 0)
-                            ' A mouse inside the radius is pulled out onto the circle, so the
-                            ' radial line is never shorter than the radius.
-                            If tArc.Center.DistanceTo(PPt) < tArc.StartRadius Then
-                                PPt = GetPointOnCircle(tArc, GetAngle(tArc.Center, PPt))
-                            End If
-                            GrTranslate(VP, PPt, tempX1, tempY1, tArc.Center, tempX2, tempY2)
-                            gr.DrawLine(MyPen, tempX1, tempY1, tempX2, tempY2)
-                        Case entType.Rapid, entType.Feed
-                            tL = gFile(PObj(1))
-                            PPt = New dPoint(MouseX, MouseY, 0)
-                            tPt1 = PointPerp(tL, PPt)
-                            ' GrTranslate writes the foot point into tempX2/tempY2 and the mouse
-                            ' into tempX1/tempY1. The line is the same either way.
-                            GrTranslate(VP, tPt1, tempX2, tempY2, MouseX, MouseY, tempX1, tempY1)
-                            gr.DrawLine(MyPen, tempX1, tempY1, tempX2, tempY2)
-                    End Select
-                    DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
-                End If
-
             Case cmdType.CMD_JOIN 'Show the two selected entities joined
                 If NObjs = 2 Then
                     tFile1 = gFile.Clone
@@ -1173,7 +1084,7 @@ Module modPlotCommandPreview
                     End If
                 End If
 
-            Case cmdType.CMD_DOGBONE 'Show dog bone relief arc in the corner of two lines
+            Case cmdType.CMD_CREATE_DOGBONE 'Show dog bone relief arc in the corner of two lines
                 PPt = New dPoint(MouseX, MouseY, 0)
                 ReDim tFile1(0)
                 If NObjs = 2 Then
@@ -1258,7 +1169,7 @@ Module modPlotCommandPreview
                     DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
                 End If
 
-            Case cmdType.CMD_ARCJOIN
+            Case cmdType.CMD_EXTEND
                 If NObjs = 1 Then
                     Select Case gFile(PObj(1)).Type
                         Case entType.CCWArc, entType.CWArc
@@ -1300,13 +1211,6 @@ Module modPlotCommandPreview
                     End Select
                     DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
                 End If
-
-            Case cmdType.CMD_SCULPTVERTEX, _
-                 cmdType.CMD_SCULPTVERTEXDUAL, _
-                 cmdType.CMD_SCULPTLINE
-
-            Case cmdType.CMD_SCULPTARC
-
 
             Case cmdType.CMD_OFFSET  'Show offset line parallel to nearest line to mouse cursor
                 If NObjs = 1 Then
@@ -1359,7 +1263,7 @@ Module modPlotCommandPreview
                     DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
                 End If
 
-            Case cmdType.CMD_SKEW
+            Case cmdType.CMD_SHEAR
                 If NPoints = 1 Then
                     CopySelected(gFile, tFile1)
                     If snapped = False And (Shift And 1) <> 0 Then
@@ -1374,7 +1278,7 @@ Module modPlotCommandPreview
                 End If
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
 
-            Case cmdType.CMD_MOVE
+            Case cmdType.CMD_MOVE_POINT
                 If NPoints = 1 Then
                     tFile1 = gFile.Clone
                     If (snapped = False) And (Shift And 1) <> 0 Then SnapToOrtho(PPoints(1).X, PPoints(1).Y, MouseX, MouseY)
@@ -1427,7 +1331,7 @@ Module modPlotCommandPreview
                     DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
                 End If
 
-            Case cmdType.CMD_FILLETDUAL
+            Case cmdType.CMD_CHAMFER
                 If NObjs = 2 Then 'show new chamfer line
                     PPt = New dPoint(MouseX, MouseY, 0)
                     FindNearestEntity(gFile, PPt, l, True)
@@ -1449,7 +1353,7 @@ Module modPlotCommandPreview
                     DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
                 End If
 
-            Case cmdType.CMD_CENTERISE
+            Case cmdType.CMD_ADJUST_RADIUS
                 If NObjs = 1 Then
                     PPt = New dPoint(MouseX, MouseY, 0)
                     tA = gFile(PObj(1))
@@ -1468,12 +1372,6 @@ Module modPlotCommandPreview
                     DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
                 End If
 
-            Case cmdType.CMD_POLAR
-
-            Case cmdType.CMD_HVDIMENSION
-            Case cmdType.CMD_DIMENSION
-            Case cmdType.CMD_DIMENSION_LEADER
-
             Case cmdType.CMD_SHIFT 'Draw selected geometry moved to the mouse position
                 PPt = New dPoint(MouseX, MouseY, 0)
                 If NPoints = 1 Then
@@ -1488,7 +1386,7 @@ Module modPlotCommandPreview
                 End If
                 DrawCrossHair(VP, gr, CSng(PPt.X), CSng(PPt.Y), snapped)
 
-            Case cmdType.CMD_ROTATEOBJECTS 'Draw selected geometry rotated about the first point
+            Case cmdType.CMD_ROTATE 'Draw selected geometry rotated about the first point
                 If NPoints > 0 Then
                     If (snapped = False) And (Shift And 1) <> 0 Then SnapToOrtho(PPoints(1).X, PPoints(1).Y, MouseX, MouseY)
                     DrawPointMarker(VP, gr, PPoints(1), MyPen)
@@ -1561,22 +1459,7 @@ Module modPlotCommandPreview
                 End If
                 DrawCrossHair(VP, gr, CSng(PPt.X), CSng(PPt.Y), snapped)
 
-            Case cmdType.CMD_ROTATE
-                ' The crosshair is drawn first here, so the guide line is drawn over it.
-                DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
-                If NPoints = 1 Then
-                    If (snapped = False) And (Shift And 1) <> 0 Then SnapToOrtho(PPoints(1).X, PPoints(1).Y, MouseX, MouseY)
-                    MyPen.Width = 2
-                    MyPen.DashStyle = Drawing2D.DashStyle.Dash
-                    GrTranslate(VP, PPoints(1), tempX1, tempY1, MouseX, MouseY, tempX2, tempY2)
-                    gr.DrawLine(MyPen, tempX1, tempY1, tempX2, tempY2)
-                    MyPen.Width = 1
-                    MyPen.DashStyle = Drawing2D.DashStyle.Solid
-                    DrawPointMarker(VP, gr, PPoints(1), MyPen)
-                    ShowPointInfo(PPoints(1), MouseX, MouseY)
-                End If
-
-            Case cmdType.cmd_ARC_CENTRE
+            Case cmdType.CMD_MEASURE_ANGLE
                 If NPoints > 0 Then
                     If (snapped = False) And (Shift And 1) <> 0 Then SnapToOrtho(PPoints(1).X, PPoints(1).Y, MouseX, MouseY)
                 End If
@@ -1629,31 +1512,6 @@ Module modPlotCommandPreview
                     ShowPointInfo(PPoints(1), MouseX, MouseY)
                 End If
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
-
-
-            Case cmdType.CMD_PAN
-                'Not drawn
-
-            Case cmdType.CMD_ZOOMIN
-                'Not drawn
-
-            Case cmdType.CMD_ZOOMOUT
-                'Not drawn
-
-            Case cmdType.CMD_ZOOMRECT
-                'Not drawn
-
-            Case cmdType.CMD_ZOOMFIT
-                'Not drawn
-
-            Case cmdType.CMD_UNDO
-                'Not drawn
-
-            Case cmdType.CMD_REDO
-                'Not drawn
-
-            Case cmdType.CMD_TOPLEFT
-                'Not drawn
         End Select
 
         ' The finished frame replaces the picture box image. Only the local reference is cleared.

@@ -91,6 +91,11 @@ Module modScripting
             File.WriteAllText(sPath, sMsg)
             MsgBox(sMsg, vbExclamation, "SketchNC")
         End Try
+        ' What the script changed, up to an error, is one undo step, as a command's is.
+        If DrawingChanged() Or LayersChanged() Then
+            PushToUndoStack(cmdType.CMD_INSERT_DRAWING)
+            frmMain.SetEditFlag(True)
+        End If
     End Sub
 
     Function CleanupScriptCode(ByVal iString As String) As String
