@@ -110,7 +110,7 @@ ERROR_HANDLER:
         UpdateInhibit = True
 
         '*** save current layer ***
-        CurrentLayer = cmbLayer.GetItemText(cmbLayer.SelectedItem)
+        CurrentLayer = cmbLayer.GetItemText(If(cmbLayer.SelectedItem, ""))
 
         '*** build layer list ***
         cmbLayer.Items.Clear()

@@ -122,6 +122,7 @@ Public Class FrmScriptEditor
     Private Sub ColorizeLine(ByVal iLine As Integer, ByVal s As String)
         If Not CurCFG.EnableScriptColoring Or iLine < 0 Or iLine >= rtScript.Lines.Length Then Exit Sub
         If IsNothing(s) Then s = rtScript.Lines(iLine)
+        If s = "" Then Exit Sub
 
         Dim iFirst As Integer = rtScript.GetFirstCharIndexFromLine(iLine)
         Dim selStart As Integer = rtScript.SelectionStart

@@ -34,6 +34,16 @@ Public Class frmFind
     End Sub
 
 
+    ''' <summary>
+    ''' RichTextBox.Find selects the match on .NET but not on Mono; this selects it on both, as
+    ''' FindNext, ReplaceNext and ReplaceAll expect.
+    ''' </summary>
+    Private Function FindSelect(iRTB As RichTextBox, sFind As String, iStart As Integer, iOptions As RichTextBoxFinds) As Integer
+        Dim i As Integer = iRTB.Find(sFind, iStart, iOptions)
+        If i >= 0 And (iOptions And RichTextBoxFinds.NoHighlight) = 0 Then iRTB.Select(i, Len(sFind))
+        Return i
+    End Function
+
     Public Sub FindNext(iRTB As RichTextBox)
 
         ReplaceInProgress = True
@@ -67,7 +77,7 @@ Public Class frmFind
         End If
 
         ' Searching from LastFind, just past the previous match, moves on to the next one.
-        NewFind = iRTB.Find(FindText, LastFind, fOptions)
+        NewFind = FindSelect(iRTB, FindText, LastFind, fOptions)
         If FindEnd > 0 And NewFind > FindEnd Then
             If LastFind >= 0 Then
                 iRTB.SelectionStart = LastFind - FLength
@@ -81,7 +91,7 @@ Public Class frmFind
                 ' In within-selection mode, the search wraps to the start of the selection instead
                 ' of the start of the document.
                 If FindStart >= 0 Then
-                    NewFind = iRTB.Find(FindText, FindStart, fOptions)
+                    NewFind = FindSelect(iRTB, FindText, FindStart, fOptions)
                     If FindEnd > 0 And NewFind > FindEnd Then
                         If LastFind >= 0 Then
                             iRTB.SelectionStart = LastFind - Len(FindText)
@@ -96,7 +106,7 @@ Public Class frmFind
                     End If
                 Else
                     LastFind = 0
-                    NewFind = iRTB.Find(FindText, LastFind, fOptions)
+                    NewFind = FindSelect(iRTB, FindText, LastFind, fOptions)
                     If NewFind < 0 Then
                         MsgM = "Search text was not found"
                         MsgR = MsgBox(MsgM, vbInformation, "SketchNC")
@@ -175,7 +185,7 @@ Public Class frmFind
         Do
             If WasCaseSensitive Then
             Else
-                NewFind = TempRTB.Find(FindText, LastFind, fOptions)
+                NewFind = FindSelect(TempRTB, FindText, LastFind, fOptions)
             End If
             If NewFind >= 0 Then
                 aCount = aCount + 1
@@ -197,7 +207,7 @@ Public Class frmFind
             Do
                 If WasCaseSensitive Then
                 Else
-                    NewFind = TempRTB.Find(FindText, LastFind, fOptions)
+                    NewFind = FindSelect(TempRTB, FindText, LastFind, fOptions)
                 End If
                 If NewFind >= 0 Then
                     rCount = rCount + 1

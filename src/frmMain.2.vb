@@ -187,6 +187,9 @@ Partial Public Class frmMain
             End If
         End If
 
+        ' From here the other forms close instead of hiding (the colour picker checks this).
+        AppClosing = True
+
         SaveFormPosition(Me)
 
         SaveProgramSettings()

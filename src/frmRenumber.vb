@@ -59,6 +59,8 @@ Public Class frmRenumber
         If optRenGoto.Checked Then LineNumberType = 3
         If optRenExisting.Checked Then LineNumberType = 4
 
+        ' Escape in the main window leaves CancelOperation set, which RenumberFile reads.
+        CancelOperation = False
         Call RenumberFile(FrmEdit.rtPgm, CInt(StartBlock), CInt(BlockIncrement), CInt(MaxDigits), LineNumberType, AddSpc)
     End Sub
 

@@ -144,18 +144,12 @@ L0:
         'Save scroll pos
         Dim start_char As Integer = rtTimers.GetCharIndexFromPosition(New Point(0, 1))
         Dim sel_start As Integer = rtTimers.SelectionStart
-        'Might be locking display because timer is updated while context menu is active:
-        LockWindowUpdate(rtTimers.Handle.ToInt32)
-
         DisplayTimers()
 
         ' Moving to the end and then back to the old first visible character scrolls that
         ' character back into view.
         rtTimers.SelectionStart = rtTimers.Text.Length
         rtTimers.SelectionStart = start_char
-
-        'Restore scroll pos
-        LockWindowUpdate(0)
     End Sub
 
     Private Sub RtTimers_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles rtTimers.MouseClick

@@ -226,13 +226,9 @@ L0:
 		topLine = rtVars.GetCharIndexFromPosition(p)
 		Dim s As Integer = rtVars.SelectionStart
 
-		' Repainting is frozen while the text is rebuilt. DisplayVariables traps its own errors,
-		' so the unlock below is always reached.
-		LockWindowUpdate(rtVars.Handle.ToInt32)
 		DisplayVariables()
 		rtVars.SelectionStart = rtVars.Text.Length          'force calculation of all the lines
 		rtVars.SelectionStart = topLine                   'scroll to the top line selected
-		LockWindowUpdate(0)
 	End Sub
 
 	Private Sub RtVars_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles rtVars.MouseClick

@@ -1,0 +1,46 @@
+Imports System.Runtime.CompilerServices
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Starts the program once for all tests as its own start-up does: the main form is shown, which
+''' runs FrmMain_Load (modMain.Main, settings, fonts) and FrmMain_Shown.
+''' </summary>
+Public Module App
+
+    Private started As Boolean
+
+    Public ReadOnly Property Main As SketchNC.frmMain
+        Get
+            If Not started Then
+                started = True
+                ' The test host's own arguments are no drawing files: start as a user does, with none.
+                GetType(ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                    SetValue(SketchNC.My.MyProject.Application, New ObjectModel.ReadOnlyCollection(Of String)(New String() {}))
+                SketchNC.My.MyProject.Forms.frmMain.Show()
+                Application.DoEvents()
+                ' Under the test host, Application.ExecutablePath is the host's: point AppPath at the
+                ' program's own folder, as it is when SketchNC.exe runs, and read its font from there.
+                AppPath = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar)
+                LoadCharacters(AppPath & "\Fonts\default.chr")
+            End If
+            Return SketchNC.My.MyProject.Forms.frmMain
+        End Get
+    End Property
+
+    ''' <summary>Starts the program if needed and leaves an empty drawing with no command active.</summary>
+    Public Sub NewDrawing()
+        Dim f = Main
+        If CMDActive Then TerminateCommand(True)
+        ReDim gFile(0)
+        ActiveLayer = 0
+    End Sub
+
+    ''' <summary>A file in a fresh temporary folder.</summary>
+    Public Function TempFile(name As String) As String
+        Dim d As String = Path.Combine(Path.GetTempPath(), "snc-tests-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(d)
+        Return Path.Combine(d, name)
+    End Function
+
+End Module
