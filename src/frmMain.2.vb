@@ -237,6 +237,8 @@ TryClosingDB:
         If e.KeyCode = Keys.Escape Then
             CancelOperation = True
             TerminateCommand(False)
+        ElseIf e.KeyCode = Keys.Delete And Not CMDActive Then
+            MnuEditDelete.PerformClick()
         End If
     End Sub
 

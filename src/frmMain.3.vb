@@ -50,6 +50,7 @@ Partial Public Class frmMain
             Case "MNUINSERTDRAWING"
                 MnuOpenProject(True)
             Case "MNUINSERTSYMBOL"
+                MnuOpenProject(True)
             Case "MNUOPENSCRIPTEDITOR"
                 ShowForm(FrmScriptEditor)
             Case "MNURUNVBSCRIPT"
@@ -63,6 +64,7 @@ Partial Public Class frmMain
             Case "MNUSAVESELECTED"
                 SaveSelectedAs()
             Case "MNUSAVESELECTEDASSYMBOL"
+                SaveSelectedAs()
             Case "MNUFONTMANAGER"
                 ShowForm(FrmFontManager)
             Case "MNUPRINT"

@@ -679,7 +679,7 @@ ErrHandler:
 
         Dim PassOn As String = ""
         Dim cmdString As String
-        Dim pX, pY As Double
+        Dim pX, pY As String
 
         ' block if highlighted
         If txtCMD.SelectionLength > 0 Then KeyAscii = 0
@@ -741,7 +741,7 @@ ErrHandler:
                         ' comma in string, must be X,Y point
                         If DoCalc(cmdString.Substring(0, cPos - 1).Trim, pX) Then Exit Sub
                         If DoCalc(Trim$(Mid$(cmdString, cPos + 1)), pY) Then Exit Sub
-                        CMDClick(CSng(pX), CSng(pY), 0, True)
+                        CMDClick(CSng(Val(pX)), CSng(Val(pY)), 0, True)
                     End If
                 End If
 
@@ -751,7 +751,7 @@ ErrHandler:
 
     End Sub
 
-    Private Sub Sensor_Input()
+    Private Sub Sensor_Input() Handles Sensor.SensorInput
 
         Dim bakText, vText As String
 

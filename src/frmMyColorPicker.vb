@@ -52,9 +52,10 @@ Public Class FrmColorPicker
     BlueValue = trkB.Value
     ' Closing without Ok leaves PickedColor at -1000.
     If blnPickOk = False Then PickedColor = -1000
-    ' Unless the application is closing, the close is cancelled and the form hidden, so the same
-    ' instance can be shown again.
-    If Not AppClosing Then
+    ' Shown without ShowDialog, the form is hidden instead of closed (unless the application is
+    ' closing), so the same instance can be shown again. ShowDialog only hides it on close, and a
+    ' dialog that hides itself leaves the other windows disabled under Mono.
+    If Not AppClosing And Not Modal Then
       Me.Hide()
       e.Cancel = True
     End If

@@ -340,6 +340,7 @@ Module modProjectReadWrite
             PrintLine(iFile, " Cut End Code = " & .CutEndCode)
             PrintLine(iFile, " G-Code Header = " & .GHeader)
             PrintLine(iFile, " G-Code Footer = " & .GFooter)
+            PrintLine(iFile, " Tool Change Code = " & .ToolChangeCode)
             PrintLine(iFile, "")
         End With
         For j = 0 To UBound(DXFLayers)

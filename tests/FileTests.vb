@@ -1,0 +1,232 @@
+''' <summary>
+''' The File menu's jobs. Dialogs can't be driven here, so each test calls the routine its handler
+''' calls once the dialog has given a file name (WriteProject after Save As, LoadProject after Open).
+''' </summary>
+Public Class FileTests
+
+    ''' <summary>Two layers, a line, an arc and a circle; the arc and circle form group 3.</summary>
+    Private Shared Sub MakeDrawing()
+        App.NewDrawing()
+        ReDim DXFLayers(1)
+        DXFLayers(0).Name = "Default" : DXFLayers(0).Enable = True : DXFLayers(0).GSettings = defLayer
+        DXFLayers(1).Name = "Holes" : DXFLayers(1).Enable = True : DXFLayers(1).Color = 255 : DXFLayers(1).GSettings = defLayer
+        DXFLayers(1).GSettings.ZDepth = -3.5
+        AddEntity(New GeometryEntity(entType.Feed, New dPoint(0, 0), New dPoint(10, 0), Nothing, 0, 0, 100))
+        AddEntity(New GeometryEntity(entType.CCWArc, New dPoint(20, 0), New dPoint(10, 10), New dPoint(10, 0), 1, 3, -257))
+        AddEntity(New GeometryEntity(entType.CWArc, New dPoint(5, 5), 2.5, 1, 3, -257))
+    End Sub
+
+    Private Shared Sub AssertEntity(e As GeometryEntity, t As entType, sx As Double, sy As Double, ex As Double, ey As Double, cx As Double, cy As Double)
+        Assert.Equal(t, e.Type)
+        Assert.Equal(sx, e.StartPt.X, 4) : Assert.Equal(sy, e.StartPt.Y, 4)
+        Assert.Equal(ex, e.EndPt.X, 4) : Assert.Equal(ey, e.EndPt.Y, 4)
+        Assert.Equal(cx, e.Center.X, 4) : Assert.Equal(cy, e.Center.Y, 4)
+    End Sub
+
+    Private Shared Sub AssertSameDrawing(circleType As entType)
+        Assert.Equal(3, UBound(gFile))
+        AssertEntity(gFile(1), entType.Feed, 0, 0, 10, 0, 0, 0)
+        AssertEntity(gFile(2), entType.CCWArc, 20, 0, 10, 10, 10, 0)
+        AssertEntity(gFile(3), circleType, 7.5, 5, 7.5, 5, 5, 5)
+        Assert.Equal(2, DXFLayers.Length)
+        Assert.Equal("Holes", DXFLayers(gFile(3).Layer).Name, ignoreCase:=True)
+        Assert.Equal(0, gFile(1).Layer)
+        Assert.Equal(1, gFile(2).Layer)
+        Assert.Equal({0, 3, 3}, {gFile(1).Group, gFile(2).Group, gFile(3).Group})
+    End Sub
+
+    <Fact>
+    Public Sub NewDrawingEmptiesTheDrawingAndItsName()
+        Dim f = App.Main
+        MakeDrawing()
+        ProjectName = App.TempFile("old.snc")
+        f.SetEditFlag(False)
+        f.MnuNewDrawing.PerformClick()
+        Assert.Equal(0, UBound(gFile))
+        Assert.Equal(0, UBound(DXFLayers))
+        Assert.Equal("", ProjectName)
+        Assert.EndsWith("Untitled", f.Text)
+    End Sub
+
+    <Fact>
+    Public Sub SavedSncOpensBackWithEntitiesLayersGroupsColoursAndGCodeSettings()
+        Dim f = App.Main
+        MakeDrawing()
+        PosT.Decimals = 3 : PosT.CenterAsR = True : PosT.GHeader = "G21 G90" : PosT.ToolChangeCode = "M6 T1"
+        Dim p = App.TempFile("two layers.snc")
+        Assert.True(f.WriteProject(p))
+        Assert.Equal(p, ProjectName)
+        PosT = Nothing
+        App.NewDrawing()
+
+        f.LoadProject(p, "SNC", False)
+
+        AssertSameDrawing(entType.CWArc)
+        Assert.Equal(100, gFile(1).Color)
+        Assert.Equal(-257, gFile(2).Color)
+        Assert.Equal(255, DXFLayers(1).Color)
+        Assert.Equal(-3.5, DXFLayers(1).GSettings.ZDepth)
+        Assert.Equal(3, PosT.Decimals)
+        Assert.True(PosT.CenterAsR)
+        Assert.Equal("G21 G90", PosT.GHeader)
+        Assert.Equal("M6 T1", PosT.ToolChangeCode)
+        Assert.Equal(p, ProjectName)
+        Assert.False(ProjectEditFlag)
+    End Sub
+
+    <Fact>
+    Public Sub SavedDxfImportsBackWithTheSameGeometry()
+        Dim f = App.Main
+        MakeDrawing()
+        Dim p = App.TempFile("two layers.dxf")
+        Assert.True(f.WriteProject(p))
+        App.NewDrawing()
+
+        f.LoadProject(p, "DXF", False)
+
+        ' DXF has only counter-clockwise arcs, so the clockwise circle comes back as a CCW one.
+        AssertSameDrawing(entType.CCWArc)
+    End Sub
+
+    <Fact>
+    Public Sub SaveDrawingWritesUnderTheDrawingsName()
+        Dim f = App.Main
+        MakeDrawing()
+        ProjectName = App.TempFile("named.snc")
+        f.SetEditFlag(True)
+        f.MnuSaveDrawing.PerformClick()
+        Assert.True(File.Exists(ProjectName))
+        Assert.False(ProjectEditFlag)
+        Assert.Contains("*ARC_CW", File.ReadAllText(ProjectName))
+    End Sub
+
+    <Fact>
+    Public Sub InsertDrawingAddsToTheOpenDrawingAndKeepsItsName()
+        Dim f = App.Main
+        MakeDrawing()
+        Dim p = App.TempFile("part.snc")
+        f.WriteProject(p)
+        ProjectName = "open.snc"
+
+        f.LoadProject(p, "SNC", True)
+
+        Assert.Equal(6, UBound(gFile))
+        Assert.Equal(2, DXFLayers.Length)
+        AssertEntity(gFile(5), entType.CCWArc, 20, 0, 10, 10, 10, 0)
+        Assert.Equal("open.snc", ProjectName)
+    End Sub
+
+    <Fact>
+    Public Sub HandMadeSvgOpensAsLinesCircleAndArc()
+        Dim f = App.Main
+        App.NewDrawing()
+        Dim p = App.TempFile("shapes.svg")
+        File.WriteAllLines(p, {"<svg xmlns=""http://www.w3.org/2000/svg"" width=""100"" height=""100"">",
+                               "<rect x=""10"" y=""10"" width=""30"" height=""20"" />",
+                               "<circle cx=""60"" cy=""60"" r=""10"" />",
+                               "<path d=""M10,80 A10,10 0 0,0 30,80"" />",
+                               "</svg>"})
+
+        f.LoadProject(p, "SVG", False)
+
+        ' SVG y grows downward, so y values come back negated.
+        Assert.Equal(6, UBound(gFile))
+        AssertEntity(gFile(1), entType.Feed, 10, -10, 40, -10, 0, 0)
+        AssertEntity(gFile(3), entType.Feed, 40, -30, 10, -30, 0, 0)
+        AssertEntity(gFile(5), entType.CWArc, 70, -60, 70, -60, 60, -60)
+        Assert.Equal(20.0, gFile(6).Center.X, 4)
+        Assert.Equal(-80.0, gFile(6).Center.Y, 4)
+        Assert.Equal(p, ProjectName)
+    End Sub
+
+    <Fact>
+    Public Sub NcProgramOpensAsLinesAndArcs()
+        Dim f = App.Main
+        App.NewDrawing()
+        Dim p = App.TempFile("moves.nc")
+        File.WriteAllLines(p, {"G90", "G0 X0 Y0", "G1 X10 Y0", "G2 X20 Y0 I5 J0", "G3 X30 Y0 I5 J0", "M30"})
+
+        f.LoadProject(p, "NC", False)
+
+        Assert.Equal(3, UBound(gFile))
+        AssertEntity(gFile(1), entType.Feed, 0, 0, 10, 0, 0, 0)
+        AssertEntity(gFile(2), entType.CWArc, 10, 0, 20, 0, 15, 0)
+        AssertEntity(gFile(3), entType.CCWArc, 20, 0, 30, 0, 25, 0)
+    End Sub
+
+    <Fact>
+    Public Sub SymbolSavedFromTheSelectionIsInsertedIntoADrawing()
+        Dim f = App.Main
+        MakeDrawing()
+        gFile(3).Selected = True
+        ProjectName = "drawing.snc"
+        Dim p = App.TempFile("hole.snc")
+        ' Save Selected As Symbol: the selection only; the drawing keeps its name.
+        Assert.True(f.WriteProject(p, True))
+        Assert.Equal("drawing.snc", ProjectName)
+
+        App.NewDrawing()
+        AddEntity(New GeometryEntity(entType.Feed, New dPoint(0, 0), New dPoint(1, 1)))
+        f.LoadProject(p, "SNC", True)
+
+        Assert.Equal(2, UBound(gFile))
+        AssertEntity(gFile(2), entType.CWArc, 7.5, 5, 7.5, 5, 5, 5)
+        Assert.Equal("Holes", DXFLayers(gFile(2).Layer).Name)
+    End Sub
+
+    <Fact>
+    Public Sub OpenedFilesAreListedAsRecentAndStoredForTheNextStart()
+        Dim f = App.Main
+        MakeDrawing()
+        Dim p = App.TempFile("recent.snc")
+        f.WriteProject(p)
+        App.NewDrawing()
+        f.SetEditFlag(False)
+
+        Assert.Equal(p, f.MnuOpenRecentDrawing.DropDownItems(0).Text)
+        Assert.Equal(p, f.tbFileOpen.DropDownItems(0).Text)
+        Assert.Equal(p, GetSetting("SketchNC.v1", "Recent Files", "File01"))
+
+        ' Clicking the entry opens it once the menu has closed.
+        f.MnuOpenRecentDrawing.DropDownItems(0).PerformClick()
+        Dim t = Stopwatch.StartNew()
+        Do While UBound(gFile) = 0 And t.ElapsedMilliseconds < 3000
+            Application.DoEvents()
+        Loop
+        Assert.Equal(3, UBound(gFile))
+        Assert.Equal(p, ProjectName)
+    End Sub
+
+    <Fact>
+    Public Sub FileDroppedOnTheMainWindowOpens()
+        Dim f = App.Main
+        MakeDrawing()
+        Dim p = App.TempFile("dropped.snc")
+        f.WriteProject(p)
+        App.NewDrawing()
+        f.SetEditFlag(False)
+
+        Dim data As New DataObject(DataFormats.FileDrop, New String() {p})
+        Dim args As New DragEventArgs(data, 0, 10, 10, DragDropEffects.Copy, DragDropEffects.Copy)
+        GetType(Form).GetMethod("OnDragDrop", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {args})
+
+        Assert.Equal(3, UBound(gFile))
+        Assert.Equal(p, ProjectName)
+    End Sub
+
+    <Fact>
+    Public Sub UnsupportedFileTypeIsRefusedWithTheProgramsMessage()
+        Dim f = App.Main
+        MakeDrawing()
+        ProjectName = "open.snc"
+        Dim p = App.TempFile("notes.txt")
+        File.WriteAllText(p, "text")
+
+        f.LoadProject(p, "txt", False)
+
+        Assert.Equal("File type .TXT is not supported", f.stMessage.Text)
+        Assert.Equal(3, UBound(gFile))
+        Assert.Equal("open.snc", ProjectName)
+    End Sub
+
+End Class
