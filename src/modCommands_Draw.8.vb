@@ -82,7 +82,7 @@ Partial Module modCommands_Draw
             CMDMessage()
 
             'Update point array
-            PPoints(1) = gLine.EndPt
+            PPoints(1) = cP
         End If
     End Sub
 #End Region
@@ -416,6 +416,7 @@ Partial Module modCommands_Draw
         NPoints = iUpper
         ReDim Preserve PPoints(iUpper)
         PPoints(NPoints) = cP
+        CMDMessage()
     End Sub
 
 #End Region
