@@ -244,10 +244,13 @@ Module modScripting
                     If lastType <> 5 Then lastType = 5 'text constant
                     value = value & """"
                     ptr = ptr + 1
-                    ' Text after the opening quote goes through GetString instead of the keyword
-                    ' scan, so words inside string literals are not prefixed. Whatever character
-                    ' ptr is left on is then copied at the bottom of the loop.
-                    value = value & GetString(iString, ptr)
+                    ' Text up to the closing quote is copied as it is instead of going through the
+                    ' keyword scan, so string literals reach the engine unchanged; the closing quote
+                    ' is copied at the bottom of the loop ("" closes and reopens the literal).
+                    i = InStr(ptr, iString, """")
+                    If i = 0 Then i = iString.Length + 1
+                    value = value & Mid(iString, ptr, i - ptr)
+                    ptr = i
                 Else
                     If chr = "'" Then
                         lastType = 6

@@ -1,0 +1,109 @@
+Public Class ScriptTests
+
+    <Fact>
+    Public Sub ScriptFileDrawsLineCircleAndRectangleAsOneUndoStep()
+        App.NewDrawing()
+        Dim p = App.TempFile("shapes.vbs")
+        File.WriteAllText(p, "' three shapes" & vbCrLf & "Draw_Line 0,0,10,10" & vbCrLf & "Draw_Circle 5, 5, 2" & vbCrLf & "Draw_Rectangle 0,0,20,10  ' outline" & vbCrLf)
+        Dim iUndo As Integer = UndoTablePointer
+        App.Main.SetEditFlag(False)
+
+        ' what File > Run Script File runs once the file is picked
+        ExecuteVBScript(File.ReadAllText(p))
+
+        Assert.Equal(6, UBound(gFile))
+        Assert.Equal(entType.Feed, gFile(1).Type)
+        Assert.Equal(10.0, gFile(1).EndPt.Y, 6)
+        Assert.Equal(entType.CWArc, gFile(2).Type)
+        Assert.Equal(7.0, gFile(2).StartPt.X, 6)
+        Assert.Equal(20.0, gFile(4).EndPt.X, 6)
+        Assert.Equal(iUndo + 1, UndoTablePointer)
+        Assert.Equal(cmdType.CMD_INSERT_DRAWING, CanUndo())
+        Assert.True(ProjectEditFlag)
+    End Sub
+
+    <Fact>
+    Public Sub EditorRunDrawsItsScript()
+        App.NewDrawing()
+        Dim f = App.Main
+        Dim ed = SketchNC.My.MyProject.Forms.FrmScriptEditor
+        ed.Show()
+        ed.rtScript.Text = "Draw_Line 1,2,3,4"
+        ed.MnuScriptRun.PerformClick()
+        Assert.Equal(1, UBound(gFile))
+        Assert.Equal(4.0, gFile(1).EndPt.Y, 6)
+        Assert.True(ed.MnuScriptRun.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub SavedVariableShowsInVariablesWindow()
+        Dim f = App.Main
+        ExecuteVBScript("SV_ScriptTestDepth = 2.5")
+        Dim w = SketchNC.My.MyProject.Forms.frmScriptVariables
+        w.Show()
+        w.RefreshVarList()
+        Assert.Contains(w.rtVars.Lines, Function(s) s.StartsWith("ScriptTestDepth") AndAlso s.EndsWith("=  2.5"))
+        DeleteSavedVariable("ScriptTestDepth")
+    End Sub
+
+    <Fact>
+    Public Sub StringLiteralReachesTheEngineAsWritten()
+        App.NewDrawing()
+        ExecuteVBScript("SV_ScriptTestPath = ""C:\temp\a1.snc, """"x"""""" " & vbCrLf & "Draw_Line 0,0,1,1")
+        Assert.Equal("C:\temp\a1.snc, ""x""", GetSetting("SketchNC.v1", "Script Variables", "ScriptTestPath", ""))
+        Assert.Equal(1, UBound(gFile))
+        DeleteSavedVariable("ScriptTestPath")
+    End Sub
+
+    <Fact>
+    Public Sub UnknownStatementReportsScriptErrorWithItsLine()
+        App.NewDrawing()
+        Dim errFile As String = myDataFolder & "\script_error.txt"
+        Dim shown As String = Nothing
+        ' ExecuteVBScript reports the error in a message box: close it as soon as it shows.
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList
+                                   If frm.Modal Then
+                                       shown = frm.Text
+                                       frm.Close()
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        ExecuteVBScript("Draw_Line 0,0,1,1" & vbCrLf & "Frobnicate 3")
+        t.Stop()
+        Assert.Equal("SketchNC", shown)
+        Assert.Contains("Line 2", File.ReadAllText(errFile))
+    End Sub
+
+    <Fact>
+    Public Sub EmptyScriptDoesNothing()
+        App.NewDrawing()
+        ExecuteVBScript("Draw_Line 0,0,1,1")
+        Dim iUndo As Integer = UndoTablePointer
+        App.Main.SetEditFlag(False)
+        ExecuteVBScript("' only a comment" & vbCrLf & "   " & vbCrLf)
+        Assert.Equal(1, UBound(gFile))
+        Assert.Equal(iUndo, UndoTablePointer)
+        Assert.False(ProjectEditFlag)
+    End Sub
+
+    <Fact>
+    Public Sub SelectionMembersRunAtOnce()
+        App.NewDrawing()
+        ExecuteVBScript("Draw_Line 0,0,1,1" & vbCrLf & "Draw_Line 1,1,2,0")
+        ExecuteVBScript("Edit_SelectAll" & vbCrLf & "Edit_Delete")
+        Assert.Equal(0, UBound(gFile))
+    End Sub
+
+    <Fact>
+    Public Sub InteractiveMemberStartsItsCommand()
+        App.NewDrawing()
+        ExecuteVBScript("Draw_Line 0,0,1,1" & vbCrLf & "Edit_SelectAll" & vbCrLf & "Translate_Move")
+        Assert.True(CMDActive)
+        Assert.Equal(cmdType.CMD_SHIFT, ActiveCommand)
+        TerminateCommand(True)
+    End Sub
+
+End Class
