@@ -466,6 +466,7 @@ TryClosingDB:
         ' AppVer is taken before the project name is added, so it holds only the program and
         ' version text.
         AppVer = sCaption
+        myAppVersion = sVer
 
         If ProjectName = "" Then
             sCaption = sCaption & " - Untitled"
