@@ -38,10 +38,11 @@ Public Class FrmPrintPreview
                         If myPageSettings.Landscape = True Then ' orientation = 2
                             .Orientation = 2
                             ' PaperSize is in hundredths of an inch, so PageSize ends up in
-                            ' inches. Letter at 850 x 1100 becomes 8.5 x 11, and X and Y are
-                            ' swapped for landscape.
-                            .PageSize.X = myPageSettings.PaperSize.Height / 100
-                            .PageSize.Y = myPageSettings.PaperSize.Width / 100
+                            ' inches. Letter at 850 x 1100 becomes 8.5 x 11; X stays the paper
+                            ' width, as the printer setup stores it: the preview and the print
+                            ' swap X and Y for landscape.
+                            .PageSize.X = myPageSettings.PaperSize.Width / 100
+                            .PageSize.Y = myPageSettings.PaperSize.Height / 100
                         Else ' orientation = 1
                             .Orientation = 1
                             .PageSize.X = myPageSettings.PaperSize.Width / 100
@@ -71,6 +72,8 @@ ErrHandler:
 
     Private Sub FrmPrintPreview_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         SaveFormPosition(Me)
+        ' Load drew the preview into the main view's bitmap; the main view is drawn again.
+        DrawViewport(VP, frmMain.Pic1)
     End Sub
 
     Private Sub FrmPrintPreview_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
@@ -272,9 +275,9 @@ ErrHandler:
         fd.Title = "Save As"
         If fd.ShowDialog() <> DialogResult.OK Then Exit Sub
         sFileName = fd.FileName
-        ' Save(fileName) takes its encoding from the image, not from the chosen extension. Errors,
-        ' including no image in picPreview, are logged and the dialog stays open.
-        picPreview.Image.Save(sFileName)
+        ' Written as a bitmap, the type the dialog offers. Errors, including no image in
+        ' picPreview, are logged and the dialog stays open.
+        picPreview.Image.Save(sFileName, Imaging.ImageFormat.Bmp)
 
 Cleanup:
         Exit Sub

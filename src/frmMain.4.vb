@@ -294,14 +294,14 @@ Partial Public Class frmMain
 
     Private Sub MnuHelpShowHelp()
         ' The help file path is built from AppPath, so the Manuals folder must sit beside the
-        ' program.
-        Call ShellFile(AppPath & "\Manuals\SketchNC Help.chm", "")
+        ' program. The desktop's opener shows it: Mono's shell execute hands a document to none.
+        Call ShellFile("xdg-open", """" & Path.Combine(AppPath, "Manuals", "SketchNC Help.chm") & """")
     End Sub
 
     Private Sub MnuHelpShowReleaseNotes()
         ' The release notes path is built from AppPath, so the Manuals folder must sit beside the
         ' program.
-        Call ShellFile(AppPath & "\Manuals\Release Notes.txt", "")
+        Call ShellFile("xdg-open", """" & Path.Combine(AppPath, "Manuals", "Release Notes.txt") & """")
     End Sub
 
     Private Sub MnuUndo()

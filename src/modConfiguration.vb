@@ -281,7 +281,7 @@ Module modConfiguration
     ''' <summary>
     ''' Resets every preference, configuration, G-code output and default layer field to its
     ''' built-in value. Color and script color defaults are set first by their own routines, so
-    ''' those routines can also be called alone to reset only colors. myDataFolder must be set
+    ''' those routines can also be called alone to reset only colors. AppPath must be set
     ''' before this runs, because the default font folder is built from it.
     ''' </summary>
     Sub GetDefaultSettings()
@@ -383,8 +383,8 @@ Module modConfiguration
             .PointsOnEntityNumber = 2
             'fonts
             ReDim .FontFolders(1)
-            ' If myDataFolder is Nothing, this becomes just "\Fonts".
-            .FontFolders(1) = myDataFolder & "\Fonts"
+            ' The program's own Fonts folder, where default.chr ships.
+            .FontFolders(1) = AppPath & "\Fonts"
             'draw text
             .DrawTextFontName = "Default"
             .DrawTextHeight = 1.0
