@@ -226,7 +226,7 @@ Partial Public Class frmMain
         Next
 
         Clipboard.Clear()
-        Clipboard.SetText(strClip)
+        If strClip <> "" Then Clipboard.SetText(strClip)
 
     End Sub
     Private Sub CMDPaste()

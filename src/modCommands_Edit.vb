@@ -969,8 +969,8 @@ Module modCommands_Edit
         Dim NewLen As Double
         Dim PosPt As dPoint
         Dim tmpf As modGeometryDefinitions.GeometryEntity
-        tmpf = gFile(PObj(1))
         If NObjs = 1 Then
+            tmpf = gFile(PObj(1))
             If Left(cmdStr, 1) = "L" Then ' set new length
                 If Len(cmdStr) > 1 Then
                     NewLen = Val(Mid(cmdStr, 2))
@@ -1588,7 +1588,7 @@ Module modCommands_Edit
                         gFile(PObj(1)).StartPt.Y = gFile(PObj(1)).Center.Y
                         gFile(PObj(1)).EndPt = gFile(PObj(1)).StartPt
                     Else
-                        If modGeometry.GetArcCenterP(ArcIn, 0.017453292519943295) Then
+                        If modGeometry.GetArcCenterP(ArcIn, NewRadius) Then
 
                             gFile(PObj(1)) = ArcIn
 
@@ -1611,7 +1611,7 @@ Module modCommands_Edit
                         gFile(PObj(1)).StartPt.Y = gFile(PObj(1)).Center.Y
                         gFile(PObj(1)).EndPt = gFile(PObj(1)).StartPt
                     Else
-                        If modGeometry.GetArcCenterP(ArcIn, 0.017453292519943295) Then
+                        If modGeometry.GetArcCenterP(ArcIn, NewRadius) Then
 
                             gFile(PObj(1)) = ArcIn
 

@@ -128,6 +128,7 @@ Module modGeometryRasterize
         thisLine.Group = TempGroup
 
         Dim Inters() As dPoint
+        Dim baseLine As GeometryEntity = thisLine
 
         ReDim Inters(0)
 
@@ -139,7 +140,7 @@ Module modGeometryRasterize
             If CancelOperation Then Exit For
 
             dProgressVal = (cnt / NumCuts) * 100.0
-            tLine = OffsetEntity(thisLine, cnt * myRasterStepover)
+            tLine = OffsetEntity(baseLine, cnt * myRasterStepover)
 
             'Sort by specified raster direction
             Select Case CurCFG.RasterDirection

@@ -113,9 +113,9 @@ Module modPocket
 
 		On Error GoTo ErrHandler
 
-		Dim iFile As String = AppPath & "\Pocket\temp.dxf"
-		Dim oFile As String = AppPath & "\Pocket\temp.txt"
-		Dim eFile As String = AppPath & "\Pocket\temp.shl"
+		Dim iFile As String = Path.Combine(AppPath, "Pocket", "temp.dxf")
+		Dim oFile As String = Path.Combine(AppPath, "Pocket", "temp.txt")
+		Dim eFile As String = Path.Combine(AppPath, "Pocket", "temp.shl")
 
 		'copy base geometry to text objects( pass by value )
 		ReDim TObjects(2)
@@ -146,7 +146,7 @@ Module modPocket
 		' write dxf file for selected objects
 		Call SaveDXFFile(TObjects(1).gFile, iFile, True)
 
-		pPath = AppPath & "\Pocket\pocket.exe"
+		pPath = Path.Combine(AppPath, "Pocket", "pocket.exe")
 
 		' arguments for argument list
 		pArgs = "-f " & _QS & iFile & _QS & " "
