@@ -176,9 +176,13 @@ Module modUndoRedo
             Return False
         End If
 
-        ' Compares against the entry at the pointer; the result is kept in bLayersChanged for the
-        ' next push.
-        With UndoObjects(UndoTablePointer)
+        ' Compares against the nearest entry that stored layers (the others hold placeholders, as
+        ' DoUndo walks back past); the result is kept in bLayersChanged for the next push.
+        Dim iTop As Integer = UndoTablePointer
+        Do While iTop > 1 AndAlso Not UndoObjects(iTop).LayerDataChanged
+            iTop -= 1
+        Loop
+        With UndoObjects(iTop)
             'Check whether DXFLayers arrays are the same
             If UBound(DXFLayers) <> UBound(.DXFLayers) Then
                 bLayersChanged = True
@@ -219,7 +223,12 @@ Module modUndoRedo
             Return False
         End If
 
-        With UndoObjects(UndoTablePointer)
+        ' Compares against the nearest entry that stored a drawing, as DoUndo walks back.
+        Dim iTop As Integer = UndoTablePointer
+        Do While iTop > 1 AndAlso Not UndoObjects(iTop).DrawingDataChanged
+            iTop -= 1
+        Loop
+        With UndoObjects(iTop)
             'Check if existing entity arrays are the same size
             If UBound(gFile) <> UBound(.gFile) Then
                 bDrawingChanged = True

@@ -192,6 +192,19 @@ Public Class NCProgramTests
     End Sub
 
     <Fact>
+    Public Sub ReplaceAllTurnsCaretMIntoALineBreak()
+        Fresh()
+        Ed.rtPgm.Text = "G00X1Y1 M3" & vbLf & "G01X2Y1 M3" & vbLf
+        Ed.MnuEditReplace.PerformClick()
+        Dim f = SketchNC.My.MyProject.Forms.frmFind
+        f.txtFind.Text = " M3"
+        f.txtReplace.Text = "^MM8"
+        Assert.Equal({"Finished"}, Boxes(Sub() f.btnReplaceAll.PerformClick()))
+        Assert.Equal({"G00X1Y1", "M8", "G01X2Y1", "M8"}, Lines())
+        f.btnCancel.PerformClick()
+    End Sub
+
+    <Fact>
     Public Sub CutCopyAndPasteMoveTextThroughTheClipboard()
         Fresh()
         Ed.rtPgm.Text = "G00X1Y1" & vbLf & "M30" & vbLf

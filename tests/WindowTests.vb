@@ -196,9 +196,9 @@ Public Class WindowTests
         Finally
             Environment.SetEnvironmentVariable("PATH", oldPath)
         End Try
-        Dim files() As String = File.ReadAllLines(opened)
-        Assert.Equal(Path.Combine(AppPath, "Manuals", "Release Notes.txt"), files(0))
-        Assert.Equal(Path.Combine(AppPath, "Manuals", "SketchNC Help.chm"), files(1))
+        ' the two openers run side by side, so either may write first
+        Dim files() As String = File.ReadAllLines(opened).OrderBy(Function(x) x).ToArray()
+        Assert.Equal({Path.Combine(AppPath, "Manuals", "Release Notes.txt"), Path.Combine(AppPath, "Manuals", "SketchNC Help.chm")}, files)
         Assert.All(files, Sub(p) Assert.True(File.Exists(p), p))
     End Sub
 
