@@ -42,7 +42,7 @@ Public Class FrmEdit
         rtPgm.LoadFile(dlg.FileName, RichTextBoxStreamType.PlainText)
         ColorizeProgram(rtPgm)
         NCFileName = dlg.FileName
-        Me.Text = "NC Program - " & Path.GetFileName(NCFileName)
+        Me.Text = "NC Program - " & GetFileName(NCFileName)
     End Sub
 
     Private Sub MnuFileSave_Click(sender As Object, e As EventArgs) Handles MnuFileSave.Click, tbFileSave.Click
@@ -63,7 +63,7 @@ Public Class FrmEdit
 
         NCFileName = dlg.FileName
         rtPgm.SaveFile(NCFileName, RichTextBoxStreamType.PlainText)
-        Me.Text = "NC Program - " & Path.GetFileName(NCFileName)
+        Me.Text = "NC Program - " & GetFileName(NCFileName)
     End Sub
 
 #End Region

@@ -28,7 +28,7 @@ Public Class FrmFontManager
         lbFonts.Items.Clear()
         If lbFolders.SelectedIndex < 0 Then Exit Sub
         For Each aFile As String In Directory.GetFiles(lbFolders.SelectedItem.ToString, "*.chr")
-            lbFonts.Items.Add(ProperCase(Path.GetFileNameWithoutExtension(aFile)))
+            lbFonts.Items.Add(ProperCase(Replace(GetFileName(aFile).ToUpper, ".CHR", "")))
         Next
     End Sub
 

@@ -68,7 +68,7 @@ Public Class FrmScriptEditor
         rtScript.Text = File.ReadAllText(dlg.FileName)
         bSettingText = False
         ScriptFileName = dlg.FileName
-        Me.Text = "Script Editor - " & Path.GetFileName(ScriptFileName)
+        Me.Text = "Script Editor - " & GetFileName(ScriptFileName)
         ColorizeScript()
         txtInitUndo(rtScript)
     End Sub
@@ -81,7 +81,7 @@ Public Class FrmScriptEditor
             }
             If dlg.ShowDialog() <> DialogResult.OK Then Exit Sub
             ScriptFileName = dlg.FileName
-            Me.Text = "Script Editor - " & Path.GetFileName(ScriptFileName)
+            Me.Text = "Script Editor - " & GetFileName(ScriptFileName)
         End If
         File.WriteAllText(ScriptFileName, Join(rtScript.Lines, vbCrLf))
     End Sub

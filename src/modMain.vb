@@ -386,7 +386,8 @@ L0:
 
     Public Function GetFilePath(ByVal SrcPath As String) As String
         Dim i As Integer
-        i = InStrRev(SrcPath, "\", -1, CompareMethod.Text)
+        ' The last separator, "\" or "/" (the paths Mono gives).
+        i = Math.Max(InStrRev(SrcPath, "\", -1, CompareMethod.Text), InStrRev(SrcPath, "/", -1, CompareMethod.Text))
         If i > 1 Then
             ' i is the 1-based position of the last "\", so i - 1 characters is everything before
             ' it: "C:\a\b.txt" gives "C:\a". A path whose only backslash is its first character
@@ -399,7 +400,8 @@ L0:
 
     Public Function GetFileName(ByVal SrcPath As String) As String
         Dim i As Integer
-        i = InStrRev(SrcPath, "\", -1, CompareMethod.Text)
+        ' The last separator, "\" or "/" (the paths Mono gives).
+        i = Math.Max(InStrRev(SrcPath, "\", -1, CompareMethod.Text), InStrRev(SrcPath, "/", -1, CompareMethod.Text))
         ' "C:\a\b.txt" gives "b.txt". With no backslash, or one at the very end, the input comes
         ' back unchanged.
         If i > 0 And i < Len(SrcPath) Then

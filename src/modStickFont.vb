@@ -49,7 +49,7 @@ Module modStickFont
                 For Each aFile In Directory.GetFiles(Font, "*.chr")
                     F += 1
                     ReDim Preserve FontFiles(F)
-                    aVal = Path.GetFileNameWithoutExtension(aFile).ToUpper
+                    aVal = Replace(GetFileName(aFile).ToUpper, ".CHR", "")
                     FontFiles(F) = ProperCase(aVal)
                 Next
             End If
