@@ -28,11 +28,17 @@ Public Module App
         End Get
     End Property
 
-    ''' <summary>Starts the program if needed and leaves an empty drawing with no command active.</summary>
+    ''' <summary>Starts the program if needed and leaves an empty drawing on one layer with no command active.</summary>
     Public Sub NewDrawing()
         Dim f = Main
         If CMDActive Then TerminateCommand(True)
         ReDim gFile(0)
+        ' one Default layer, as opening a drawing makes it
+        ReDim DXFLayers(0)
+        DXFLayers(0).Enable = True
+        DXFLayers(0).Name = "Default"
+        DXFLayers(0).GSettings = defLayer
+        DXFLayers(0).Color = ColorToLong(Color.Black)
         ActiveLayer = 0
     End Sub
 
