@@ -262,6 +262,8 @@ Module modProjectReadWrite
                             tempGeom.StartPt.X = GetValue(sFile, iEq)
                             tempGeom.StartPt.Y = GetValue(sFile, iEq)
                             tempGeom.StartPt.Z = GetValue(sFile, iEq)
+                            ' A point ends where it starts, as one drawn in the program does.
+                            If tempGeom.Type = entType.Point Then tempGeom.EndPt = tempGeom.StartPt
                         End If
 
                     ElseIf Left(sFile, 3) = "END" Then        'entity end

@@ -89,6 +89,23 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub PointOpenedFromSncStaysOutOfTheChainItIsNotOn()
+        Dim f = App.Main
+        App.NewDrawing()
+        AddEntity(New GeometryEntity(entType.Point, New dPoint(5, 5)))
+        AddLine(0, 0, 10, 0) : AddLine(10, 0, 10, 10) : AddLine(10, 10, 0, 10) : AddLine(0, 10, 0, 0)
+        Dim p = App.TempFile("point.snc")
+        f.WriteProject(p)
+        App.NewDrawing()
+        f.LoadProject(p, "SNC", False)
+
+        f.MnuEditSelectChain.PerformClick()
+        Typed("5,0")
+
+        Assert.Equal({False, True, True, True, True}, gFile.Skip(1).Select(Function(g) g.Selected))
+    End Sub
+
+    <Fact>
     Public Sub SaveDrawingWritesUnderTheDrawingsName()
         Dim f = App.Main
         MakeDrawing()
