@@ -151,8 +151,9 @@ Module modProjectReadWrite
                             Case "NAME" : lyr.Name = Trim(Mid(vLine, InStr(1, vLine, "=", CompareMethod.Text) + 1))
                             Case "ENABLED" : lyr.Enable = (dVal <> 0)
                             ' Colors are written as "&H" hex, which Val parses, e.g. "&H000000FF"
-                            ' gives 255.
-                            Case "COLOR" : lyr.Color = CInt(Val(dVal))
+                            ' gives 255; the "&" type character keeps "&H0000FF00" at 65280, not
+                            ' the Short -256.
+                            Case "COLOR" : lyr.Color = CInt(Val(Trim(Mid(sFile, iEq + 1)) & "&"))
                             Case "ENABLE Z STEP" : lyr.GSettings.EnableZStep = (dVal <> 0)
                             Case "Z LEVEL MACHINING" : lyr.GSettings.ZLevelOutput = (dVal <> 0)
                             Case "Z RETRACT" : lyr.GSettings.ZRetract = dVal

@@ -9,7 +9,7 @@ Public Class FileTests
         App.NewDrawing()
         ReDim DXFLayers(1)
         DXFLayers(0).Name = "Default" : DXFLayers(0).Enable = True : DXFLayers(0).GSettings = defLayer
-        DXFLayers(1).Name = "Holes" : DXFLayers(1).Enable = True : DXFLayers(1).Color = 255 : DXFLayers(1).GSettings = defLayer
+        DXFLayers(1).Name = "Holes" : DXFLayers(1).Enable = True : DXFLayers(1).Color = &HFF00 : DXFLayers(1).GSettings = defLayer
         DXFLayers(1).GSettings.ZDepth = -3.5
         AddEntity(New GeometryEntity(entType.Feed, New dPoint(0, 0), New dPoint(10, 0), Nothing, 0, 0, 100))
         AddEntity(New GeometryEntity(entType.CCWArc, New dPoint(20, 0), New dPoint(10, 10), New dPoint(10, 0), 1, 3, -257))
@@ -64,7 +64,7 @@ Public Class FileTests
         AssertSameDrawing(entType.CWArc)
         Assert.Equal(100, gFile(1).Color)
         Assert.Equal(-257, gFile(2).Color)
-        Assert.Equal(255, DXFLayers(1).Color)
+        Assert.Equal(&HFF00, DXFLayers(1).Color)
         Assert.Equal(-3.5, DXFLayers(1).GSettings.ZDepth)
         Assert.Equal(3, PosT.Decimals)
         Assert.True(PosT.CenterAsR)
