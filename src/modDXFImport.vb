@@ -314,8 +314,9 @@ DXFReadError:
 
         ' This sentinel keeps the first polyline vertex from being taken as a duplicate of LastP.
         LastP.X = -999999 : LastP.Y = -999999
-        GrCode210 = 0 : GrCode220 = 0 : GrCode230 = 0 : cColor = 0 : gGroup = 0
-        gCount = 0
+        GrCode210 = 0 : GrCode220 = 0 : GrCode230 = 0 : cColor = 0 : gGroup = 0 : DXFEntType = ""
+        ' Entities are added after those the drawing already holds.
+        gCount = UBound(gFile)
         ' The file alternates group-code and value lines and starts with a code line.
         bCode = True
         ReDim DXFSpline(0)

@@ -75,16 +75,19 @@ Public Class FileTests
     End Sub
 
     <Fact>
-    Public Sub SavedDxfImportsBackWithTheSameGeometry()
+    Public Sub SavedDxfInsertsIntoADrawingAndOpensBackWithTheSameGeometry()
         Dim f = App.Main
         MakeDrawing()
         Dim p = App.TempFile("two layers.dxf")
         Assert.True(f.WriteProject(p))
+        f.LoadProject(p, "DXF", True)
+        Assert.Equal(6, UBound(gFile))
         App.NewDrawing()
 
         f.LoadProject(p, "DXF", False)
 
-        ' DXF has only counter-clockwise arcs, so the clockwise circle comes back as a CCW one.
+        ' Nothing of the import before is added. DXF has only counter-clockwise arcs, so the
+        ' clockwise circle comes back as a CCW one.
         AssertSameDrawing(entType.CCWArc)
     End Sub
 
