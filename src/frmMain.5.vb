@@ -459,7 +459,7 @@ ErrHandler:
                     DXFLayers(0).Name = "Default"
                     DXFLayers(0).GSettings = defLayer
                 End If
-                ReadProjectFile(fPath)
+                ReadProjectFile(fPath, bInsert)
 
             Case "DXF"
                 If Not bInsert Then

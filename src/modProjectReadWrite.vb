@@ -5,12 +5,14 @@ Module modProjectReadWrite
     Dim dProgressVal As Single
     Dim myThreadRunning As Boolean
     Dim myFilePath As String
+    Dim myInsert As Boolean
 
-    Public Sub ReadProjectFile(fPath As String)
+    Public Sub ReadProjectFile(fPath As String, bInsert As Boolean)
 
         If fPath = "" Then Exit Sub
         If Not File.Exists(fPath) Then Exit Sub
         myFilePath = fPath
+        myInsert = bInsert
 
         'set time interval for replotting
         Dim iRePlotInterval As Integer = 100
@@ -68,6 +70,9 @@ Module modProjectReadWrite
         lyr.GSettings = defLayer
         ' Reset so a file without a [Work Zero] section loads the origin as the zero point.
         WorkZeroPt = New dPoint(0, 0, 0)
+        ' An open lets the file's first new layer take the place of the one Default layer that
+        ' LoadProject leaves; an insert keeps the drawing's layers and adds new ones after them.
+        If myInsert Then iCnt = UBound(DXFLayers) + 1
 
         iCount = File.ReadAllLines(myFilePath).Count
         Dim vLine As String

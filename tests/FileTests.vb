@@ -127,11 +127,14 @@ Public Class FileTests
         Dim p = App.TempFile("part.snc")
         f.WriteProject(p)
         ProjectName = "open.snc"
+        ' the file's first layer, Default, is one the drawing lacks
+        DXFLayers(0).Name = "Cut"
 
         f.LoadProject(p, "SNC", True)
 
         Assert.Equal(6, UBound(gFile))
-        Assert.Equal(2, DXFLayers.Length)
+        Assert.Equal({"Cut", "Holes", "Default"}, DXFLayers.Select(Function(l) l.Name))
+        Assert.Equal({"Cut", "Holes", "Default", "Holes"}, {gFile(1).Layer, gFile(2).Layer, gFile(4).Layer, gFile(5).Layer}.Select(Function(i) DXFLayers(i).Name))
         AssertEntity(gFile(5), entType.CCWArc, 20, 0, 10, 10, 10, 0)
         Assert.Equal("open.snc", ProjectName)
     End Sub
