@@ -287,11 +287,6 @@ EndImport:
                             eObj.Center.Z = eObj.StartPt.Z + Val(Mid(LineIn, Pos + 1))
                         End If
                     End If
-                    R = eObj.StartRadius
-                    ' Radii over 5000 are passed to GetArcCenterP as 5000.
-                    If R > 5000 Then R = 5000
-                    ' A full circle has no chord to place the centre on, so it keeps its I/J centre.
-                    If eObj.StartPt <> eObj.EndPt Then GetArcCenterP(eObj, R)
                 End If
                 ' LastPoint is updated only after the arc is built. The next relative move is
                 ' measured from this end point.

@@ -1,17 +1,19 @@
+''' <summary>
+''' G-code read back as a drawing (File > Open on an .nc file): arcs keep the centre I and J give.
+''' </summary>
 Public Class GCodeImportTests
 
     <Fact>
-    Public Sub FeedAndArcMovesBecomeEntities()
+    Public Sub ArcOverHalfATurnKeepsTheCentreOfItsIAndJ()
         App.NewDrawing()
-        Dim p = App.TempFile("t.nc")
-        File.WriteAllText(p, "G90" & vbCrLf & "G0 X0 Y0" & vbCrLf & "G1 X10 Y0" & vbCrLf & "G2 X20 Y0 I5 J0" & vbCrLf & "G0 X0 Y0" & vbCrLf & "M30" & vbCrLf)
-        Dim g(0) As GeometryEntity
-        GCodeToGeometry(g, p)
-        Assert.Equal(2, UBound(g))
-        Assert.Equal(entType.Feed, g(1).Type)
-        Assert.Equal(10.0, g(1).EndPt.X, 4)
-        Assert.Equal(entType.CWArc, g(2).Type)
-        Assert.Equal(15.0, g(2).Center.X, 4)
+        Dim p = App.TempFile("three quarters.nc")
+        File.WriteAllLines(p, {"G90", "G0 X35 Y25", "G3 X45 Y15 I0 J-10", "M30"})
+
+        App.Main.LoadProject(p, "NC", False)
+
+        Assert.Equal(1, UBound(gFile))
+        Assert.Equal(entType.CCWArc, gFile(1).Type)
+        Assert.Equal({35.0, 25.0, 45.0, 15.0, 35.0, 15.0}, {gFile(1).StartPt.X, gFile(1).StartPt.Y, gFile(1).EndPt.X, gFile(1).EndPt.Y, gFile(1).Center.X, gFile(1).Center.Y})
     End Sub
 
 End Class
