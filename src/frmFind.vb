@@ -168,6 +168,7 @@ Public Class frmFind
         BinaryFlag = InStr(1, FindText, "^M", vbTextCompare) Or InStr(1, RepText, "^M", vbTextCompare) Or WasCaseSensitive Or NoCaseMatch
 
         FindText = Replace(FindText, "^M", vbCrLf, , , vbTextCompare)
+        If FindText = "" Then Exit Sub
         RepText = Replace(RepText, "^M", vbCrLf, , , vbTextCompare)
 
         FindLen = Len(FindText)    'text length

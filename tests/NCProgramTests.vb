@@ -188,6 +188,11 @@ Public Class NCProgramTests
         Assert.Equal("G00X1Y1" & vbLf & "G01X2Y1" & vbLf & "G1X2Y2" & vbLf & "G01X1Y2" & vbLf, Ed.rtPgm.Text)
         Assert.Equal({"Finished"}, Boxes(Sub() f.btnReplaceAll.PerformClick()))
         Assert.DoesNotContain("G01", Ed.rtPgm.Text)
+        ' with no find text, Replace All, like Find Next, does nothing
+        Dim replaced = Ed.rtPgm.Text
+        f.txtFind.Text = ""
+        Assert.Empty(Boxes(Sub() f.btnReplaceAll.PerformClick()))
+        Assert.Equal(replaced, Ed.rtPgm.Text)
         f.btnCancel.PerformClick()
     End Sub
 
