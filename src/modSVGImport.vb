@@ -6,8 +6,8 @@ Imports System.IO
 Module modSVGImport
 
     ''' <summary>
-    ''' Adds line, rectangle, circle and arc entities found in an SVG file to gFile; a missing file
-    ''' leaves the drawing untouched.
+    ''' Adds line and arc entities found in an SVG file to gFile; a missing file leaves the drawing
+    ''' untouched.
     ''' </summary>
     Public Sub LoadSVGFile(fPath As String)
 
@@ -51,20 +51,6 @@ Module modSVGImport
                     End If
                 End If
             End If
-        End If
-
-        ' A rectangle becomes four lines and a circle a full arc, like the drawing commands make them.
-        If InStr(s, "<RECT", CompareMethod.Text) > 0 Then
-            Dim c(4) As dPoint
-            c(0) = New dPoint(GetValue(s, InStr(s, " X=") + 3), -GetValue(s, InStr(s, " Y=") + 3))
-            c(2) = New dPoint(c(0).X + GetValue(s, InStr(s, " WIDTH=") + 7), c(0).Y - GetValue(s, InStr(s, " HEIGHT=") + 8))
-            c(1) = New dPoint(c(2).X, c(0).Y) : c(3) = New dPoint(c(0).X, c(2).Y) : c(4) = c(0)
-            For i = 0 To 3
-                AddEntity(gFile, New GeometryEntity(entType.Feed, c(i), c(i + 1), Nothing, 0, 0, -1), lyrPtr)
-            Next
-        End If
-        If InStr(s, "<CIRCLE", CompareMethod.Text) > 0 Then
-            AddEntity(gFile, New GeometryEntity(entType.CWArc, New dPoint(GetValue(s, InStr(s, " CX=") + 4), -GetValue(s, InStr(s, " CY=") + 4)), GetValue(s, InStr(s, " R=") + 3)), lyrPtr)
         End If
 
         idx = InStr(s.ToUpper, "<PATH", CompareMethod.Text)

@@ -140,25 +140,22 @@ Public Class FileTests
     End Sub
 
     <Fact>
-    Public Sub HandMadeSvgOpensAsLinesCircleAndArc()
+    Public Sub HandMadeSvgOpensAsLineAndArc()
         Dim f = App.Main
         App.NewDrawing()
         Dim p = App.TempFile("shapes.svg")
         File.WriteAllLines(p, {"<svg xmlns=""http://www.w3.org/2000/svg"" width=""100"" height=""100"">",
-                               "<rect x=""10"" y=""10"" width=""30"" height=""20"" />",
-                               "<circle cx=""60"" cy=""60"" r=""10"" />",
+                               "<line x1=""10"" y1=""10"" x2=""40"" y2=""30"" />",
                                "<path d=""M10,80 A10,10 0 0,0 30,80"" />",
                                "</svg>"})
 
         f.LoadProject(p, "SVG", False)
 
         ' SVG y grows downward, so y values come back negated.
-        Assert.Equal(6, UBound(gFile))
-        AssertEntity(gFile(1), entType.Feed, 10, -10, 40, -10, 0, 0)
-        AssertEntity(gFile(3), entType.Feed, 40, -30, 10, -30, 0, 0)
-        AssertEntity(gFile(5), entType.CWArc, 70, -60, 70, -60, 60, -60)
-        Assert.Equal(20.0, gFile(6).Center.X, 4)
-        Assert.Equal(-80.0, gFile(6).Center.Y, 4)
+        Assert.Equal(2, UBound(gFile))
+        AssertEntity(gFile(1), entType.Feed, 10, -10, 40, -30, 0, 0)
+        Assert.Equal(20.0, gFile(2).Center.X, 4)
+        Assert.Equal(-80.0, gFile(2).Center.Y, 4)
         Assert.Equal(p, ProjectName)
     End Sub
 
