@@ -232,6 +232,8 @@ ErrHandler:
                 .Landscape = False
             End If
             .Margins = New Margins(50, 50, 50, 50)
+            ' The page chosen in Setup, in hundredths of an inch.
+            .PaperSize = New PaperSize("Custom", CInt(AppPrintSettings.PageSize.X * 100), CInt(AppPrintSettings.PageSize.Y * 100))
         End With
         myDoc.DefaultPageSettings = myPageSettings
         myDoc.PrinterSettings = myPrinterSettings

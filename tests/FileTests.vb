@@ -234,6 +234,34 @@ Public Class FileTests
         Assert.Equal(p, ProjectName)
     End Sub
 
+    ''' <summary>Needs a printer: where the machine has none, CUPS with the cups-pdf printer, whose
+    ''' PDFs land in ~/PDF.</summary>
+    <Fact>
+    Public Sub PrintedPageIsThePageSizeChosenInSetup()
+        MakeDrawing()
+        Dim pdfs As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim before = If(Directory.Exists(pdfs), Directory.GetFiles(pdfs), {})
+        Dim pp = SketchNC.My.MyProject.Forms.FrmPrintPreview
+        pp.Show()
+        Dim s = SketchNC.My.MyProject.Forms.frmPrinterSetup
+        s.Show()
+        s.cboPaperSize.SelectedItem = s.cboPaperSize.Items.Cast(Of Drawing.Printing.PaperSize).First(Function(z) z.Width = 850 And z.Height = 1100)
+        s.optPortrait.Checked = True
+        s.btnOk.PerformClick()
+        s.Hide()
+
+        pp.btnPrint.PerformClick()
+        pp.Close()
+
+        ' Letter is 612 x 792 points. Other programs may print meanwhile, so any new page counts.
+        Dim letter = Function() Directory.Exists(pdfs) AndAlso Directory.GetFiles(pdfs).Except(before).Any(Function(x) File.ReadAllText(x).Contains("/MediaBox [0 0 612 792]"))
+        Dim t = Stopwatch.StartNew()
+        Do Until letter() Or t.ElapsedMilliseconds > 20000
+            Threading.Thread.Sleep(200)
+        Loop
+        Assert.True(letter(), "no new Letter page in " & pdfs)
+    End Sub
+
     <Fact>
     Public Sub UnsupportedFileTypeIsRefusedWithTheProgramsMessage()
         Dim f = App.Main
