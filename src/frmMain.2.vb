@@ -235,6 +235,8 @@ TryClosingDB:
 
     Private Sub FrmMain_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then
+            ' Esc that ends a command stops here, so the drawing area's Esc keeps the selection.
+            e.Handled = CMDActive
             CancelOperation = True
             TerminateCommand(False)
         ElseIf e.KeyCode = Keys.Delete And Not CMDActive Then

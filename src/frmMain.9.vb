@@ -162,8 +162,8 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Keys over the drawing or in the command line: Esc ends a zoom, pan or selection window, or
-    ''' with no command the selection; other keys go on to FrmMain_KeyDown.
+    ''' Keys over the drawing or in the command line, after FrmMain_KeyDown (KeyPreview): Esc ends a
+    ''' zoom, pan or selection window, or with no command the selection.
     ''' </summary>
     Private Sub Pic1_KeyDown(sender As Object, e As KeyEventArgs) Handles Pic1.KeyDown, txtCMD.KeyDown
         If e.KeyCode = Keys.Escape And (ZoomActive Or StartZoom Or PanActive Or selStart) Then
@@ -176,8 +176,6 @@ Partial Public Class frmMain
         ElseIf e.KeyCode = Keys.Escape And Not CMDActive Then
             UnselectAll(gFile)
             DrawViewport(VP, Pic1, Nothing)
-        Else
-            FrmMain_KeyDown(sender, e)
         End If
     End Sub
 

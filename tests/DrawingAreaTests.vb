@@ -51,8 +51,9 @@ Module DrawingArea
         Mouse("OnMouseUp", p2, b)
     End Sub
 
+    ''' <summary>A key pressed in c: the form sees it first (KeyPreview), then c unless the form handled it.</summary>
     Public Sub Key(c As Control, k As Keys)
-        Raise(c, "OnKeyDown", New KeyEventArgs(k))
+        GetType(Control).GetMethod("ProcessKeyMessage", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, New Object() {Message.Create(c.Handle, &H100, New IntPtr(k), IntPtr.Zero)})
     End Sub
 
     Public Function Count(t As entType) As Integer
@@ -164,6 +165,22 @@ Public Class DrawingAreaTests
         Raise(App.Main.Pic1, "OnDoubleClick", EventArgs.Empty)
         Assert.False(CMDActive)
         Assert.Equal(1, Count(entType.Point))
+    End Sub
+
+    <Fact>
+    Public Sub EscEndsSelectChainAndKeepsTheChainForDeleteSelected()
+        Fresh()
+        AddLine(0, 0, 4, 0)
+        AddLine(4, 0, 4, 3)
+        AddLine(0, 8, 6, 8)
+        App.Main.MnuEditSelectChain.PerformClick()
+        Clicks(2, 0)
+        Key(App.Main.Pic1, Keys.Escape)
+        Assert.False(CMDActive)
+        Assert.Equal(2, GetSelectionCount(gFile))
+        App.Main.MnuEditDelete.PerformClick()
+        Assert.Equal(1, UBound(gFile))
+        Near(8, gFile(1).StartPt.Y)
     End Sub
 
     <Fact>
