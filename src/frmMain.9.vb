@@ -143,11 +143,15 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Zooms about the cursor; PREFS.MouseWheelScale 5 gives 1.1 a notch, MouseWheelDir reverses.
+    ''' The wheel goes to the focused control, so it comes from the command line too while the
+    ''' cursor is over the drawing.
     ''' </summary>
-    Private Sub Pic1_MouseWheel(sender As Object, e As MouseEventArgs) Handles Pic1.MouseWheel
+    Private Sub Pic1_MouseWheel(sender As Object, e As MouseEventArgs) Handles Pic1.MouseWheel, txtCMD.MouseWheel
         Dim mX, mY As Single
         Dim zFactor As Single = 1 + PREFS.MouseWheelScale / 50
-        GetDrawingPos(e.X, e.Y, mX, mY)
+        Dim p As Point = Pic1.PointToClient(sender.PointToScreen(e.Location))
+        If Not Pic1.ClientRectangle.Contains(p) Then Exit Sub
+        GetDrawingPos(p.X, p.Y, mX, mY)
         If (e.Delta > 0) = PREFS.MouseWheelDir Then zFactor = 1 / zFactor
         ZoomIn(zFactor, mX, mY)
     End Sub

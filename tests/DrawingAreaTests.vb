@@ -123,8 +123,12 @@ Public Class DrawingAreaTests
         Fresh()
         Dim w As Single = VP.Width
         Dim p = Px(2, 3)
-        Mouse("OnMouseWheel", p, MouseButtons.None, 120)
+        ' a command puts the focus, and so the wheel, in the command line
+        App.Main.MnuDrawLine.PerformClick()
+        Dim q = App.Main.txtCMD.PointToClient(App.Main.Pic1.PointToScreen(p))
+        Raise(App.Main.txtCMD, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, q.X, q.Y, 120))
         Assert.True(VP.Width < w)
+        TerminateCommand()
         Dim cx, cy As Single
         GetDrawingPos(p.X, p.Y, cx, cy)
         Near(2, cx)
