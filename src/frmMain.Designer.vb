@@ -356,7 +356,7 @@ Partial Class frmMain
         Me.sbarPos.AutoSize = False
         Me.sbarPos.BorderSides = System.Windows.Forms.ToolStripStatusLabelBorderSides.All
         Me.sbarPos.Name = "sbarPos"
-        Me.sbarPos.Size = New System.Drawing.Size(140, 23)
+        Me.sbarPos.Size = New System.Drawing.Size(190, 23)
         Me.sbarPos.Text = "0.0000, 0.0000"
         Me.sbarPos.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
