@@ -454,7 +454,7 @@ Module modGeometry
     ''' <summary>
     ''' Center moves only for arcs. With SelectedOnly False, every entity is shifted.
     ''' </summary>
-    Public Sub ShiftGeometry(ByRef iFile() As GeometryEntity, sShift As dPoint, Optional CopyGeometry As Boolean = False, Optional SelectedOnly As Boolean = True)
+    Public Sub ShiftGeometry(ByRef iFile() As GeometryEntity, sShift As dPoint, Optional CopyGeometry As Boolean = False, Optional SelectedOnly As Boolean = False)
         ' shift entire geometry file
         Dim I As Integer
         Dim I1 As Integer

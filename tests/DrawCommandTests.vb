@@ -169,13 +169,15 @@ Public Class DrawCommandTests
         Dim n As Integer = UBound(gFile)
         App.Main.MnuDrawDimensionHorizontal.PerformClick()
         Typed("4,0", "8,0", "6,2")
-        Assert.True(UBound(gFile) > n)
+        ' the text sits in the gap of the dimension line, about (6, 2)
+        Assert.Contains(gFile.Skip(n + 1), Function(g) g.StartPt.DistanceTo(New dPoint(6, 2, 0)) < 0.5)
         n = UBound(gFile)
         AddEntity(New GeometryEntity(entType.CWArc, New dPoint(5, 7, 0), 2))
         App.Main.MnuDrawDimensionRadius.PerformClick()
         Clicks(7, 7)
         Typed("6,8", "9,10")
-        Assert.True(UBound(gFile) > n + 1)
+        ' the text follows the shoulder that ends at (9, 8)
+        Assert.Contains(gFile.Skip(n + 2), Function(g) g.StartPt.DistanceTo(New dPoint(9.9, 8, 0)) < 0.3)
         Assert.False(CMDActive)
     End Sub
 
