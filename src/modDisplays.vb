@@ -430,12 +430,14 @@ FormCenter:
 
 
         ' now display the toolstips
+        frmMain.tbContainer.TopToolStripPanel.Controls.Clear()
         For i = 1 To UBound(ToolbarLayout)
             ' An unknown name gives Nothing here and the assignment throws, because this routine
             ' has no error handler.
             GetTBRef(ToolbarLayout(i).Name).Dock = ToolbarLayout(i).Dock
             GetTBRef(ToolbarLayout(i).Name).Left = ToolbarLayout(i).Left
             GetTBRef(ToolbarLayout(i).Name).Top = ToolbarLayout(i).Top
+            frmMain.tbContainer.TopToolStripPanel.Controls.Add(GetTBRef(ToolbarLayout(i).Name))
             ' Handles pending messages between strips, so each placement is processed before the
             ' next.
             Application.DoEvents()
