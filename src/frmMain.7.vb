@@ -832,7 +832,7 @@ Partial Public Class frmMain
         ' GetArc3Point types every arc CW; a left turn at the middle point makes it CCW.
         If tmpArc.Type = entType.CWArc And (mPt.X - sPt.X) * (ePt.Y - mPt.Y) - (mPt.Y - sPt.Y) * (ePt.X - mPt.X) > 0 Then tmpArc.Type = entType.CCWArc
         tmpArc.SetDefaultProperties()
-        AddEntity(tmpArc)
+        If tmpArc.IsArc Then AddEntity(tmpArc)
         ReDim PPoints(0 To 0)
     End Sub
 

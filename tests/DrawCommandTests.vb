@@ -125,6 +125,15 @@ Public Class DrawCommandTests
         Drag(-0.5, 9, 7, 4)
         App.Main.MnuDrawArcThroughPoints.PerformClick()
         Near(3, gFile(6).Center.X) : Near(5, gFile(6).Center.Y) : Near(3, gFile(6).StartRadius)
+        ' three points in a row give no arc, and nothing is added
+        Key(App.Main.Pic1, Keys.Escape)
+        App.Main.MnuDrawPoint.PerformClick()
+        Typed("0,10", "2,10", "4,10")
+        TerminateCommand()
+        Drag(-0.5, 10.5, 5, 9.5)
+        Dim n As Integer = UBound(gFile)
+        App.Main.MnuDrawArcThroughPoints.PerformClick()
+        Assert.Equal(n, UBound(gFile))
     End Sub
 
     <Fact>
