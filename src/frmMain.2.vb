@@ -239,8 +239,6 @@ TryClosingDB:
             e.Handled = CMDActive
             CancelOperation = True
             TerminateCommand(False)
-        ElseIf e.KeyCode = Keys.Delete And Not CMDActive Then
-            MnuEditDelete.PerformClick()
         End If
     End Sub
 

@@ -69,8 +69,7 @@ Public Class EditCommandTests
         f.tbEditPaste.PerformClick()
         Assert.Equal(5, UBound(gFile))
 
-        ' the Delete key deletes the selection as Edit > Delete Selected does
-        GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {New KeyEventArgs(Keys.Delete)})
+        f.MnuEditDelete.PerformClick()
         Assert.Equal(4, UBound(gFile))
         Assert.Equal(cmdType.CMD_DELETE, CanUndo())
 
