@@ -143,11 +143,15 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Zooms about the cursor; PREFS.MouseWheelScale 5 gives 1.1 a notch, MouseWheelDir reverses.
+    ''' The wheel goes to the focused control, so it comes from the command line too while the
+    ''' cursor is over the drawing.
     ''' </summary>
-    Private Sub Pic1_MouseWheel(sender As Object, e As MouseEventArgs) Handles Pic1.MouseWheel
+    Private Sub Pic1_MouseWheel(sender As Object, e As MouseEventArgs) Handles Pic1.MouseWheel, txtCMD.MouseWheel
         Dim mX, mY As Single
         Dim zFactor As Single = 1 + PREFS.MouseWheelScale / 50
-        GetDrawingPos(e.X, e.Y, mX, mY)
+        Dim p As Point = Pic1.PointToClient(sender.PointToScreen(e.Location))
+        If Not Pic1.ClientRectangle.Contains(p) Then Exit Sub
+        GetDrawingPos(p.X, p.Y, mX, mY)
         If (e.Delta > 0) = PREFS.MouseWheelDir Then zFactor = 1 / zFactor
         ZoomIn(zFactor, mX, mY)
     End Sub
@@ -162,8 +166,8 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Keys over the drawing or in the command line: Esc ends a zoom, pan or selection window, or
-    ''' with no command the selection; other keys go on to FrmMain_KeyDown.
+    ''' Keys over the drawing or in the command line, after FrmMain_KeyDown (KeyPreview): Esc ends a
+    ''' zoom, pan or selection window, or with no command the selection.
     ''' </summary>
     Private Sub Pic1_KeyDown(sender As Object, e As KeyEventArgs) Handles Pic1.KeyDown, txtCMD.KeyDown
         If e.KeyCode = Keys.Escape And (ZoomActive Or StartZoom Or PanActive Or selStart) Then
@@ -176,8 +180,6 @@ Partial Public Class frmMain
         ElseIf e.KeyCode = Keys.Escape And Not CMDActive Then
             UnselectAll(gFile)
             DrawViewport(VP, Pic1, Nothing)
-        Else
-            FrmMain_KeyDown(sender, e)
         End If
     End Sub
 

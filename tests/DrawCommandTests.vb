@@ -125,6 +125,15 @@ Public Class DrawCommandTests
         Drag(-0.5, 9, 7, 4)
         App.Main.MnuDrawArcThroughPoints.PerformClick()
         Near(3, gFile(6).Center.X) : Near(5, gFile(6).Center.Y) : Near(3, gFile(6).StartRadius)
+        ' three points in a row give no arc, and nothing is added
+        Key(App.Main.Pic1, Keys.Escape)
+        App.Main.MnuDrawPoint.PerformClick()
+        Typed("0,10", "2,10", "4,10")
+        TerminateCommand()
+        Drag(-0.5, 10.5, 5, 9.5)
+        Dim n As Integer = UBound(gFile)
+        App.Main.MnuDrawArcThroughPoints.PerformClick()
+        Assert.Equal(n, UBound(gFile))
     End Sub
 
     <Fact>
@@ -169,13 +178,15 @@ Public Class DrawCommandTests
         Dim n As Integer = UBound(gFile)
         App.Main.MnuDrawDimensionHorizontal.PerformClick()
         Typed("4,0", "8,0", "6,2")
-        Assert.True(UBound(gFile) > n)
+        ' the text sits in the gap of the dimension line, about (6, 2)
+        Assert.Contains(gFile.Skip(n + 1), Function(g) g.StartPt.DistanceTo(New dPoint(6, 2, 0)) < 0.5)
         n = UBound(gFile)
         AddEntity(New GeometryEntity(entType.CWArc, New dPoint(5, 7, 0), 2))
         App.Main.MnuDrawDimensionRadius.PerformClick()
         Clicks(7, 7)
         Typed("6,8", "9,10")
-        Assert.True(UBound(gFile) > n + 1)
+        ' the text follows the shoulder that ends at (9, 8)
+        Assert.Contains(gFile.Skip(n + 2), Function(g) g.StartPt.DistanceTo(New dPoint(9.9, 8, 0)) < 0.3)
         Assert.False(CMDActive)
     End Sub
 

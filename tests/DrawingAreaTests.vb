@@ -51,8 +51,9 @@ Module DrawingArea
         Mouse("OnMouseUp", p2, b)
     End Sub
 
+    ''' <summary>A key pressed in c: the form sees it first (KeyPreview), then c unless the form handled it.</summary>
     Public Sub Key(c As Control, k As Keys)
-        Raise(c, "OnKeyDown", New KeyEventArgs(k))
+        GetType(Control).GetMethod("ProcessKeyMessage", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, New Object() {Message.Create(c.Handle, &H100, New IntPtr(k), IntPtr.Zero)})
     End Sub
 
     Public Function Count(t As entType) As Integer
@@ -83,6 +84,10 @@ Public Class DrawingAreaTests
         Assert.Equal(Px(4, 3).X, MouseCurrentPixelX)
         Assert.StartsWith(RegionalFormat(MouseCurrentX, "###0.0000") & ",", App.Main.sbarPos.Text)
         Assert.NotSame(savedBMP, App.Main.Pic1.Image)
+        ' both values fit in the status bar field
+        Mouse("OnMouseMove", Px(-15, -7), MouseButtons.None)
+        Assert.EndsWith(RegionalFormat(MouseCurrentY, "###0.0000"), App.Main.sbarPos.Text)
+        Assert.InRange(TextRenderer.MeasureText(App.Main.sbarPos.Text, App.Main.sbarPos.Font).Width, 1, App.Main.sbarPos.Width)
     End Sub
 
     <Fact>
@@ -122,8 +127,12 @@ Public Class DrawingAreaTests
         Fresh()
         Dim w As Single = VP.Width
         Dim p = Px(2, 3)
-        Mouse("OnMouseWheel", p, MouseButtons.None, 120)
+        ' a command puts the focus, and so the wheel, in the command line
+        App.Main.MnuDrawLine.PerformClick()
+        Dim q = App.Main.txtCMD.PointToClient(App.Main.Pic1.PointToScreen(p))
+        Raise(App.Main.txtCMD, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, q.X, q.Y, 120))
         Assert.True(VP.Width < w)
+        TerminateCommand()
         Dim cx, cy As Single
         GetDrawingPos(p.X, p.Y, cx, cy)
         Near(2, cx)
@@ -164,6 +173,22 @@ Public Class DrawingAreaTests
         Raise(App.Main.Pic1, "OnDoubleClick", EventArgs.Empty)
         Assert.False(CMDActive)
         Assert.Equal(1, Count(entType.Point))
+    End Sub
+
+    <Fact>
+    Public Sub EscEndsSelectChainAndKeepsTheChainForDeleteSelected()
+        Fresh()
+        AddLine(0, 0, 4, 0)
+        AddLine(4, 0, 4, 3)
+        AddLine(0, 8, 6, 8)
+        App.Main.MnuEditSelectChain.PerformClick()
+        Clicks(2, 0)
+        Key(App.Main.Pic1, Keys.Escape)
+        Assert.False(CMDActive)
+        Assert.Equal(2, GetSelectionCount(gFile))
+        App.Main.MnuEditDelete.PerformClick()
+        Assert.Equal(1, UBound(gFile))
+        Near(8, gFile(1).StartPt.Y)
     End Sub
 
     <Fact>
