@@ -520,7 +520,7 @@ Module modGeometry
     ''' <summary>
     ''' Rangle is in degrees, as RotatePoint expects. Center is rotated for every entity type.
     ''' </summary>
-    Public Sub RotateGeometry(ByRef iFile() As GeometryEntity, rCenter As dPoint, Rangle As Double, Optional CopyGeometry As Boolean = False, Optional SelectedOnly As Boolean = True)
+    Public Sub RotateGeometry(ByRef iFile() As GeometryEntity, rCenter As dPoint, Rangle As Double, Optional CopyGeometry As Boolean = False, Optional SelectedOnly As Boolean = False)
         ' rotate entire geometry file
         Dim I As Integer
         Dim I1 As Integer

@@ -181,6 +181,12 @@ Public Class DrawCommandTests
         ' the text sits in the gap of the dimension line, about (6, 2)
         Assert.Contains(gFile.Skip(n + 1), Function(g) g.StartPt.DistanceTo(New dPoint(6, 2, 0)) < 0.5)
         n = UBound(gFile)
+        App.Main.MnuDrawDimensionVertical.PerformClick()
+        Typed("10,0", "10,4", "12,2")
+        ' the text is turned to run along the dimension line at x 12
+        Dim vText = gFile.Skip(n + 1).Where(Function(g) g.StartPt.DistanceTo(New dPoint(12, 2, 0)) < 0.6)
+        Assert.True(vText.Count > 10 And vText.All(Function(g) Math.Abs(g.StartPt.X - 12) < 0.2))
+        n = UBound(gFile)
         AddEntity(New GeometryEntity(entType.CWArc, New dPoint(5, 7, 0), 2))
         App.Main.MnuDrawDimensionRadius.PerformClick()
         Clicks(7, 7)
