@@ -148,7 +148,7 @@ L0:
 
         ' Moving to the end and then back to the old first visible character scrolls that
         ' character back into view.
-        rtTimers.SelectionStart = rtTimers.Text.Length
+        rtTimers.Select(rtTimers.Text.Length, 0)
         rtTimers.SelectionStart = start_char
     End Sub
 

@@ -227,7 +227,7 @@ L0:
 		Dim s As Integer = rtVars.SelectionStart
 
 		DisplayVariables()
-		rtVars.SelectionStart = rtVars.Text.Length          'force calculation of all the lines
+		rtVars.Select(rtVars.Text.Length, 0)          'force calculation of all the lines
 		rtVars.SelectionStart = topLine                   'scroll to the top line selected
 	End Sub
 

@@ -106,4 +106,32 @@ Public Class ScriptTests
         TerminateCommand(True)
     End Sub
 
+    <Fact>
+    Public Sub TimersWindowStartsAndStopsTheClickedTimer()
+        Dim f = App.Main
+        Dim ed = SketchNC.My.MyProject.Forms.FrmScriptEditor
+        ed.Show()
+        ed.MnuScriptTimers.PerformClick()
+        Dim w = SketchNC.My.MyProject.Forms.frmScriptTimers
+        ' a click on the line of Timer 03, which takes the focus
+        w.rtTimers.Focus()
+        Dim pt As Point = w.rtTimers.GetPositionFromCharIndex(w.rtTimers.GetFirstCharIndexFromLine(2)) + New Size(5, 3)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0)
+        For Each m In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
+            GetType(Control).GetMethod(m, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(w.rtTimers, {e})
+        Next
+        w.tbStart.PerformClick()
+        Dim sw = Stopwatch.StartNew()
+        Do While sw.ElapsedMilliseconds < 500
+            Application.DoEvents()
+        Loop
+        Assert.True(MyTimerIsRunning(3))
+        Assert.NotEqual("Timer 03 =     0.000", w.rtTimers.Lines(2))
+        w.tbStop.PerformClick()
+        Application.DoEvents()
+        Assert.False(MyTimerIsRunning(3))
+        Assert.True(w.Visible And f.Visible)
+        w.Close()
+    End Sub
+
 End Class
