@@ -160,9 +160,9 @@ ErrorHandler:
         Dim x As Integer
 
         Dim iLayer As Integer
-        ' Layers are searched from index 1 with case ignored. When no name matches, the loop
+        ' Layers are searched from index 0 with case ignored. When no name matches, the loop
         ' leaves iLayer one past the end, which is what the next line tests.
-        For iLayer = 1 To UBound(DxfLayers)
+        For iLayer = 0 To UBound(DxfLayers)
             If DxfLayers(iLayer).Name.ToUpper = UCase(strLayerName) Then Exit For
         Next
 
@@ -1078,23 +1078,23 @@ ErrorHandler:
     End Sub
     Public Sub View_ZoomSelected()
         On Error GoTo ErrorHandler
-        ZoomWindowExtents(VP, frmMain.Pic1, False)
+        ZoomWindowExtents(VP, frmMain.Pic1, True)
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub View_ZoomIn(ByVal x, ByVal y)
         On Error GoTo ErrorHandler
-        ' ZoomIn serves both directions, and only the factor differs: 0.9 here and 1.1 in
+        ' ZoomIn serves both directions, and only the factor differs: 1.1 here and 0.9 in
         ' View_ZoomOut.
-        frmMain.ZoomIn(0.9, x, y)
+        frmMain.ZoomIn(1.1, x, y)
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
     End Sub
     Public Sub View_ZoomOut(ByVal x, ByVal y)
         On Error GoTo ErrorHandler
-        frmMain.ZoomIn(1.1, x, y)
+        frmMain.ZoomIn(0.9, x, y)
         Exit Sub
 ErrorHandler:
         MsgBox(Err.Description)
@@ -1112,9 +1112,7 @@ ErrorHandler:
 #Region "Script variables"
     Public Property SaveVar(ByVal vName As String) As Object
         Get
-            ' The name is upper-cased only on read. Registry value names are case-insensitive, so
-            ' a value written under any case is still found.
-            Return GetSetting("SketchNC.v1", "Script Variables", vName.ToUpper, "")
+            Return GetSetting("SketchNC.v1", "Script Variables", vName, "")
         End Get
         Set(ByVal value As Object)
             '"HKEY_CURRENT_USER\SOFTWARE\VB and VBA Program Settings\SketchNC.v1\Script Variables"
@@ -1200,7 +1198,7 @@ ErrorHandler:
     End Property
     Public ReadOnly Property HDDFreeSpace
         Get
-            Return DriveFreeSpace
+            Return New DriveInfo(Path.GetPathRoot(AppPath)).AvailableFreeSpace
         End Get
     End Property
     Public ReadOnly Property AppVersion As String
@@ -1874,9 +1872,9 @@ ErrorHandler:
     Public Function File_GetPath(ByVal strPath As String) As String
         On Error GoTo ErrorHandler
         Dim l As Integer
-        l = InStrRev(strPath, "\")
-        ' Everything before the last backslash is returned. For example, "C:\a\b.txt" gives
-        ' "C:\a". A path with no backslash, or one only at the start, gives "".
+        l = Math.Max(InStrRev(strPath, "\"), InStrRev(strPath, "/"))
+        ' Everything before the last \ or / is returned. For example, "C:\a\b.txt" gives
+        ' "C:\a". A path with no separator, or one only at the start, gives "".
         If l > 1 Then
             Return Left(strPath, l - 1)
         End If
@@ -1890,9 +1888,9 @@ ErrorHandler:
     Public Function File_GetName(ByVal strPath As String) As String
         On Error GoTo ErrorHandler
         Dim l As Integer
-        l = InStrRev(strPath, "\")
-        ' The text after the last backslash is returned. A path without any backslash, or one
-        ' ending in a backslash, gives "".
+        l = Math.Max(InStrRev(strPath, "\"), InStrRev(strPath, "/"))
+        ' The text after the last \ or / is returned. A path without any separator, or one
+        ' ending in one, gives "".
         If l > 0 Then
             If l < Len(strPath) Then
                 Return Mid(strPath, l + 1)

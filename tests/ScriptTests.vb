@@ -92,9 +92,46 @@ Public Class ScriptTests
     <Fact>
     Public Sub SelectionMembersRunAtOnce()
         App.NewDrawing()
-        ExecuteVBScript("Draw_Line 0,0,1,1" & vbCrLf & "Draw_Line 1,1,2,0")
+        ReDim Preserve DXFLayers(1)
+        DXFLayers(1).Name = "Cut" : DXFLayers(1).Enable = True : DXFLayers(1).GSettings = defLayer
+        ExecuteVBScript("Draw_Line 0,0,1,1")
+        ActiveLayer = 1
+        ExecuteVBScript("Draw_Line 1,1,2,0")
+        ActiveLayer = 0
+        ExecuteVBScript("Edit_SelectLayer ""default""" & vbCrLf & "Edit_Delete")
+        Assert.Equal(1, UBound(gFile))
+        Assert.Equal(1, gFile(1).Layer)
         ExecuteVBScript("Edit_SelectAll" & vbCrLf & "Edit_Delete")
         Assert.Equal(0, UBound(gFile))
+    End Sub
+
+    <Fact>
+    Public Sub ViewMembersZoomAsTheViewMenuDoes()
+        App.NewDrawing()
+        ExecuteVBScript("Draw_Line 0,0,100,0" & vbCrLf & "Draw_Line 0,0,1,1" & vbCrLf & "View_ZoomExtents")
+        Dim w As Single = VP.Width
+        ExecuteVBScript("View_ZoomIn 0,0")
+        Assert.True(VP.Width < w, w & " -> " & VP.Width)
+        w = VP.Width
+        ExecuteVBScript("View_ZoomOut 0,0")
+        Assert.True(VP.Width > w, w & " -> " & VP.Width)
+        w = VP.Width
+        gFile(2).Selected = True
+        ExecuteVBScript("View_ZoomSelected")
+        Assert.True(VP.Width < w / 10, w & " -> " & VP.Width)
+    End Sub
+
+    <Fact>
+    Public Sub MembersThatAnswerReadThisMachinesPathsDiskAndVariables()
+        Dim f = App.Main
+        Dim snc As New ClsVBScriptInterface
+        Dim p = App.TempFile("part.snc")
+        Assert.Equal(Path.GetDirectoryName(p), snc.File_GetPath(p))
+        Assert.Equal("part.snc", snc.File_GetName(p))
+        Assert.True(snc.HDDFreeSpace > 0)
+        ExecuteVBScript("SV_ScriptTestMixed = 7")
+        Assert.Equal("7", snc.SaveVar("ScriptTestMixed"))
+        DeleteSavedVariable("ScriptTestMixed")
     End Sub
 
     <Fact>
