@@ -1109,6 +1109,134 @@ ErrorHandler:
         MsgBox(Err.Description)
     End Sub
 #End Region
+#Region "NC Program Window Function Wrappers"
+    Public Sub NC_FileNew()
+        On Error GoTo ErrorHandler
+        FrmEdit.MnuFileNew.PerformClick()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description)
+    End Sub
+    Public Sub NC_FileSave()
+        On Error GoTo ErrorHandler
+        FrmEdit.MnuFileSave.PerformClick()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description)
+    End Sub
+    Public Sub NC_FileSaveAs()
+        On Error GoTo ErrorHandler
+        FrmEdit.MnuFileSaveAs.PerformClick()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description)
+    End Sub
+    Public Sub NC_EditFind()
+        On Error GoTo ErrorHandler
+        FrmEdit.MnuEditFind.PerformClick()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description)
+    End Sub
+    Public Sub NC_EditFindNext()
+        On Error GoTo ErrorHandler
+        FrmEdit.MnuEditFindNext.PerformClick()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description)
+    End Sub
+    Public Sub NC_EditReplace()
+        On Error GoTo ErrorHandler
+        FrmEdit.MnuEditReplace.PerformClick()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description)
+    End Sub
+    Public Sub NC_EditCut()
+        On Error GoTo ErrorHandler
+        FrmEdit.MnuEditCut.PerformClick()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description)
+    End Sub
+    Public Sub NC_EditCopy()
+        On Error GoTo ErrorHandler
+        FrmEdit.MnuEditCopy.PerformClick()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description)
+    End Sub
+    Public Sub NC_EditPaste()
+        On Error GoTo ErrorHandler
+        FrmEdit.MnuEditPaste.PerformClick()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description)
+    End Sub
+    Public Sub NC_FormatRenumber()
+        On Error GoTo ErrorHandler
+        FrmEdit.MnuFormatRenumber.PerformClick()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description)
+    End Sub
+    Public Sub NC_FormatAddSpaces()
+        On Error GoTo ErrorHandler
+        FrmEdit.MnuFormatAddSpaces.PerformClick()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description)
+    End Sub
+    Public Sub NC_FormatRemoveSpaces()
+        On Error GoTo ErrorHandler
+        FrmEdit.MnuFormatRemoveSpaces.PerformClick()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description)
+    End Sub
+    Public Sub NC_FormatAllCaps()
+        On Error GoTo ErrorHandler
+        FrmEdit.MnuFormatAllCaps.PerformClick()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description)
+    End Sub
+    Public Sub NC_FormatRemoveComments()
+        On Error GoTo ErrorHandler
+        FrmEdit.MnuFormatRemoveComments.PerformClick()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description)
+    End Sub
+    Public Sub NC_GCodeSettings()
+        On Error GoTo ErrorHandler
+        FrmEdit.MnuGCodeSettings.PerformClick()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description)
+    End Sub
+    Public Sub NC_GCodeConvertAll()
+        On Error GoTo ErrorHandler
+        FrmEdit.MnuGCodeConvertAll.PerformClick()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description)
+    End Sub
+    Public Sub NC_GCodeConvertActiveLayer()
+        On Error GoTo ErrorHandler
+        FrmEdit.MnuGCodeConvertActiveLayer.PerformClick()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description)
+    End Sub
+    Public Sub NC_GCodeConvertSelected()
+        On Error GoTo ErrorHandler
+        FrmEdit.MnuGCodeConvertSelected.PerformClick()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description)
+    End Sub
+#End Region
 #Region "Script variables"
     Public Property SaveVar(ByVal vName As String) As Object
         Get

@@ -55,25 +55,26 @@ Public Class ScriptTests
         DeleteSavedVariable("ScriptTestPath")
     End Sub
 
+    ''' <summary>Runs script as ExecuteVBScript does; returns the titles of the message boxes it showed, each closed as soon as it shows.</summary>
+    Private Shared Function Run(script As String) As List(Of String)
+        Dim shown As New List(Of String)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList
+                                   If frm.Modal Then shown.Add(frm.Text) : frm.Close()
+                               Next
+                           End Sub
+        t.Start()
+        ExecuteVBScript(script)
+        t.Dispose()
+        Return shown
+    End Function
+
     <Fact>
     Public Sub UnknownStatementReportsScriptErrorWithItsLine()
         App.NewDrawing()
         Dim errFile As String = myDataFolder & "\script_error.txt"
-        Dim shown As String = Nothing
-        ' ExecuteVBScript reports the error in a message box: close it as soon as it shows.
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList
-                                   If frm.Modal Then
-                                       shown = frm.Text
-                                       frm.Close()
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-        ExecuteVBScript("Draw_Line 0,0,1,1" & vbCrLf & "Frobnicate 3")
-        t.Stop()
-        Assert.Equal("SketchNC", shown)
+        Assert.Equal({"SketchNC"}, Run("Draw_Line 0,0,1,1" & vbCrLf & "Frobnicate 3"))
         Assert.Contains("Line 2", File.ReadAllText(errFile))
     End Sub
 
@@ -106,7 +107,7 @@ Public Class ScriptTests
     End Sub
 
     <Fact>
-    Public Sub ViewMembersZoomAsTheViewMenuDoes()
+    Public Sub ViewMembersZoomAndPanAsTheViewMenuDoes()
         App.NewDrawing()
         ExecuteVBScript("Draw_Line 0,0,100,0" & vbCrLf & "Draw_Line 0,0,1,1" & vbCrLf & "View_ZoomExtents")
         Dim w As Single = VP.Width
@@ -119,6 +120,9 @@ Public Class ScriptTests
         gFile(2).Selected = True
         ExecuteVBScript("View_ZoomSelected")
         Assert.True(VP.Width < w / 10, w & " -> " & VP.Width)
+        Dim cx As Single = VP.CP.X
+        Assert.Empty(Run("View_Pan 5,0"))
+        Assert.NotEqual(cx, VP.CP.X)
     End Sub
 
     <Fact>
@@ -132,6 +136,17 @@ Public Class ScriptTests
         ExecuteVBScript("SV_ScriptTestMixed = 7")
         Assert.Equal("7", snc.SaveVar("ScriptTestMixed"))
         DeleteSavedVariable("ScriptTestMixed")
+    End Sub
+
+    <Fact>
+    Public Sub NCMembersRunTheNCProgramWindowsMenu()
+        App.NewDrawing()
+        Dim ed = SketchNC.My.MyProject.Forms.FrmEdit
+        ShowForm(ed)
+        Assert.Empty(Run("Draw_Line 0,0,4,2" & vbCrLf & "NC_GCodeConvertAll"))
+        Assert.Contains("X4", ed.rtPgm.Text)
+        Assert.Empty(Run("NC_FileNew"))
+        Assert.Equal("", ed.rtPgm.Text)
     End Sub
 
     <Fact>
