@@ -109,17 +109,18 @@ Public Class ScriptTests
     <Fact>
     Public Sub ViewMembersZoomAndPanAsTheViewMenuDoes()
         App.NewDrawing()
-        ExecuteVBScript("Draw_Line 0,0,100,0" & vbCrLf & "Draw_Line 0,0,1,1" & vbCrLf & "View_ZoomExtents")
+        ExecuteVBScript("Draw_Line 0,0,100,0" & vbCrLf & "Draw_Line 0,0,1,1")
+        gFile(2).Selected = True
+        ExecuteVBScript("View_ZoomSelected")
+        Assert.True(VP.Width < 5, CStr(VP.Width))
+        ' the zoom limits follow the extents taken last: those of the whole drawing from here on
+        ExecuteVBScript("View_ZoomExtents")
         Dim w As Single = VP.Width
         ExecuteVBScript("View_ZoomIn 0,0")
         Assert.True(VP.Width < w, w & " -> " & VP.Width)
         w = VP.Width
         ExecuteVBScript("View_ZoomOut 0,0")
         Assert.True(VP.Width > w, w & " -> " & VP.Width)
-        w = VP.Width
-        gFile(2).Selected = True
-        ExecuteVBScript("View_ZoomSelected")
-        Assert.True(VP.Width < w / 10, w & " -> " & VP.Width)
         Dim cx As Single = VP.CP.X
         Assert.Empty(Run("View_Pan 5,0"))
         Assert.NotEqual(cx, VP.CP.X)
