@@ -152,10 +152,3 @@ Namespace Global.Microsoft.ClearScript.Windows
     End Class
 
 End Namespace
-
-' Microsoft.ClearScript.JavaScript is imported by frmMain.vb and modGCodeToGeometry.vb, which use
-' nothing from it.
-Namespace Global.Microsoft.ClearScript.JavaScript
-    Friend Class Placeholder
-    End Class
-End Namespace
