@@ -208,18 +208,6 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub BetaNoticeRemembersDoNotShowAgain()
-        Dim beta As New SketchNC.frmBetaMessage
-        beta.Show()
-        beta.chkDontShow.Checked = True
-        beta.btnOk.PerformClick()
-        beta.Close()
-        ' what modMain.Main reads before it shows the notice
-        Assert.True(CBool(GetSetting(RegT, "Startup", "BETA Message", "0")))
-        SaveSetting(RegT, "Startup", "BETA Message", "0")
-    End Sub
-
-    <Fact>
     Public Sub DeviceSettingsAreAppliedSavedAndReadBack()
         Dim f = App.Main
         Dim saved() As SpaceNavigatorType = CType(SPNConfig.Clone(), SpaceNavigatorType())

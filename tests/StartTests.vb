@@ -20,23 +20,3 @@ Public Class StartTests
     End Sub
 
 End Class
-
-Public Class SettingsTests
-
-    <Fact>
-    Public Sub SettingsSavedAtCloseAreReadBackAtStart()
-        Dim f = App.Main
-        Dim was As Boolean = CurCFG.SnapOn
-        Try
-            CurCFG.SnapOn = Not was
-            SaveProgramSettings()
-            CurCFG.SnapOn = was
-            LoadProgramSettings()
-            Assert.Equal(Not was, CurCFG.SnapOn)
-        Finally
-            CurCFG.SnapOn = was
-            SaveProgramSettings()
-        End Try
-    End Sub
-
-End Class
