@@ -149,19 +149,23 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub SavedColourPaletteIsWrittenAndReadBack()
+    Public Sub SavedColourIsPickedAgainFromItsSwatchAndRemoved()
+        Dim f = App.Main
         App.NewDrawing()
-        Dim p = App.TempFile("colors.pal")
-        DeleteAllSavedColors()
-        CreateSavedColor("Teal", "00,80,80")
-        CreateSavedColor("Orange", "FF,A5,00")
-        SaveColorPalette(p)
-        DeleteAllSavedColors()
-        Assert.Equal(0, UBound(GetSavedColors(False)))
-        LoadColorPalette(p, True)
-        Dim values = GetSavedColors(True).Skip(1).OrderBy(Function(s) s).ToArray()
-        Assert.Equal({"00,80,80", "FF,A5,00"}, values)
-        DeleteAllSavedColors()
+        Dim picker = Forms.FrmColorPicker
+        Dim saved As Color = Color.FromArgb(10, 20, 30)
+        Answer(picker, Sub()
+                           picker.txtR.Text = "10" : picker.txtG.Text = "20" : picker.txtB.Text = "30"
+                           picker.btnSave.PerformClick()
+                           Dim swatches As Integer = picker.gbSavedColors.Controls.Count
+                           Dim swatch As Control = picker.gbSavedColors.Controls.Cast(Of Control).Single(Function(c) c.BackColor.ToArgb = saved.ToArgb)
+                           picker.txtR.Text = "200"
+                           GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(swatch, {EventArgs.Empty})
+                           picker.btnRemove.PerformClick()
+                           Assert.Equal(swatches - 1, picker.gbSavedColors.Controls.Count)
+                           picker.btnOk.PerformClick()
+                       End Sub, AddressOf ClickLayerColor)
+        Assert.Equal(ColorToLong(saved), DXFLayers(0).Color)
     End Sub
 
     <Fact>
