@@ -55,25 +55,26 @@ Public Class ScriptTests
         DeleteSavedVariable("ScriptTestPath")
     End Sub
 
+    ''' <summary>Runs script as ExecuteVBScript does; returns the titles of the message boxes it showed, each closed as soon as it shows.</summary>
+    Private Shared Function Run(script As String) As List(Of String)
+        Dim shown As New List(Of String)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList
+                                   If frm.Modal Then shown.Add(frm.Text) : frm.Close()
+                               Next
+                           End Sub
+        t.Start()
+        ExecuteVBScript(script)
+        t.Dispose()
+        Return shown
+    End Function
+
     <Fact>
     Public Sub UnknownStatementReportsScriptErrorWithItsLine()
         App.NewDrawing()
         Dim errFile As String = myDataFolder & "\script_error.txt"
-        Dim shown As String = Nothing
-        ' ExecuteVBScript reports the error in a message box: close it as soon as it shows.
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList
-                                   If frm.Modal Then
-                                       shown = frm.Text
-                                       frm.Close()
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-        ExecuteVBScript("Draw_Line 0,0,1,1" & vbCrLf & "Frobnicate 3")
-        t.Stop()
-        Assert.Equal("SketchNC", shown)
+        Assert.Equal({"SketchNC"}, Run("Draw_Line 0,0,1,1" & vbCrLf & "Frobnicate 3"))
         Assert.Contains("Line 2", File.ReadAllText(errFile))
     End Sub
 
@@ -92,9 +93,61 @@ Public Class ScriptTests
     <Fact>
     Public Sub SelectionMembersRunAtOnce()
         App.NewDrawing()
-        ExecuteVBScript("Draw_Line 0,0,1,1" & vbCrLf & "Draw_Line 1,1,2,0")
+        ReDim Preserve DXFLayers(1)
+        DXFLayers(1).Name = "Cut" : DXFLayers(1).Enable = True : DXFLayers(1).GSettings = defLayer
+        ExecuteVBScript("Draw_Line 0,0,1,1")
+        ActiveLayer = 1
+        ExecuteVBScript("Draw_Line 1,1,2,0")
+        ActiveLayer = 0
+        ExecuteVBScript("Edit_SelectLayer ""default""" & vbCrLf & "Edit_Delete")
+        Assert.Equal(1, UBound(gFile))
+        Assert.Equal(1, gFile(1).Layer)
         ExecuteVBScript("Edit_SelectAll" & vbCrLf & "Edit_Delete")
         Assert.Equal(0, UBound(gFile))
+    End Sub
+
+    <Fact>
+    Public Sub ViewMembersZoomAndPanAsTheViewMenuDoes()
+        App.NewDrawing()
+        ExecuteVBScript("Draw_Line 0,0,100,0" & vbCrLf & "Draw_Line 0,0,1,1")
+        gFile(2).Selected = True
+        ExecuteVBScript("View_ZoomSelected")
+        Assert.True(VP.Width < 5, CStr(VP.Width))
+        ' the zoom limits follow the extents taken last: those of the whole drawing from here on
+        ExecuteVBScript("View_ZoomExtents")
+        Dim w As Single = VP.Width
+        ExecuteVBScript("View_ZoomIn 0,0")
+        Assert.True(VP.Width < w, w & " -> " & VP.Width)
+        w = VP.Width
+        ExecuteVBScript("View_ZoomOut 0,0")
+        Assert.True(VP.Width > w, w & " -> " & VP.Width)
+        Dim cx As Single = VP.CP.X
+        Assert.Empty(Run("View_Pan 5,0"))
+        Assert.NotEqual(cx, VP.CP.X)
+    End Sub
+
+    <Fact>
+    Public Sub MembersThatAnswerReadThisMachinesPathsDiskAndVariables()
+        Dim f = App.Main
+        Dim snc As New ClsVBScriptInterface
+        Dim p = App.TempFile("part.snc")
+        Assert.Equal(Path.GetDirectoryName(p), snc.File_GetPath(p))
+        Assert.Equal("part.snc", snc.File_GetName(p))
+        Assert.True(snc.HDDFreeSpace > 0)
+        ExecuteVBScript("SV_ScriptTestMixed = 7")
+        Assert.Equal("7", snc.SaveVar("ScriptTestMixed"))
+        DeleteSavedVariable("ScriptTestMixed")
+    End Sub
+
+    <Fact>
+    Public Sub NCMembersRunTheNCProgramWindowsMenu()
+        App.NewDrawing()
+        Dim ed = SketchNC.My.MyProject.Forms.FrmEdit
+        ShowForm(ed)
+        Assert.Empty(Run("Draw_Line 0,0,4,2" & vbCrLf & "NC_GCodeConvertAll"))
+        Assert.Contains("X4", ed.rtPgm.Text)
+        Assert.Empty(Run("NC_FileNew"))
+        Assert.Equal("", ed.rtPgm.Text)
     End Sub
 
     <Fact>
@@ -104,6 +157,34 @@ Public Class ScriptTests
         Assert.True(CMDActive)
         Assert.Equal(cmdType.CMD_SHIFT, ActiveCommand)
         TerminateCommand(True)
+    End Sub
+
+    <Fact>
+    Public Sub TimersWindowStartsAndStopsTheClickedTimer()
+        Dim f = App.Main
+        Dim ed = SketchNC.My.MyProject.Forms.FrmScriptEditor
+        ed.Show()
+        ed.MnuScriptTimers.PerformClick()
+        Dim w = SketchNC.My.MyProject.Forms.frmScriptTimers
+        ' a click on the line of Timer 03, which takes the focus
+        w.rtTimers.Focus()
+        Dim pt As Point = w.rtTimers.GetPositionFromCharIndex(w.rtTimers.GetFirstCharIndexFromLine(2)) + New Size(5, 3)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0)
+        For Each m In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
+            GetType(Control).GetMethod(m, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(w.rtTimers, {e})
+        Next
+        w.tbStart.PerformClick()
+        Dim sw = Stopwatch.StartNew()
+        Do While sw.ElapsedMilliseconds < 500
+            Application.DoEvents()
+        Loop
+        Assert.True(MyTimerIsRunning(3))
+        Assert.NotEqual("Timer 03 =     0.000", w.rtTimers.Lines(2))
+        w.tbStop.PerformClick()
+        Application.DoEvents()
+        Assert.False(MyTimerIsRunning(3))
+        Assert.True(w.Visible And f.Visible)
+        w.Close()
     End Sub
 
 End Class
