@@ -2,7 +2,8 @@
 ' no package serves it here). Only the members that modScripting.ExecuteVBScript uses are here.
 ' Execute runs the statements that call or set a member of an added host object:
 '     SNC.Name arg, ...      SNC.Name(arg, ...)      SNC.Name(arg, ...) = value
-' where each arg and value is a number or string literal ("" inside a string is one quote).
+' where each arg and value is a number or string literal ("" inside a string is one quote), or a
+' member of a host object read with such arguments (SNC.Name or SNC.Name(arg, ...)).
 ' Blank lines are skipped. Any other statement raises a ScriptEngineException naming its line; the
 ' whole script is checked first, so a script with such a line runs none of it.
 Namespace Global.Microsoft.ClearScript
@@ -73,7 +74,7 @@ Namespace Global.Microsoft.ClearScript.Windows
                 ' SNC.Name(arg, ...) = value: the value goes last, as CallByName takes it
                 If s(ptr) <> "="c Then Throw New ScriptEngineException("Expected end of statement: " & s, iLine)
                 ptr += 1
-                args.Add(ReadLiteral(s, ptr, iLine))
+                args.Add(ReadValue(s, ptr, iLine))
                 SkipSpaces(s, ptr)
                 If ptr < s.Length Then Throw New ScriptEngineException("Expected end of statement: " & s, iLine)
                 callKind = CallType.Let
@@ -81,7 +82,7 @@ Namespace Global.Microsoft.ClearScript.Windows
 
             If Not bRun Then Exit Sub
             Try
-                CallByName(hostObjects(sHost), sMember, callKind, args.ToArray)
+                CallByName(hostObjects(sHost), sMember, callKind, Evaluate(args))
             Catch ex As Exception
                 Throw New ScriptEngineException(sHost & "." & sMember & ": " & ex.Message, iLine)
             End Try
@@ -90,7 +91,7 @@ Namespace Global.Microsoft.ClearScript.Windows
         ' Reads literals separated by commas up to the closing character (or the end of the line).
         Private Sub ReadArguments(ByVal s As String, ByRef ptr As Integer, ByVal args As List(Of Object), ByVal closeChr As Char, ByVal iLine As Integer)
             Do
-                args.Add(ReadLiteral(s, ptr, iLine))
+                args.Add(ReadValue(s, ptr, iLine))
                 SkipSpaces(s, ptr)
                 If ptr >= s.Length Then
                     If closeChr = Nothing Then Exit Sub
@@ -101,6 +102,31 @@ Namespace Global.Microsoft.ClearScript.Windows
                 ptr += 1
             Loop
         End Sub
+
+        ' A literal, or a host member read (SNC.Name or SNC.Name(arg, ...)), which is kept as a
+        ' function and read when the statement runs.
+        Private Function ReadValue(ByVal s As String, ByRef ptr As Integer, ByVal iLine As Integer) As Object
+            SkipSpaces(s, ptr)
+            Dim p As Integer = ptr
+            Dim sHost As String = ReadName(s, p)
+            If Not hostObjects.ContainsKey(sHost) OrElse p >= s.Length OrElse s(p) <> "."c Then Return ReadLiteral(s, ptr, iLine)
+            p += 1
+            Dim sMember As String = ReadName(s, p)
+            Dim args As New List(Of Object)
+            SkipSpaces(s, p)
+            If p < s.Length AndAlso s(p) = "("c Then
+                p += 1
+                SkipSpaces(s, p)
+                If p >= s.Length OrElse s(p) <> ")"c Then ReadArguments(s, p, args, ")"c, iLine)
+                p += 1
+            End If
+            ptr = p
+            Return New Func(Of Object)(Function() CallByName(hostObjects(sHost), sMember, CallType.Get, Evaluate(args)))
+        End Function
+
+        Private Function Evaluate(ByVal args As List(Of Object)) As Object()
+            Return args.Select(Function(a) If(TypeOf a Is Func(Of Object), DirectCast(a, Func(Of Object))(), a)).ToArray
+        End Function
 
         ' A string literal ("" is one quote) or a number; whole numbers pass as Integer.
         Private Function ReadLiteral(ByVal s As String, ByRef ptr As Integer, ByVal iLine As Integer) As Object

@@ -129,14 +129,15 @@ Public Class ScriptTests
     <Fact>
     Public Sub MembersThatAnswerReadThisMachinesPathsDiskAndVariables()
         Dim f = App.Main
-        Dim snc As New ClsVBScriptInterface
         Dim p = App.TempFile("part.snc")
-        Assert.Equal(Path.GetDirectoryName(p), snc.File_GetPath(p))
-        Assert.Equal("part.snc", snc.File_GetName(p))
-        Assert.True(snc.HDDFreeSpace > 0)
-        ExecuteVBScript("SV_ScriptTestMixed = 7")
-        Assert.Equal("7", snc.SaveVar("ScriptTestMixed"))
-        DeleteSavedVariable("ScriptTestMixed")
+        ExecuteVBScript("SV_ScriptTestMixed = File_GetPath(""" & p & """)" & vbCrLf & "SV_ScriptTestName = File_GetName(""" & p & """)" & vbCrLf &
+                        "SV_ScriptTestFree = HDDFreeSpace" & vbCrLf & "SV_ScriptTestCopy = SaveVar(""ScriptTestMixed"")")
+        Assert.Equal(Path.GetDirectoryName(p), GetSetting("SketchNC.v1", "Script Variables", "ScriptTestCopy", ""))
+        Assert.Equal("part.snc", GetSetting("SketchNC.v1", "Script Variables", "ScriptTestName", ""))
+        Assert.True(CDbl(GetSetting("SketchNC.v1", "Script Variables", "ScriptTestFree", "0")) > 0)
+        For Each v In {"ScriptTestMixed", "ScriptTestName", "ScriptTestFree", "ScriptTestCopy"}
+            DeleteSavedVariable(v)
+        Next
     End Sub
 
     <Fact>
