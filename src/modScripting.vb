@@ -651,7 +651,7 @@ Module modScripting
         sOut = sOut & "View_ZoomSelected|"
         sOut = sOut & "View_ZoomIn|"
         sOut = sOut & "View_ZoomOut|"
-        sOut = sOut & "View_ZoomPan|"
+        sOut = sOut & "View_Pan|"
         sOut = sOut & "NC_FileNew|"
         sOut = sOut & "NC_FileSave|"
         sOut = sOut & "NC_FileSaveAs|"
