@@ -56,13 +56,8 @@ Namespace Global.Microsoft.ClearScript.Windows
             sMember = ReadName(s, ptr)
             If sMember = "" Then Throw New ScriptEngineException("Expected a member name: " & s, iLine)
 
-            SkipSpaces(s, ptr)
-            If ptr < s.Length AndAlso s(ptr) = "("c Then
+            If ReadBracketedArguments(s, ptr, args, iLine) Then
                 ' SNC.Name(arg, ...)
-                ptr += 1
-                SkipSpaces(s, ptr)
-                If ptr >= s.Length OrElse s(ptr) <> ")"c Then ReadArguments(s, ptr, args, ")"c, iLine)
-                ptr += 1
                 SkipSpaces(s, ptr)
             ElseIf ptr < s.Length AndAlso s(ptr) <> "="c Then
                 ' SNC.Name arg, ...
@@ -103,6 +98,17 @@ Namespace Global.Microsoft.ClearScript.Windows
             Loop
         End Sub
 
+        ' Reads "(arg, ...)" when the text at ptr (after spaces) opens one, and tells whether it did.
+        Private Function ReadBracketedArguments(ByVal s As String, ByRef ptr As Integer, ByVal args As List(Of Object), ByVal iLine As Integer) As Boolean
+            SkipSpaces(s, ptr)
+            If ptr >= s.Length OrElse s(ptr) <> "("c Then Return False
+            ptr += 1
+            SkipSpaces(s, ptr)
+            If ptr >= s.Length OrElse s(ptr) <> ")"c Then ReadArguments(s, ptr, args, ")"c, iLine)
+            ptr += 1
+            Return True
+        End Function
+
         ' A literal, or a host member read (SNC.Name or SNC.Name(arg, ...)), which is kept as a
         ' function and read when the statement runs.
         Private Function ReadValue(ByVal s As String, ByRef ptr As Integer, ByVal iLine As Integer) As Object
@@ -113,13 +119,7 @@ Namespace Global.Microsoft.ClearScript.Windows
             p += 1
             Dim sMember As String = ReadName(s, p)
             Dim args As New List(Of Object)
-            SkipSpaces(s, p)
-            If p < s.Length AndAlso s(p) = "("c Then
-                p += 1
-                SkipSpaces(s, p)
-                If p >= s.Length OrElse s(p) <> ")"c Then ReadArguments(s, p, args, ")"c, iLine)
-                p += 1
-            End If
+            ReadBracketedArguments(s, p, args, iLine)
             ptr = p
             Return New Func(Of Object)(Function() CallByName(hostObjects(sHost), sMember, CallType.Get, Evaluate(args)))
         End Function
