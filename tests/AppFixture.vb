@@ -42,6 +42,24 @@ Public Module App
         ActiveLayer = 0
     End Sub
 
+    ''' <summary>Runs job while a timer closes each modal box it shows; returns their titles.</summary>
+    Public Function Boxes(job As Action) As List(Of String)
+        Dim shown As New List(Of String)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList
+                                   If frm.Modal Then shown.Add(frm.Text) : frm.Close()
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            job()
+        Finally
+            t.Dispose()
+        End Try
+        Return shown
+    End Function
+
     ''' <summary>A file in a fresh temporary folder.</summary>
     Public Function TempFile(name As String) As String
         Dim d As String = Path.Combine(Path.GetTempPath(), "snc-tests-" & Guid.NewGuid().ToString("N"))

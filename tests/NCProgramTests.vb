@@ -35,24 +35,6 @@ Public Class NCProgramTests
         Typed("7,1", "R1")
     End Sub
 
-    ''' <summary>Runs job while a timer closes each modal box it shows; returns their titles.</summary>
-    Private Shared Function Boxes(job As Action) As List(Of String)
-        Dim shown As New List(Of String)
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList
-                                   If frm.Modal Then shown.Add(frm.Text) : frm.Close()
-                               Next
-                           End Sub
-        t.Start()
-        Try
-            job()
-        Finally
-            t.Dispose()
-        End Try
-        Return shown
-    End Function
-
     Private Shared Function Lines() As String()
         Return Ed.rtPgm.Text.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
     End Function

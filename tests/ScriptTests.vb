@@ -55,19 +55,9 @@ Public Class ScriptTests
         DeleteSavedVariable("ScriptTestPath")
     End Sub
 
-    ''' <summary>Runs script as ExecuteVBScript does; returns the titles of the message boxes it showed, each closed as soon as it shows.</summary>
+    ''' <summary>Runs script as ExecuteVBScript does; returns the titles of the message boxes it showed.</summary>
     Private Shared Function Run(script As String) As List(Of String)
-        Dim shown As New List(Of String)
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList
-                                   If frm.Modal Then shown.Add(frm.Text) : frm.Close()
-                               Next
-                           End Sub
-        t.Start()
-        ExecuteVBScript(script)
-        t.Dispose()
-        Return shown
+        Return Boxes(Sub() ExecuteVBScript(script))
     End Function
 
     <Fact>
