@@ -133,26 +133,25 @@ Module modUndoRedo
         If UndoTablePointer = 0 Then Exit Sub
         'Restore the data from the Undo register
         'Find the last drawing data change recorded in the Undo stack
-        ptr = UndoTablePointer
         ' Unchanged entries hold placeholders, so walk back to the nearest entry that stored a
         ' drawing; if none is found gFile is left as is.
-        Do
-            If UndoObjects(ptr).DrawingDataChanged Then
-                gFile = UndoObjects(ptr).gFile.Clone
-                Exit Do
-            End If
-            ptr -= 1
-        Loop While ptr > 0
+        ptr = StoredEntry(UndoTablePointer, False)
+        If ptr > 0 Then gFile = UndoObjects(ptr).gFile.Clone
         'Find the last layers data change recorded in the Undo stack
-        ptr = UndoTablePointer
-        Do
-            If UndoObjects(ptr).LayerDataChanged Then
-                DXFLayers = UndoObjects(ptr).DXFLayers.Clone
-                Exit Do
-            End If
-            ptr -= 1
-        Loop While ptr > 0
+        ptr = StoredEntry(UndoTablePointer, True)
+        If ptr > 0 Then DXFLayers = UndoObjects(ptr).DXFLayers.Clone
     End Sub
+
+    ''' <summary>
+    ''' The nearest entry at or below ptr that stored layers (bLayers) or a drawing, or 0 when none
+    ''' did; the entries between hold placeholders.
+    ''' </summary>
+    Private Function StoredEntry(ptr As Integer, bLayers As Boolean) As Integer
+        Do While ptr > 0 AndAlso Not If(bLayers, UndoObjects(ptr).LayerDataChanged, UndoObjects(ptr).DrawingDataChanged)
+            ptr -= 1
+        Loop
+        Return ptr
+    End Function
 
     Public Sub DoRedo()
         If UndoTablePointer = UBound(UndoObjects) Then Exit Sub
@@ -178,11 +177,7 @@ Module modUndoRedo
 
         ' Compares against the nearest entry that stored layers (the others hold placeholders, as
         ' DoUndo walks back past); the result is kept in bLayersChanged for the next push.
-        Dim iTop As Integer = UndoTablePointer
-        Do While iTop > 1 AndAlso Not UndoObjects(iTop).LayerDataChanged
-            iTop -= 1
-        Loop
-        With UndoObjects(iTop)
+        With UndoObjects(Math.Max(StoredEntry(UndoTablePointer, True), 1))
             'Check whether DXFLayers arrays are the same
             If UBound(DXFLayers) <> UBound(.DXFLayers) Then
                 bLayersChanged = True
@@ -224,11 +219,7 @@ Module modUndoRedo
         End If
 
         ' Compares against the nearest entry that stored a drawing, as DoUndo walks back.
-        Dim iTop As Integer = UndoTablePointer
-        Do While iTop > 1 AndAlso Not UndoObjects(iTop).DrawingDataChanged
-            iTop -= 1
-        Loop
-        With UndoObjects(iTop)
+        With UndoObjects(Math.Max(StoredEntry(UndoTablePointer, False), 1))
             'Check if existing entity arrays are the same size
             If UBound(gFile) <> UBound(.gFile) Then
                 bDrawingChanged = True
