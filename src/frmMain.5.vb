@@ -753,14 +753,24 @@ ErrHandler:
 
     Private Sub Sensor_Input() Handles Sensor.SensorInput
 
-        Dim bakText, vText As String
-
         ' process sensor command
         SensorCheck()
         DrawViewport(VP, Pic1, Nothing)
 
-        bakText = RegionalFormat(VP.CP.X, "###0.0000")
-        vText = RegionalFormat(VP.CP.Y, "###0.0000")
+        ShowPosition(VP.CP.X, VP.CP.Y)
+
+        sBar.Refresh()
+
+    End Sub
+
+    ''' <summary>
+    ''' Shows a drawing position in the status bar.
+    ''' </summary>
+    Private Sub ShowPosition(X As Double, Y As Double)
+        Dim bakText, vText As String
+
+        bakText = RegionalFormat(X, "###0.0000")
+        vText = RegionalFormat(Y, "###0.0000")
 
         ' The Y value is left-padded to 10 characters. For example, "12.5000" (7 characters) gets
         ' 3 spaces.
@@ -769,9 +779,6 @@ ErrHandler:
         Else
             sbarPos.Text = bakText & ", " & Space(10 - vText.Length) & vText
         End If
-
-        sBar.Refresh()
-
     End Sub
 
     Public Sub SensorCheck()

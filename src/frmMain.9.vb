@@ -83,17 +83,10 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub Pic1_MouseMove(sender As Object, e As MouseEventArgs) Handles Pic1.MouseMove
         Dim LClick, MClick, RClick, KeyShift, KeyCtrl, KeyAlt As Boolean
-        Dim xText, yText As String
         MouseCurrentPixelX = e.X
         MouseCurrentPixelY = e.Y
         GetDrawingPos(e.X, e.Y, MouseCurrentX, MouseCurrentY)
-        xText = RegionalFormat(MouseCurrentX, "###0.0000")
-        yText = RegionalFormat(MouseCurrentY, "###0.0000")
-        If yText.Length > 10 Then
-            sbarPos.Text = xText & ", " & yText
-        Else
-            sbarPos.Text = xText & ", " & Space(10 - yText.Length) & yText
-        End If
+        ShowPosition(MouseCurrentX, MouseCurrentY)
         DrawCommandPreview(e.X, e.Y, ButtonStates(e, LClick, MClick, RClick), KeyStates(KeyShift, KeyCtrl, KeyAlt))
     End Sub
 
