@@ -45,15 +45,10 @@ Namespace Global.Microsoft.ClearScript.Windows
 
         Private Sub RunStatement(ByVal s As String, ByVal iLine As Integer, ByVal bRun As Boolean)
             Dim ptr As Integer = 0
-            Dim sHost As String = ReadName(s, ptr)
-            Dim sMember As String
+            Dim sHost As String = "", sMember As String = ""
             Dim args As New List(Of Object)
 
-            If Not hostObjects.ContainsKey(sHost) OrElse ptr >= s.Length OrElse s(ptr) <> "."c Then
-                Throw New ScriptEngineException("Statement not supported: " & s, iLine)
-            End If
-            ptr += 1
-            sMember = ReadName(s, ptr)
+            If Not ReadMember(s, ptr, sHost, sMember) Then Throw New ScriptEngineException("Statement not supported: " & s, iLine)
             If sMember = "" Then Throw New ScriptEngineException("Expected a member name: " & s, iLine)
 
             If ReadBracketedArguments(s, ptr, args, iLine) Then
@@ -112,16 +107,24 @@ Namespace Global.Microsoft.ClearScript.Windows
         ' A literal, or a host member read (SNC.Name or SNC.Name(arg, ...)), which is kept as a
         ' function and read when the statement runs.
         Private Function ReadValue(ByVal s As String, ByRef ptr As Integer, ByVal iLine As Integer) As Object
-            SkipSpaces(s, ptr)
-            Dim p As Integer = ptr
-            Dim sHost As String = ReadName(s, p)
-            If Not hostObjects.ContainsKey(sHost) OrElse p >= s.Length OrElse s(p) <> "."c Then Return ReadLiteral(s, ptr, iLine)
-            p += 1
-            Dim sMember As String = ReadName(s, p)
+            Dim sHost As String = "", sMember As String = ""
             Dim args As New List(Of Object)
-            ReadBracketedArguments(s, p, args, iLine)
-            ptr = p
+            SkipSpaces(s, ptr)
+            If Not ReadMember(s, ptr, sHost, sMember) Then Return ReadLiteral(s, ptr, iLine)
+            ReadBracketedArguments(s, ptr, args, iLine)
             Return New Func(Of Object)(Function() CallByName(hostObjects(sHost), sMember, CallType.Get, Evaluate(args)))
+        End Function
+
+        ' Reads "Host.Member" when the text at ptr names an added host object, and tells whether it
+        ' did; ptr moves only then.
+        Private Function ReadMember(ByVal s As String, ByRef ptr As Integer, ByRef sHost As String, ByRef sMember As String) As Boolean
+            Dim p As Integer = ptr
+            sHost = ReadName(s, p)
+            If Not hostObjects.ContainsKey(sHost) OrElse p >= s.Length OrElse s(p) <> "."c Then Return False
+            p += 1
+            sMember = ReadName(s, p)
+            ptr = p
+            Return True
         End Function
 
         Private Function Evaluate(ByVal args As List(Of Object)) As Object()
