@@ -39,10 +39,6 @@ Public Class DialogTests
         Assert.True(answered, dlg.Name & " was not shown")
     End Sub
 
-    Private Shared Sub Ln(x1 As Double, y1 As Double, x2 As Double, y2 As Double)
-        AddEntity(New GeometryEntity(entType.Feed, New dPoint(x1, y1), New dPoint(x2, y2)))
-    End Sub
-
     Private Shared Function SelectedIndexes() As String
         Dim s As String = ""
         For i = 1 To UBound(gFile)
@@ -55,7 +51,7 @@ Public Class DialogTests
     Public Sub SelectByIndexSelectsTheEntityTypedInTheInputBox()
         Dim f = App.Main
         App.NewDrawing()
-        Ln(0, 0, 1, 0) : Ln(0, 1, 1, 1) : Ln(0, 2, 1, 2)
+        AddLine(0, 0, 1, 0) : AddLine(0, 1, 1, 1) : AddLine(0, 2, 1, 2)
         Dim box = Forms.frmInputBox
         Dim prompt As String = ""
         Answer(box, Sub()
@@ -72,7 +68,7 @@ Public Class DialogTests
     Public Sub SelectByIndexChangesNothingOnCancelOrEmptyInput()
         Dim f = App.Main
         App.NewDrawing()
-        Ln(0, 0, 1, 0) : Ln(0, 1, 1, 1) : Ln(0, 2, 1, 2)
+        AddLine(0, 0, 1, 0) : AddLine(0, 1, 1, 1) : AddLine(0, 2, 1, 2)
         Dim box = Forms.frmInputBox
         Answer(box, Sub()
                         box.txtInput.Text = "3"
@@ -92,7 +88,7 @@ Public Class DialogTests
     Public Sub MessageBoxCancelStopsVCarveOfSelfIntersectingGeometry()
         Dim f = App.Main
         App.NewDrawing()
-        Ln(0, 0, 10, 5) : Ln(0, 5, 10, 0)
+        AddLine(0, 0, 10, 5) : AddLine(0, 5, 10, 0)
         SelectAll(gFile)
         f.MnuDrawVCarveToolpath.PerformClick()
         Dim box = Forms.frmMsgBox
@@ -110,7 +106,7 @@ Public Class DialogTests
 
     ''' <summary>Clicks the Layers window's colour swatch, which opens the colour picker.</summary>
     Private Shared Sub ClickLayerColor()
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Forms.frmLayers.lblLayerColor, {EventArgs.Empty})
+        Raise(Forms.frmLayers.lblLayerColor, "OnClick", EventArgs.Empty)
     End Sub
 
     <Fact>
@@ -160,7 +156,7 @@ Public Class DialogTests
                            Dim swatches As Integer = picker.gbSavedColors.Controls.Count
                            Dim swatch As Control = picker.gbSavedColors.Controls.Cast(Of Control).Single(Function(c) c.BackColor.ToArgb = saved.ToArgb)
                            picker.txtR.Text = "200"
-                           GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(swatch, {EventArgs.Empty})
+                           Raise(swatch, "OnClick", EventArgs.Empty)
                            picker.btnRemove.PerformClick()
                            Assert.Equal(swatches - 1, picker.gbSavedColors.Controls.Count)
                            picker.btnOk.PerformClick()
@@ -172,7 +168,7 @@ Public Class DialogTests
     Public Sub PopupShowsTheNewMessageEachTime()
         Dim f = App.Main
         App.NewDrawing()
-        Ln(0, 0, 10, 0)
+        AddLine(0, 0, 10, 0)
         AddEntity(New GeometryEntity(entType.Point, New dPoint(20, 0), New dPoint(20, 0)))
         f.MnuDrawPocketToolpath.PerformClick()
         Dim popup = Forms.frmPopupMsg

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Edit, Tools, Translate and toolpath commands, started from their menu items and toolbar buttons
 ''' and given their picks and values through the command line (x,y points and option letters) or
@@ -19,13 +17,9 @@ Public Class EditCommandTests
         PushToUndoStack(cmdType.CMD_NONE)
     End Sub
 
-    Private Shared Sub Ln(x1 As Double, y1 As Double, x2 As Double, y2 As Double)
-        AddEntity(New GeometryEntity(entType.Feed, New dPoint(x1, y1), New dPoint(x2, y2)))
-    End Sub
-
     ''' <summary>A closed counter-clockwise square chain of four lines.</summary>
     Private Shared Sub Square(x As Double, y As Double, s As Double)
-        Ln(x, y, x + s, y) : Ln(x + s, y, x + s, y + s) : Ln(x + s, y + s, x, y + s) : Ln(x, y + s, x, y)
+        AddLine(x, y, x + s, y) : AddLine(x + s, y, x + s, y + s) : AddLine(x + s, y + s, x, y + s) : AddLine(x, y + s, x, y)
     End Sub
 
     Private Shared Sub Circle(x As Double, y As Double, r As Double)
@@ -36,7 +30,7 @@ Public Class EditCommandTests
     Private Shared Sub Typed(s As String)
         Dim f = App.Main
         f.txtCMD.Text = Left(f.txtCMD.Text, CMDLength) & s
-        GetType(Control).GetMethod("OnKeyPress", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.txtCMD, {New KeyPressEventArgs(ChrW(13))})
+        Raise(f.txtCMD, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
     End Sub
 
     Private Shared Function Selected() As GeometryEntity()
@@ -83,7 +77,7 @@ Public Class EditCommandTests
 
         ' the Cleanup button runs all five passes: join colinear, zero length, duplicates, chain, gaps
         Start()
-        Ln(0, 0, 5, 0) : Ln(5, 0, 10, 0) : Ln(3, 3, 3, 3) : Ln(10, 10, 10, 0) : Ln(10, 0, 10, 10) : Ln(10.001, 10, 0, 10)
+        AddLine(0, 0, 5, 0) : AddLine(5, 0, 10, 0) : AddLine(3, 3, 3, 3) : AddLine(10, 10, 10, 0) : AddLine(10, 0, 10, 10) : AddLine(10.001, 10, 0, 10)
         Baseline()
         f.tbToolsCleanup.PerformButtonClick()
         Assert.Equal(3, UBound(gFile))
@@ -104,7 +98,7 @@ Public Class EditCommandTests
     <Fact>
     Public Sub EditSelectionsPickChainsLayersProfilesIntersectionsAndColours()
         Dim f = Start()
-        Square(0, 0, 10) : Circle(5, 5, 2) : Ln(20, -5, 20, 5) : Ln(15, 0, 25, 0)
+        Square(0, 0, 10) : Circle(5, 5, 2) : AddLine(20, -5, 20, 5) : AddLine(15, 0, 25, 0)
         gFile(2).Color = 255
         Baseline()
 
@@ -157,7 +151,7 @@ Public Class EditCommandTests
     Public Sub ToolsChainBooleanSplitTrimJoinExtendAndCorners()
         Dim f = Start()
         ' chaining: lines out of order become one chain; reverse; unify; move start
-        Ln(0, 0, 10, 0) : Ln(10, 10, 0, 10) : Ln(10, 0, 10, 10) : Ln(0, 10, 0, 0)
+        AddLine(0, 0, 10, 0) : AddLine(10, 10, 0, 10) : AddLine(10, 0, 10, 10) : AddLine(0, 10, 0, 0)
         Baseline()
         SelectAll(gFile)
         f.MnuToolsChainSelected.PerformClick()
@@ -192,7 +186,7 @@ Public Class EditCommandTests
 
         ' split at a point, at the midpoint, and where entities cross; trim; join; extend by length
         Start()
-        Ln(0, 0, 10, 0) : Ln(5, -5, 5, 5)
+        AddLine(0, 0, 10, 0) : AddLine(5, -5, 5, 5)
         Baseline()
         f.MnuToolsSplitEntity.PerformClick()
         Typed("2,0")
@@ -211,7 +205,7 @@ Public Class EditCommandTests
         Assert.Contains("new entities", f.stMessage.Text)
 
         Start()
-        Ln(0, 0, 10, 0) : Ln(5, -5, 5, 5) : Ln(20, 0, 24, 0) : Ln(25, 1, 25, 10)
+        AddLine(0, 0, 10, 0) : AddLine(5, -5, 5, 5) : AddLine(20, 0, 24, 0) : AddLine(25, 1, 25, 10)
         Baseline()
         f.MnuToolsTrimEntity.PerformClick()
         Typed("5,-3")
@@ -236,7 +230,7 @@ Public Class EditCommandTests
         Dim undos = {cmdType.CMD_FILLET, cmdType.CMD_CHAMFER, cmdType.CMD_CREATE_DOGBONE}
         For i = 0 To 2
             Start()
-            Ln(0, 0, 10, 0) : Ln(10, 0, 10, 10)
+            AddLine(0, 0, 10, 0) : AddLine(10, 0, 10, 10)
             Baseline()
             corners(i).PerformClick()
             Typed("5,0")
@@ -278,7 +272,7 @@ Public Class EditCommandTests
         AssertPt(0, 10, gFile(UBound(gFile)).EndPt)
 
         Start()
-        Ln(0, 0, 10, 0) : Ln(10, 0, 10, 10)
+        AddLine(0, 0, 10, 0) : AddLine(10, 0, 10, 10)
         Baseline()
         f.tbToolsMovePoint.PerformClick()
         CMDClick(10, 0, 0, False)
@@ -334,7 +328,7 @@ Public Class EditCommandTests
 
         For Each t In {"Mirror", "Rotate", "Scale"}
             Start()
-            Ln(1, 0, 2, 0)
+            AddLine(1, 0, 2, 0)
             Baseline()
             SelectAll(gFile)
             Select Case t
@@ -435,7 +429,7 @@ Public Class EditCommandTests
     <Fact>
     Public Sub CommandsWithoutTheirSelectionOrPickSaySoAndChangeNothing()
         Dim f = Start()
-        Square(0, 0, 10) : Square(20, 0, 5) : Ln(40, 0, 50, 0)
+        Square(0, 0, 10) : Square(20, 0, 5) : AddLine(40, 0, 50, 0)
         Baseline()
         For Each it As ToolStripItem In {f.tbTranslateMove, f.tbTranslateCopy, f.tbTranslateRotate, f.tbTranslateScale}
             f.stMessage.Text = ""

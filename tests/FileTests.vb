@@ -228,7 +228,7 @@ Public Class FileTests
 
         Dim data As New DataObject(DataFormats.FileDrop, New String() {p})
         Dim args As New DragEventArgs(data, 0, 10, 10, DragDropEffects.Copy, DragDropEffects.Copy)
-        GetType(Form).GetMethod("OnDragDrop", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {args})
+        Raise(f, "OnDragDrop", args)
 
         Assert.Equal(3, UBound(gFile))
         Assert.Equal(p, ProjectName)

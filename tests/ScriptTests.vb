@@ -162,7 +162,7 @@ Public Class ScriptTests
         Dim pt As Point = w.rtTimers.GetPositionFromCharIndex(w.rtTimers.GetFirstCharIndexFromLine(2)) + New Size(5, 3)
         Dim e As New MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0)
         For Each m In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
-            GetType(Control).GetMethod(m, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(w.rtTimers, {e})
+            Raise(w.rtTimers, m, e)
         Next
         w.tbStart.PerformClick()
         Dim sw = Stopwatch.StartNew()
