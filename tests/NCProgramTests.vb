@@ -17,8 +17,6 @@ Public Class NCProgramTests
     ''' absolute three-axis output without block numbers, spaces or header.</summary>
     Private Shared Sub Fresh()
         DrawingArea.Fresh()
-        ReDim DXFLayers(0)
-        DXFLayers(0).Name = "Default" : DXFLayers(0).Enable = True : DXFLayers(0).GSettings = defLayer
         PosT = New POST_SETTINGS With {.Decimals = 4, .ThreeAxisOutput = True, .RapidAsG00 = True, .FastFeedRate = 100,
             .NumFirstBlock = 10, .NumBlockInc = 10, .NumMaxDigits = 4, .GHeader = "", .GFooter = "", .ToolChangeCode = "",
             .CutStartCode = "", .CutEndCode = ""}

@@ -12,9 +12,6 @@ Public Class WindowTests
     ''' <summary>Leaves an empty drawing with the one layer Default of a started program for the tests that follow.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         App.NewDrawing()
-        ReDim DXFLayers(0)
-        DXFLayers(0).Name = "Default" : DXFLayers(0).Enable = True : DXFLayers(0).GSettings = defLayer
-        ActiveLayer = 0
     End Sub
 
     Private Shared Function Forms() As SketchNC.My.MyProject.MyForms
