@@ -55,7 +55,7 @@ Public Class FrmObjectProperties
         gbEntity.Width = sWidth - gbEntity.Left
 
         '*** text ***
-        gbText.Visible = False
+        gbText.Width = gbEntity.Width
 
         '*** entity window ***
         sDeltaX = gbEntity.Width - txtStart.Left - 10
@@ -219,7 +219,7 @@ ERROR_HANDLER:
                 End Select
 
                 '*** entity layer ***
-                If .Layer > cmbLayer.Items.Count Then
+                If .Layer >= cmbLayer.Items.Count Then
                     cmbLayer.SelectedIndex = 0
                 Else
                     cmbLayer.SelectedIndex = .Layer
