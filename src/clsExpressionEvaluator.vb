@@ -192,10 +192,10 @@ EvalErr:
                             OpNo += 1
                         Else
                             Select Case ExpOp(OpNo - 1).Op
-                                ' After "[", MOD, AND, OR or XOR a sign also gets a zero operand
+                                ' After "[" a sign also gets a zero operand
                                 ' in front. GoTo fct_end then stores the sign as the operator in
                                 ' the next entry.
-                                Case 2, 34, 35, 43, 44
+                                Case 2
                                     ExpOp(OpNo).Op = 1
                                     ExpOp(OpNo).OpVal = 0.0#
                                     ExpOp(OpNo).OpLp = Lp
@@ -224,7 +224,7 @@ EvalErr:
                             OpNo += 1
                         Else
                             Select Case ExpOp(OpNo - 1).Op
-                                Case 2, 34, 35, 43, 44
+                                Case 2
                                     ExpOp(OpNo).Op = 1
                                     ExpOp(OpNo).OpVal = 0.0#
                                     ExpOp(OpNo).OpLp = Lp
