@@ -50,7 +50,7 @@ Public Class frmFind
         FLength = Len(FindText)
 
         ' "^M" is matched without regard to case, so "^m" also becomes a line break.
-        FindText = Replace(txtFind.Text, "^M", vbCrLf, , , vbTextCompare)
+        FindText = Replace(txtFind.Text, "^M", vbLf, , , vbTextCompare)
         If FindText = "" Then Exit Sub
 
         If chkWholeWord.Checked = True Then
@@ -163,11 +163,11 @@ Public Class frmFind
         TempRTB.Text = iRTB.Text
         FindText = txtFind.Text
         RepText = txtReplace.Text
-        ' InStr returns a position, so any "^M" in either text makes this True and sends the
-        ' replace through the RichTextBox's own Find rather than the string Replace.
-        BinaryFlag = InStr(1, FindText, "^M", vbTextCompare) Or InStr(1, RepText, "^M", vbTextCompare) Or WasCaseSensitive Or NoCaseMatch
+        ' InStr returns a position, so any "^M" in either text makes this True, as does Whole word,
+        ' which the string Replace cannot honour; the replace then goes through the RichTextBox's Find.
+        BinaryFlag = InStr(1, FindText, "^M", vbTextCompare) Or InStr(1, RepText, "^M", vbTextCompare) Or WasCaseSensitive Or NoCaseMatch Or chkWholeWord.Checked
 
-        FindText = Replace(FindText, "^M", vbCrLf, , , vbTextCompare)
+        FindText = Replace(FindText, "^M", vbLf, , , vbTextCompare)
         If FindText = "" Then Exit Sub
         RepText = Replace(RepText, "^M", vbCrLf, , , vbTextCompare)
 
@@ -190,8 +190,8 @@ Public Class frmFind
             End If
             If NewFind >= 0 Then
                 aCount = aCount + 1
-                If FLength > 0 Then
-                    LastFind = NewFind + FLength
+                If FindLen > 0 Then
+                    LastFind = NewFind + FindLen
                 Else
                     ' Advancing by one keeps Find from returning the same index forever.
                     LastFind = NewFind + 1
@@ -212,7 +212,7 @@ Public Class frmFind
                 End If
                 If NewFind >= 0 Then
                     rCount = rCount + 1
-                    If FLength > 0 Then
+                    If FindLen > 0 Then
                         ' Moving past the inserted text means the search resumes after the
                         ' replacement. For example, "X10" put in at 20 gives 23.
                         LastFind = NewFind + RepLen
@@ -246,6 +246,7 @@ Public Class frmFind
         Else
             iRTB.Text = TempRTB.Text
         End If
+        TempRTB.Dispose()
 
 
         ReplaceInProgress = False
