@@ -64,6 +64,7 @@ Public Class frmFontSelection
 
     Private Sub LbFonts_Click(sender As Object, e As EventArgs) Handles lbFonts.Click
 
+        If lbFonts.SelectedIndex < 0 Then Exit Sub
         CurCFG.DrawTextFontName = lbFonts.GetItemText(lbFonts.SelectedItem)
 
         ReDim ActiveText.gFile(0) ' Forget any shapes loaded for preview
