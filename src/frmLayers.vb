@@ -246,10 +246,13 @@ GTNError:                   'Errors brought here
     End Sub
 
     Private Sub BtnRenameLayer_Click(sender As Object, e As EventArgs) Handles btnRenameLayer.Click
-        Dim newName As String
+        Dim newName As String, i As Integer
 
         newName = InputBox("Enter the new name for layer """ & DXFLayers(ActiveLayer).Name & """", "SketchNC")
         If newName = "" Then Exit Sub
+        For i = 0 To UBound(DXFLayers)
+            If i <> ActiveLayer AndAlso UCase(DXFLayers(i).Name) = UCase(newName) Then Exit Sub
+        Next
         ActiveCommand = cmdType.CMD_LAYER_RENAME        'Change command to layer rename
         DXFLayers(ActiveLayer).Name = newName
         DisplayLayers()
@@ -298,6 +301,10 @@ GTNError:                   'Errors brought here
 
     Private Sub BtnPasteLayer_Click(sender As Object, e As EventArgs) Handles btnPasteLayer.Click
         If IsClipLayerEmpty = False Then DXFLayers(ActiveLayer).GSettings = ClipLayer
+        If DrawingChanged() Or LayersChanged() Then
+            PushToUndoStack(cmdType.CMD_LAYER_MODIFY)
+            frmMain.SetEditFlag(True)
+        End If
         DisplayLayers()
     End Sub
 
