@@ -326,10 +326,12 @@ TryClosingDB:
         UpdateInhibit = True
 
         ' The view bitmap is recreated at the new picture box size on every resize.
+        Dim oldViewBMP As Image = ViewBMP
         ViewBMP = New Bitmap(Pic1.Width, Pic1.Height)
 
         SetScale(VP, Pic1)
         DrawViewport(VP, Pic1, Nothing)
+        If oldViewBMP IsNot Nothing AndAlso oldViewBMP IsNot Pic1.Image AndAlso oldViewBMP IsNot savedBMP Then oldViewBMP.Dispose()
 
         SnapFormsToMain()
 
