@@ -364,12 +364,15 @@ Partial Public Class frmMain
         For i = 1 To 30
             ' Keys are numbered with two digits, so i = 7 reads "File07", from File01 to File30.
             Dim sFile As String = GetSetting("SketchNC.v1", "Recent Files", "File" & Format(i, "00"), "")
-            If Not IsNothing(sFile) Then
+            If sFile <> "" Then
                 RecentFiles(j) = sFile
                 j = j + 1
-            Else
-                RecentFiles(j) = ""
             End If
+        Next
+        ' The slots after the last file are emptied, not left Nothing: AddRecentFile and
+        ' RemoveRecentFile call ToUpper on every slot.
+        For i = j To 30
+            RecentFiles(i) = ""
         Next
         UpdateRecentFiles()
     End Sub
