@@ -639,8 +639,11 @@ ErrHandler:
         Exit Sub
 
 
-' Any error opening or running the script ends here with no message and no log entry.
+' Any error opening or running the script is logged and shown to the user.
 ErrHandler:
+        Dim errSt As String = "Error in frmMain::ExecuteScriptFile!  " & CStr(Err.Number) & ", " & Err.Description
+        AddToErrorLog(errSt)
+        MsgBox(errSt, MsgBoxStyle.Exclamation, "SketchNC")
 
     End Sub
 
@@ -803,10 +806,10 @@ ErrHandler:
 
         ' The viewport before this move is kept in savedVP.
         savedVP = VP
-        ' A pan offset is taken from the current centre and scaled by 0.1. For example, CP.X 100
-        ' and SX 20 give 8.
-        SX = (VP.CP.X - SX) * 0.1
-        SY = (VP.CP.Y - SY) * 0.1
+        ' A pan offset is taken from the device reading, negated and scaled by 0.1. For example,
+        ' SX 20 gives -2.
+        SX = -SX * 0.1
+        SY = -SY * 0.1
         VP = MoveViewport(VP, SX, SY)
 
         Dvalue = GetSensorValue(SPNConfig(5).Axis)
