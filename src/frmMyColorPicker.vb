@@ -258,7 +258,9 @@ Public Class FrmColorPicker
     Dim r As Integer, g As Integer, b As Integer
     Dim col As Color
     ' The swatches are rebuilt from the settings each time.
-    gbSavedColors.Controls.Clear()
+    Do While gbSavedColors.Controls.Count > 0
+      gbSavedColors.Controls(0).Dispose()
+    Loop
     Dim str As String
     Dim colors() As String = GetSavedColors(False)
     For i = 1 To UBound(colors)
@@ -331,6 +333,7 @@ Public Class FrmColorPicker
       LoadColorPalette(dlgOpen.FileName, True)
       ShowSavedColors()
     End If
+    dlgOpen.Dispose()
   End Sub
 
   Private Sub BtnSavePal_Click(sender As Object, e As EventArgs) _
@@ -345,6 +348,7 @@ Public Class FrmColorPicker
       .FileName = ""
     End With
     If (dlgSave.ShowDialog() = DialogResult.OK) Then SaveColorPalette(dlgSave.FileName)
+    dlgSave.Dispose()
   End Sub
 
 End Class
