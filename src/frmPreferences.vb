@@ -137,6 +137,8 @@ Public Class FrmPreferences
         chkRemoveColinear.Checked = PREFS.bRemoveColinear
 
         sldColinearTolerance.Value = CInt(PREFS.ColinearTolerance)
+        lblColinear.Text = "Colinear and cocircular entity joining tolerance" & vbCrLf & _
+                           "= " & RegionalFormat(PREFS.ColinearTolerance / 1000, "0.0000")
         txtMaxGapDistance.Text = RegionalFormat(PREFS.MaxGapDistance, vF)
 
         UpdateInhibit = False
@@ -278,7 +280,7 @@ Public Class FrmPreferences
 
         ' Clamped to 1..9999 minutes: "abc" or "0" gives 1, and "12000" gives 9999. CInt rounds
         ' half to even, so 2.5 gives 2.
-        i = CInt(Val(txtAutoSaveInterval.Text))
+        i = CInt(Math.Max(1, Math.Min(9999, Val(txtAutoSaveInterval.Text))))
         If i < 1 Then i = 1
         If i > 9999 Then i = 9999
 
@@ -778,6 +780,8 @@ ErrHand:
         Exit Sub
 
 ErrHand:
+
+        UpdateInhibit = False
 
         AddToErrorLog("Error in frmGCodeSettings::mnuFileImport_Click!  " & CStr(Err().Number) & ", " & Err().Description)
 
