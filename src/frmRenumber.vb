@@ -35,9 +35,9 @@ Public Class frmRenumber
             .Renumber_AllButBlank = optRenNoBlank.Checked
             .Renumber_Existing = optRenExisting.Checked
 
-            .Renumber_StartBlockNumber = CInt(txtStartBlock.Text)
-            .Renumber_IncBlockNumber = CInt(txtIncrement.Text)
-            .Renumber_BlockMaxDigits = CInt(txtMaxDigits.Text)
+            .Renumber_StartBlockNumber = ToIntOr(txtStartBlock.Text, .Renumber_StartBlockNumber)
+            .Renumber_IncBlockNumber = ToIntOr(txtIncrement.Text, .Renumber_IncBlockNumber)
+            .Renumber_BlockMaxDigits = ToIntOr(txtMaxDigits.Text, .Renumber_BlockMaxDigits)
             .Renumber_AddSpaces = chkAddSpc.Checked
         End With
     End Sub
@@ -67,4 +67,15 @@ Public Class frmRenumber
     Private Sub BtnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         Me.Close()
     End Sub
+
+    ''' <summary>
+    ''' Converts the text as CInt does, keeping the given value when the text is not a number.
+    ''' </summary>
+    Private Function ToIntOr(text As String, fallback As Integer) As Integer
+        Try
+            Return CInt(text)
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
+            Return fallback
+        End Try
+    End Function
 End Class
