@@ -86,6 +86,8 @@ Module modColorize
         ' as it takes much, much longer to do with the RTB object.
         ' Fortunately, it is pretty fast...
         tempRTF = Path.GetTempFileName()
+        tempRTF2 = ""
+        Try
         iRTB.SaveFile(tempRTF, RichTextBoxStreamType.PlainText)
 
         fileNum = FreeFile()
@@ -155,9 +157,12 @@ Module modColorize
         ' Read our rtf into the control
         iRTB.Rtf = File.ReadAllText(tempRTF2)
 
+        Finally
+        If fileNum > 0 Then FileClose(fileNum)
         ' Kill our temp rtf files.
         File.Delete(tempRTF)
-        File.Delete(tempRTF2)
+        If tempRTF2 <> "" Then File.Delete(tempRTF2)
+        End Try
 
         ' All done...
         frmMain.stMessage.Text = ""
@@ -190,7 +195,7 @@ Module modColorize
 
             If inParen Then
                 ' We are already in a comment, ignore all
-                tempStr = tempStr & Mid(ast, iCount, 1)
+                tempStr = tempStr & RtfChar(Mid(ast, iCount, 1))
                 iCount = iCount + 1
                 ' Everything up to and including ")" keeps the comment color and is not scanned
                 ' for keywords.
@@ -209,15 +214,19 @@ Module modColorize
                     ' match.
                     If InStr(1, "WHILE|ROUND|POPEN|PCLOS|DPRNT|BPRNT|SETVN", Mid(ss, iCount, 5), vbTextCompare) Then
                         tempStr = tempStr & "\cf29 " & Mid(ast, iCount, 5)
+                        prevColor = 29
                         iCount = iCount + 5
                     ElseIf InStr(1, "GOTO|THEN|ATAN|ACOS|ASIN|SQRT", Mid(ss, iCount, 4), vbTextCompare) Then
                         tempStr = tempStr & "\cf29 " & Mid(ast, iCount, 4)
+                        prevColor = 29
                         iCount = iCount + 4
                     ElseIf InStr(1, "END|XOR|MOD|AND|SIN|COS|TAN|ATN|SQR|ABS|BIN|BCD|RND|FIX|FUP|EXP", Mid(ss, iCount, 3), vbTextCompare) Then
                         tempStr = tempStr & "\cf29 " & Mid(ast, iCount, 3)
+                        prevColor = 29
                         iCount = iCount + 3
                     ElseIf InStr(1, "IF|DO|OR|LN|TH|WH", Mid(ss, iCount, 2), vbTextCompare) Then
                         tempStr = tempStr & "\cf29 " & Mid(ast, iCount, 2)
+                        prevColor = 29
                         iCount = iCount + 2
                     ElseIf InStr(1, "EQ|NE|LT|GT|LE|GE", Mid(ss, iCount, 2), vbTextCompare) Then
                         If iColor <> 28 Then
@@ -244,6 +253,7 @@ Module modColorize
                     If Not inParen Then
                         If tastChar = "(" Then
                             tempStr = tempStr & "\cf27 "
+                            prevColor = 27
                             inParen = True
                         ElseIf tastChar = ";" And tempStr = "" Then
                             'Set commented out line
@@ -271,7 +281,7 @@ Module modColorize
                         End If
                     End If
                     ' Every non-letter is copied after any color code written for it.
-                    tempStr = tempStr & Mid(ast, iCount, 1)
+                    tempStr = tempStr & RtfChar(Mid(ast, iCount, 1))
                     iCount = iCount + 1
                 End If
             End If
@@ -279,6 +289,11 @@ Module modColorize
 
         ColorizeLine = tempStr
 
+    End Function
+
+    Private Function RtfChar(ByVal ch As String) As String
+        If ch = "\" Or ch = "{" Or ch = "}" Then Return "\" & ch
+        Return ch
     End Function
 
     Public Sub SetFontColor(ByVal iRTB As RichTextBox, ByVal iColor As Long)
@@ -289,9 +304,9 @@ Module modColorize
         curStr = iRTB.Text
 
         ' Sanitize our text....
-        curStr = Replace(curStr, "{", "[")
-        curStr = Replace(curStr, "}", "]")
         curStr = Replace(curStr, "\", "\\")
+        curStr = Replace(curStr, "{", "\{")
+        curStr = Replace(curStr, "}", "\}")
 
         ' Write a basic RTF header...
         tempRTF = "{\rtf1\ansi\ansicpg1252\deff0\deflang1033"
