@@ -559,7 +559,7 @@ Module modCommands
     NPoints = 0
     NObjs = 0
     frmMain.Form_Resize()
-    MouseDragging = True
+    MouseDragging = False
     frmMain.Pic1.Cursor = Cursors.Default
     ' Leaves each scratch profile with a single element at index 0, so UBound is 0 and the next
     ' AddEntity(oFile, ...) call appends at index 1.
@@ -615,9 +615,9 @@ Module modCommands
     'Does not duplicate points already in the list
     'Checks to see if point is already in list
     Dim i As Integer
-    ' The search runs to UBound(rPts), which includes the spare slots added by the 100-slot
-    ' growth, not just the first rCnt entries.
-    For i = 1 To UBound(rPts)
+    ' The search runs over the first rCnt entries only, not the spare slots added by the 100-slot
+    ' growth.
+    For i = 1 To rCnt
       If rPts(i).thisPoint = iPt Then
         rPts(i).iCount += 1
         Exit Sub
