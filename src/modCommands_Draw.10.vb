@@ -15,7 +15,7 @@ Partial Module modCommands_Draw
         HLIndex = FindPickEntity(HLPoint)
         If (Shift And 4) Then
             'ALT key - reverse chain direction
-            If gFile(HLIndex).Selected Then
+            If HLIndex > 0 AndAlso gFile(HLIndex).Selected Then
                 Call ReverseChainDirection(gFile, HLIndex, False)
                 Call DrawViewport(VP, frmMain.Pic1, Nothing)
             End If
