@@ -58,7 +58,7 @@ Partial Module modCommands_Draw
             dy = cP.Y - PPoints(1).Y
             cP = New dPoint(PPoints(1).X + dx, PPoints(1).Y + dy, 0)
             'avoid zero length line
-            If PPoints(1) <> cP Then
+            If System.Math.Abs(dx) > 0.0# And System.Math.Abs(dy) > 0.0# Then
 
                 ' All four edges and the optional centre mark share one command group.
                 NewCommandGroup()
@@ -129,7 +129,9 @@ Partial Module modCommands_Draw
                     Dim dx As Single = TempLine1.EndPt.X
                     Dim dy As Single = TempLine1.EndPt.Y
                     ' NoSnap is True so the typed length is not moved by grid or entity snapping.
-                    CMD_Rectangle3Pt_Click(dx, dy, 0, True)
+                    If Length <> 0 Then
+                        CMD_Rectangle3Pt_Click(dx, dy, 0, True)
+                    End If
                 End If
             End If
         End If
@@ -187,7 +189,7 @@ Partial Module modCommands_Draw
                 End If
             End If
             'avoid zero length line
-            If PPoints(1) <> cP Then
+            If cP.DistanceTo(PointPerp(New GeometryEntity(entType.Feed, PPoints(1), PPoints(2), Nothing, 0, CommandGroup, -1), cP)) > 0.0# Then
 
                 NewCommandGroup()
 
