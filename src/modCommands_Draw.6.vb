@@ -398,7 +398,7 @@ Partial Module modCommands_Draw
             End If
 
             'User might have selected the mark center option during this command
-            If CurCFG.MarkCenter Then
+            If CurCFG.MarkCenter AndAlso PPoints(1) <> tPoint Then
                 MarkPoint(tArc.Center)
             End If
 
