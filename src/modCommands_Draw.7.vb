@@ -463,12 +463,16 @@ Partial Module modCommands_Draw
             CMDMessage()
         End If
 
+        ' A radius or diameter needs the center point first
+        If NPoints = 0 Then Exit Sub
+
         ' Detect Diameter input
         If Left(cmdStr, 1) = "D" Then
 
             If Len(cmdStr) <= 1 Then Exit Sub
             ' The typed value is a diameter, so D20 gives radius 10.
             Rad = Val(Mid(cmdStr, 2)) / 2
+            If Rad <= 0 Then Exit Sub
 
             myArc.Center = PPoints(1)
             ' A full circle is stored as a CW arc whose start and end are the same point, at angle
@@ -500,6 +504,7 @@ Partial Module modCommands_Draw
 
             If Len(cmdStr) <= 1 Then Exit Sub
             Rad = Val(Mid(cmdStr, 2))
+            If Rad <= 0 Then Exit Sub
 
             myArc.Center = PPoints(1)
             myArc.StartPt = New dPoint(myArc.Center.X + Rad, myArc.Center.Y, 0)
