@@ -511,12 +511,12 @@ Module modCommands_Translate
         myDebugString = CStr(X) & CStr(Y) & CStr(Shift) & CStr(NoSnap)
         cP = New dPoint(X, Y, 0)
         If NPoints = 0 Then
-            ' The first pick is refused when the raw Y is within 0.5 of zero, which keeps the
-            ' divisor of the shear factor away from zero before snapping.
-            If Math.Abs(Y) < 0.5 Then Exit Sub
+            ' The first pick is refused when the snapped Y is within 0.5 of zero, which keeps the
+            ' divisor of the shear factor away from zero.
             If Not NoSnap Then
                 If Not SnapToEntity(cP.X, cP.Y) Then SnapToGrid(cP.X, cP.Y)
             End If
+            If Math.Abs(cP.Y) < 0.5 Then Exit Sub
             SetPickPoint(1, cP)
             CMDMessage()
         ElseIf NPoints = 1 Then
