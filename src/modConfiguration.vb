@@ -730,7 +730,7 @@ Module modConfiguration
             If lData <> "" Then .StraightSlotEndRadius = Val(lData)
             'circular Slot
             lData = GetSetting("SketchNC.v1", lCapt, "Circular Slot_Base radius", "")
-            If lData <> "" Then .CircularSlotWidth = Val(lData)
+            If lData <> "" Then .CircularSlotBaseRadius = Val(lData)
             lData = GetSetting("SketchNC.v1", lCapt, "Circular Slot_Slot width", "")
             If lData <> "" Then .CircularSlotWidth = Val(lData)
             lData = GetSetting("SketchNC.v1", lCapt, "Circular Slot_Slot end type", "")
@@ -1057,7 +1057,7 @@ Module modConfiguration
             SaveSetting("SketchNC.v1", lCapt, "Straight Slot_Slot end ref point", CStr(.StraightSlotEndRefPoint))
             SaveSetting("SketchNC.v1", lCapt, "Straight Slot_Slot end radius", CStr(.StraightSlotEndRadius))
             'circular Slot
-            SaveSetting("SketchNC.v1", lCapt, "Circular Slot_Base radius", CStr(.CircularSlotWidth))
+            SaveSetting("SketchNC.v1", lCapt, "Circular Slot_Base radius", CStr(.CircularSlotBaseRadius))
             SaveSetting("SketchNC.v1", lCapt, "Circular Slot_Slot width", CStr(.CircularSlotWidth))
             SaveSetting("SketchNC.v1", lCapt, "Circular Slot_Slot end type", CStr(.CircularSlotEndType))
             SaveSetting("SketchNC.v1", lCapt, "Circular Slot_Slot end ref point", CStr(.CircularSlotEndRefPoint))
