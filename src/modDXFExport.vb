@@ -35,7 +35,7 @@ Module modDXFExport
         PrintLine(nF, "LAYER")
         ' Group 70 gives the table's entry count.
         PrintLine(nF, "70")
-        PrintLine(nF, "0")
+        PrintLine(nF, "1")
         PrintLine(nF, "0")
         'create a single layer here
         PrintLine(nF, "LAYER")
@@ -212,7 +212,7 @@ Module modDXFExport
         ' The success message is set only on this path, never after an error.
         frmMain.SetStatusBarMessage("DXF file writing was successful")
 
-        Return File.ReadAllText(sTmpFileName)
+        Return ReadAndDeleteTempFile(sTmpFileName)
 
 ErrHandler:
 
@@ -221,8 +221,14 @@ ErrHandler:
         AddToErrorLog(sErr)
         FileClose(nTFID)
 
-        Return File.ReadAllText(sTmpFileName)
+        Return ReadAndDeleteTempFile(sTmpFileName)
 
+    End Function
+
+    Private Function ReadAndDeleteTempFile(sPath As String) As String
+        Dim sText As String = File.ReadAllText(sPath)
+        File.Delete(sPath)
+        Return sText
     End Function
 
 End Module
