@@ -296,7 +296,7 @@ FormCenter:
         m1Y = myForm.Top
         m2Y = myForm.Top + myForm.Height
 
-        ' All tests are strict, so touching edges count as no overlap. This block covers a form
+        ' Touching edges count as no overlap. This block covers a form
         ' that crosses the parent's top or bottom edge. Only a horizontal gap rules it out.
         If m1Y < P1Y And m2Y > P1Y Or
            m1Y < P2Y And m2Y > P2Y Or
@@ -307,10 +307,10 @@ FormCenter:
             Return True
         End If
 
-        ' The top lies strictly inside the parent's height. A form whose top equals the parent's
-        ' top matches neither block.
-        If m1Y > P1Y And m1Y < P2Y Then
-            If m1X > P1X And m1X < P2X Then Return True
+        ' The top lies inside the parent's height, including a top equal to the parent's
+        ' top.
+        If m1Y >= P1Y And m1Y < P2Y Then
+            If m1X >= P1X And m1X < P2X Then Return True
             If m1X < P1X And m2X > P1X Then Return True
             If m1X < P2X And m2X > P2X Then Return True
         End If
