@@ -42,7 +42,10 @@ Module modEditCommon
                 eolflag = True
             Else
                 If eolflag Then
-                    ' Runs of four or more CR/LF characters, such as two CRLF blank lines, are
+                    ' A run of one repeated character, such as blank lines in an LF-only file,
+                    ' counts as that one character.
+                    If eolseq = StrDup(Len(eolseq), Left(eolseq, 1)) Then eolseq = Left(eolseq, 1)
+                    ' Other runs of four or more CR/LF characters, such as two CRLF blank lines, are
                     ' dropped; a run of one to three is returned.
                     If Len(eolseq) > 3 Then
                         eolseq = ""
