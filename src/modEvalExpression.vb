@@ -246,9 +246,9 @@ HandleError:
                             FNCDepth += 1
                         Else
                             Select Case ExpOp(FNCDepth - 1).Op
-                                ' After "[", MOD, AND, OR or XOR, the sign becomes a binary
-                                ' operator on an inserted zero, so "[-2]" is read as "[0-2]".
-                                Case 2, 34 To 35, 43 To 44
+                                ' After "[", the sign becomes a binary operator on an inserted
+                                ' zero, so "[-2]" is read as "[0-2]".
+                                Case 2
                                     ExpOp(FNCDepth).Op = 1
                                     ExpOp(FNCDepth).OpVal = 0
                                     ExpOp(FNCDepth).OpLp = Lp
@@ -279,7 +279,7 @@ HandleError:
                             FNCDepth += 1
                         Else
                             Select Case ExpOp(FNCDepth - 1).Op
-                                Case 2, 34 To 35, 43 To 44
+                                Case 2
                                     ExpOp(FNCDepth).Op = 1
                                     ExpOp(FNCDepth).OpVal = 0
                                     ExpOp(FNCDepth).OpLp = Lp
@@ -636,6 +636,7 @@ HandleExit:
                                     End If
                                 Case 23  '--LN
                                     If pRight < 0 Then errCode = 6 : Return 0
+                                    If pRight = 0 Then errCode = 18 : Return 0
                                     Tmp = Math.Log(pRight)
                                 Case 24  '--EXP
                                     Tmp = Exp(pRight)
