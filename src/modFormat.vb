@@ -14,7 +14,7 @@ Module modFormat
       FileOpen(_FileNumber, _RenamedTempFilename, OpenMode.Output)
       Dim _ReadLine As String
       ' ReadAllLines accepts CR, LF or CRLF, and PrintLine ends every output line with CRLF.
-      For Each _ReadLine In File.ReadAllLines(_TempFilename)
+      For Each _ReadLine In File.ReadAllLines(_TempFilename, System.Text.Encoding.Default)
          PrintLine(_FileNumber, RemoveSpaces(_ReadLine))
       Next
       FileClose(_FileNumber)
@@ -34,7 +34,7 @@ Module modFormat
       Dim _FileNumber As Integer = FreeFile()
       FileOpen(_FileNumber, _RenamedTempFilename, OpenMode.Output)
       Dim _ReadLine As String
-      For Each _ReadLine In File.ReadAllLines(_TempFilename)
+      For Each _ReadLine In File.ReadAllLines(_TempFilename, System.Text.Encoding.Default)
          PrintLine(_FileNumber, AddSpaces(_ReadLine))
       Next
       FileClose(_FileNumber)
@@ -51,7 +51,7 @@ Module modFormat
       Dim _FileNumber As Integer = FreeFile()
       FileOpen(_FileNumber, _RenamedTempFilename, OpenMode.Output)
       Dim _ReadLine As String
-      For Each _ReadLine In File.ReadAllLines(_TempFilename)
+      For Each _ReadLine In File.ReadAllLines(_TempFilename, System.Text.Encoding.Default)
          PrintLine(_FileNumber, RemoveComments(_ReadLine))
       Next
       FileClose(_FileNumber)
@@ -68,7 +68,7 @@ Module modFormat
       Dim _FileNumber As Integer = FreeFile()
       FileOpen(_FileNumber, _RenamedTempFilename, OpenMode.Output)
       Dim _ReadLine As String
-      For Each _ReadLine In File.ReadAllLines(_TempFilename)
+      For Each _ReadLine In File.ReadAllLines(_TempFilename, System.Text.Encoding.Default)
          PrintLine(_FileNumber, ToUpperCase(_ReadLine))
       Next
       FileClose(_FileNumber)
@@ -89,7 +89,7 @@ Module modFormat
       Dim _ThisChar, _ThisUpper As String
       Dim _KeyWordLen As Integer
       _Result = ""
-      _ltmp = UCase(_Temp) 'Find functions & Keywords ignoring case
+      _ltmp = UCase(_Temp) & Space(5) 'Find functions & Keywords ignoring case
       Dim N As Integer = 1
       Do While N <= Len(_Temp)
          _ThisChar = Mid(_Temp, N, 1)
