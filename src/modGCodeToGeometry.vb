@@ -390,7 +390,7 @@ EndImport:
             ' A fresh entity is made for every line and starts at the current position. Motion,
             ' plane and absolute/relative modes carry over from earlier lines through EType, Grp2
             ' and Grp90.
-            Obj = New GeometryEntity(CType(EType, entType), curPt, New dPoint, New dPoint, 0, 0, -1)
+            Obj = New GeometryEntity(CType(EType, entType), curPt, New dPoint(curPt.X, curPt.Y, curPt.Z), New dPoint(curPt.X, curPt.Y, curPt.Z), 0, 0, -1)
             lCnt += 1
 
             'remove spaces from string and convert to all uppercase
