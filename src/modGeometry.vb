@@ -387,7 +387,7 @@ Module modGeometry
     ''' moves (2,4) to (4,4).
     ''' </summary>
     Public Sub ShearGeometry(ByRef iFile() As GeometryEntity, ShearValue As Double, Optional CopyGeometry As Boolean = False)
-        ' looks like we only support shear of lines and arcs
+        ' shears lines, arcs (as short lines) and points
         Dim I As Integer
         Dim I2 As Integer
         Dim tFile() As GeometryEntity
@@ -406,6 +406,7 @@ Module modGeometry
                         iFile(UBound(iFile)) = gObj
                     ElseIf gObj.IsArc Then
                         I1 = UBound(iFile) + 1
+                        Call ArcToGeometry(iFile, gObj, 0.005)
                         For I2 = I1 To UBound(iFile)
                             gObj = iFile(I2)
                             gObj.StartPt.X += gObj.StartPt.Y * ShearValue
@@ -440,6 +441,11 @@ Module modGeometry
                             gObj.EndPt.X += gObj.EndPt.Y * ShearValue
                             iFile(I2) = gObj
                         Next I2
+                    ElseIf gObj.IsPoint Then
+                        gObj.StartPt.X += gObj.StartPt.Y * ShearValue
+                        gObj.EndPt = gObj.StartPt
+                        ReDim Preserve iFile(UBound(iFile) + 1)
+                        iFile(UBound(iFile)) = gObj
                     End If
                 Else
                     ReDim Preserve iFile(UBound(iFile) + 1)
@@ -1506,7 +1512,7 @@ Module modGeometry
         End If
         fObj.StartPt = rPt1
         If (rv > 0) And IsPointOnArc(A2, iPt, 0.0002) Then
-            If (GetSweepAngle(L1, pPt2) < GetSweepAngle(L1, iPt)) Then
+            If (GetSweepAngle(A2, pPt2) < GetSweepAngle(A2, iPt)) Then
                 ' closer to end
                 gObj2.EndPt = rPt2
             Else
@@ -1514,7 +1520,7 @@ Module modGeometry
                 gObj2.StartPt = rPt2
             End If
         Else
-            If (GetSweepAngle(L1, pPt2) < gObj2.SweepAngle / 2) Then
+            If (GetSweepAngle(A2, pPt2) < gObj2.SweepAngle / 2) Then
                 ' closer to start
                 gObj2.StartPt = rPt2
             Else
