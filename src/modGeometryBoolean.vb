@@ -132,7 +132,7 @@ Module modGeometryBoolean
                 Temp4 = gObj
                 For Zi = 1 To UBound(GFile)
                     Select Case GFile(Zi).Type
-                        Case entType.Feed
+                        Case entType.Rapid, entType.Feed
                             Temp1 = GFile(Zi)
                             Qi = GetLAIntersect(Temp1, Temp4, ArcStartPt, ArcEndPt)
                             If Qi = 1 Then
@@ -775,7 +775,7 @@ nextcut4:
     Private Sub AddPointToArray(ByVal iPt As dPoint, ByRef rCnt As Integer, ByRef rPts() As dPoint)
         Dim i As Integer
 
-        For i = 1 To UBound(rPts)
+        For i = 1 To rCnt
             If rPts(i) = iPt Then Exit Sub
         Next
 
