@@ -624,6 +624,12 @@ Module modGeometryChaining
             eIndex = I - 1
             ChainGeometry(sIndex, eIndex)
 
+            ' An abort on the progress form ends the whole operation
+            If CancelOperation Then
+                DrawViewport(VP, frmMain.Pic1, Nothing)
+                Exit Do
+            End If
+
         Loop
 
     End Sub
