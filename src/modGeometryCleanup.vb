@@ -82,6 +82,7 @@ Module modGeometryCleanup
                 End If
                 If CancelOperation Then Exit Do
             Loop While BgThread.IsAlive
+            BgThread.Join()
         End If
 
         DeleteSelected(gFile)
@@ -360,13 +361,15 @@ CleanupDone:
         dRadius1 = gObj1.StartRadius
         dRadius2 = gObj2.StartRadius
         ' Candidate chord from gObj1's start to gObj2's end, centered with the mean of the two
-        ' radii.
+        ' radii. A positive radius gives the short arc, so a merged sweep over PI asks for the
+        ' long one with a negative radius.
+        If gObj1.SweepAngle + gObj2.SweepAngle > Math.PI Then dRadius1 = -dRadius1 : dRadius2 = -dRadius2
         g = New GeometryEntity(gObj1.Type, gObj1.StartPt, gObj2.EndPt, Nothing, 0, 0, -1)
+        MergeArcs = gObj1
         If GetArcCenterP(g, (dRadius1 + dRadius2) / 2.0) Then
             MergeArcs.Center = g.Center
         End If
-        ' The result keeps all of gObj1's properties and takes gObj2's end point.
-        MergeArcs = gObj1
+        ' The result keeps gObj1's other properties and takes gObj2's end point.
         MergeArcs.EndPt = gObj2.EndPt
         ' gObj2 is collapsed to a point with center = start and selected. The caller's pass
         ' deletes arcs whose start equals their center.
@@ -415,18 +418,19 @@ CleanupDone:
                     If iFile(1).Type = entType.CWArc Or iFile(1).Type = entType.CCWArc Or (iFile(UBound(iFile)).Type = entType.CWArc Or iFile(UBound(iFile)).Type = entType.CCWArc) Then Return True
                 End If
             End If
+            Return False
         End If
 
         i = 1
         iPt = iFile(1).StartPt
 
-        Do Until i >= UBound(iFile) - 1
+        Do Until i > UBound(iFile)
             dLen = 0
             ' Walk one connected run and sum its length. It must return to its own start and have
             ' nonzero length. Several separate closed runs are accepted.
-            For j = i To UBound(iFile) - 1
+            For j = i To UBound(iFile)
                 dLen = dLen + iFile(j).Length
-                If iFile(j).EndPt <> iFile(j + 1).StartPt Then Exit For
+                If j = UBound(iFile) OrElse iFile(j).EndPt <> iFile(j + 1).StartPt Then Exit For
             Next
             If dLen < 0.0001 Then Return False
             If iPt <> iFile(j).EndPt Then Return False
