@@ -306,7 +306,7 @@ Module modGeometryDefinitions
                     Dim r1 As Double = StartRadius()
                     Dim r2 As Double = EndRadius()
                     Dim sa As Double = SweepAngle()
-                    Return Math.Sqrt((sa * r1) ^ 2 + (r2 - r1) ^ 2)
+                    Return Math.Sqrt((sa * (r1 + r2) / 2) ^ 2 + (r2 - r1) ^ 2)
                 Case Else
                     Return 0
             End Select
