@@ -36,6 +36,7 @@ Module modGeometryManagement
         lineLength = 0
         arcCount = 0
         lineCount = 0
+        pointCount = 0
 
 
         ' Only selected entities on enabled layers are counted and summed.
