@@ -138,6 +138,9 @@ Module modGeometryOffsetting
                 If CancelOperation Then Exit Do
             Loop While thr.IsAlive
 
+            ' Wait for the offset thread to stop writing the shared results before copying them.
+            thr.Join()
+
             'CLOSE FORM
             If IsFormLoaded(frmProgress) Then
                 frmProgress.Value = 100
