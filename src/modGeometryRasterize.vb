@@ -76,7 +76,7 @@ Module modGeometryRasterize
                 sWatch.Restart()
 
             End If
-        Loop Until myThreadRunning = False Or CancelOperation
+        Loop Until myThreadRunning = False
 
         ' A cancelled run leaves gFile untouched.
         If CancelOperation = False Then
