@@ -366,6 +366,7 @@ Module modGeometryToGCode
 
         'Read the entire file into a string variable to return
         sOut = File.ReadAllText(tmpFile)
+        File.Delete(tmpFile)
 
         If PosT.AddSpaces Then
             sOut = AddSpaces(sOut)
@@ -407,6 +408,7 @@ ErrHandler:
             'Since this is only one shape - just call GeometryToGCodeMultipleZStep and not worry about sort order
             lccode = GeometryToGCodeMultipleZStep(iFile)
             FileClose(ef)
+            File.Delete(tmpFile)
 
             Return lccode
         End If
@@ -451,7 +453,9 @@ ErrHandler:
 
         FileClose(ef)
 
-        Return File.ReadAllText(tmpFile)
+        lccode = File.ReadAllText(tmpFile)
+        File.Delete(tmpFile)
+        Return lccode
 
 ErrHandler:
         Dim etitle As String = "Error in modGeometryToGCode::GeometryToGCodeZStep!  " & Err.Number & ", " & Err.Description
@@ -574,6 +578,7 @@ ErrHandler:
                             sBlock &= "G01Z" & RegionalFormat(CutLayer.ZRetract, vF) & "F" & RegionalFormat(PosT.FastFeedRate, vF) & vbCrLf
                             lType = 1 ' reset feed rate
                         End If
+                        E1.Z = CutLayer.ZRetract
 
                         'Positioning move
                         sBlock &= BlockNum()
@@ -725,8 +730,8 @@ ErrHandler:
                 'The next pass is above the final depth so this is not the last pass - CutLayer.ZDepth - GLayer.ZStep
                 CutLayer.ZDepth -= GLayer.ZStep
                 ' The last step is shortened so the final pass lands exactly on ZDepth. A
-                ' nonzero ZStep is needed for the passes to reach ZDepth at all.
-                If CutLayer.ZDepth < GLayer.ZDepth Then
+                ' zero ZStep goes straight to ZDepth on the next pass.
+                If CutLayer.ZDepth < GLayer.ZDepth Or GLayer.ZStep = 0 Then
                     CutLayer.ZDepth = GLayer.ZDepth
                 End If
             Else
@@ -758,6 +763,7 @@ ErrHandler:
 
         'Read the entire file into a string variable to return
         sOut = File.ReadAllText(tmpFile)
+        File.Delete(tmpFile)
 
         If PosT.AddSpaces Then
             sOut = AddSpaces(sOut)
@@ -957,6 +963,7 @@ ErrHandler:
 
         'Read the entire file into a string variable to return
         sOut = File.ReadAllText(tmpFile)
+        File.Delete(tmpFile)
 
         If PosT.AddSpaces Then
             sOut = AddSpaces(sOut)
