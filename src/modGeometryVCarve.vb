@@ -100,7 +100,7 @@ Module modGeometryVCarve
         sw.Stop()
         frmMain.SetStatusBarMessage("Elapsed processing time = " & Format(sw.ElapsedMilliseconds / 1000, "####0.000") & " seconds")
         Exit Sub
-' On any error the form is closed and any results the tasks hold are still converted and added to
+' On any error the form is closed and the results of any finished tasks are still converted and added to
 ' gFile, unless the user cancelled. Only then is the error logged and shown.
 L0:
         frmProgress.Value = 0
@@ -108,8 +108,10 @@ L0:
         If Not CancelOperation Then
             'process any completed other threads here
             For i = 1 To chainCount
-                VCFile = CalculateVCarveDepths(uVC(i).ResultData, CurCFG.VCarveToolAngle)
-                CopyGeometry(VCFile, gFile)
+                If uVC IsNot Nothing AndAlso uVC(i) IsNot Nothing AndAlso Not uVC(i).TaskIsRunning Then
+                    VCFile = CalculateVCarveDepths(uVC(i).ResultData, CurCFG.VCarveToolAngle)
+                    CopyGeometry(VCFile, gFile)
+                End If
             Next i
         End If
 
@@ -397,7 +399,7 @@ EndLoop2:
             Else
                 If LineIntersect(sLine, tFile(L), aStart) Then
                     ePt = GetLineMidPoint(sLine.StartPt, aStart)
-                    If IsPointOnLine(sLine, pMidLine.Center, 0.0002) Then
+                    If IsPointOnLine(sLine, ePt, 0.0002) Then
                         cRadius = sLine.StartPt.DistanceTo(ePt)
                         If cRadius > 0 And cRadius <= maxRadius Then
                             'try just this point
