@@ -74,7 +74,7 @@ Module modGroups
 
         Dim L, cgn As Integer
 
-        Array.Clear(uGroups, 0, MaxGroups)
+        Array.Clear(uGroups, 0, uGroups.Length)
         For L = 1 To UBound(iFile)
             cgn = iFile(L).Group
             If (cgn > 0) And (cgn <= MaxGroups) Then uGroups(cgn) += 1
@@ -85,7 +85,7 @@ Module modGroups
 
         Dim L, cgn As Integer
 
-        Array.Clear(uGroups, 0, MaxGroups)
+        Array.Clear(uGroups, 0, uGroups.Length)
         For L = 1 To UBound(iFile)
             If iFile(L).Selected Then
                 cgn = iFile(L).Group
