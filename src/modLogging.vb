@@ -13,13 +13,13 @@ Module modLogging
     Public MaxLogFileSize As Integer = 10240000
 
     ''' <summary>
-    ''' Slots 1..MessageQSize form the ring. Both pointers wrap back to 1, so slot 0 is used only
-    ''' before the first wrap. The queue is empty when the pointers are equal.
+    ''' Slots 1..MessageQSize form the ring. Both pointers start at 1 and wrap back to 1, so slot 0
+    ''' is never used. The queue is empty when the pointers are equal.
     ''' </summary>
     Public MessageQ(250) As String
     Public Const MessageQSize As Integer = 250
-    Public MessageIPtr As Integer  'circular buffer input pointer
-    Public MessageOPtr As Integer  'circular pointer output pointer
+    Public MessageIPtr As Integer = 1  'circular buffer input pointer
+    Public MessageOPtr As Integer = 1  'circular pointer output pointer
 
     Public Sub AddToLog(ByVal iString As String)
         Dim strTemp() As String
@@ -32,6 +32,12 @@ Module modLogging
             MessageQ(MessageIPtr) = Now & " -- " & strLine
             MessageIPtr = MessageIPtr + 1
             If MessageIPtr > MessageQSize Then MessageIPtr = 1
+            If MessageIPtr = MessageOPtr Then
+                ' Queue full: the oldest entry goes straight to the log file to make room.
+                WriteLogMessage(strLogFilePath, MessageQ(MessageOPtr))
+                MessageOPtr = MessageOPtr + 1
+                If MessageOPtr > MessageQSize Then MessageOPtr = 1
+            End If
         Next
     End Sub
     Public Sub FlushLogMessageQueue(ByRef lbMsg As ListBox)
@@ -61,7 +67,7 @@ Module modLogging
         Do Until MessageIPtr = MessageOPtr
             strOut = MessageQ(MessageOPtr)
             If IsNothing(strOut) Then strOut = ""
-            txtMsg.AppendText(strOut)
+            txtMsg.AppendText(strOut & vbCrLf)
             WriteLogMessage(strLogFilePath, strOut)
             MessageOPtr = MessageOPtr + 1
             If MessageOPtr > MessageQSize Then MessageOPtr = 1
