@@ -668,7 +668,7 @@ L0:
                         bSort = True
                     End If
                 Else ' sorting in descending order
-                    If Not CompareStrings(vAry(i + 1), vAry(i)) Then
+                    If CompareStrings(vAry(i), vAry(i + 1)) Then
                         holdStr = vAry(i)
                         vAry(i) = vAry(i + 1)
                         vAry(i + 1) = holdStr
@@ -921,7 +921,7 @@ L0:
         ' removes the two oldest and returns 2.
         Do While Directory.GetFiles(strFolderPath, strFilter).Count > iMaxFiles
             strOldestFile = ""
-            dtOldestFile = Now()
+            dtOldestFile = Date.MaxValue
             For Each iFile In Directory.GetFiles(strFolderPath, strFilter)
                 If File.GetLastWriteTime(iFile) < dtOldestFile Then
                     dtOldestFile = File.GetLastWriteTime(iFile)
@@ -931,6 +931,8 @@ L0:
             If strOldestFile <> "" Then ' delete this file
                 File.Delete(strOldestFile)
                 iNumFilesDeleted += 1
+            Else
+                Exit Do
             End If
         Loop
         Return iNumFilesDeleted
@@ -938,7 +940,7 @@ L0:
 ' after that.
 L0:
         AddToErrorLog("Error in CleanupFolder:  " & Err().Number & " - " & Err().Description)
-        Return CleanupFolder
+        Return iNumFilesDeleted
     End Function
 
 
