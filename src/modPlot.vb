@@ -83,6 +83,7 @@ If Plotting = True Or StartupCompl = False Or AppClosing = True Then Exit Sub
 
 Plotting = True
 
+Dim ownG As Boolean = IsNothing(g)
 If IsNothing(g) Then g = Graphics.FromImage(ViewBMP)
 Pen1 = New Pen(Color.Black, 1)
 
@@ -360,11 +361,15 @@ savedBMP = ViewBMP
 MouseDragging = False
 PlotTriggered = False
 Plotting = False
+Pen1.Dispose()
+If ownG Then g.Dispose()
 Exit Sub
 ' Any error resets the extents to a 20 x 20 square at the origin and redraws. SetScale changes
-' only this routine's copy of VP. Because GoTo, not Resume, leaves this handler active, a second
-' error during the redraw is raised to the caller.
+' only this routine's copy of VP. A second error during the redraw clears the plotting flags and
+' is raised to the caller.
 L5:
+On Error GoTo -1
+On Error GoTo L6
 gExtents.mP.X = -10
 gExtents.pP.X = 10
 gExtents.mP.Y = -10
@@ -372,6 +377,10 @@ gExtents.pP.Y = 10
 
 SetScale(VP, Pic1, -10, -10, 20, 20)
 GoTo L0
+L6:
+Plotting = False
+PlotTriggered = False
+Err.Raise(Err.Number, Err.Source, Err.Description)
 End Sub
 
 ''' <summary>
@@ -394,6 +403,7 @@ Public Sub PrintViewport(ByVal VP As dViewport, ByRef Pic1 As PictureBox, Option
     If Plotting = True Or StartupCompl = False Or AppClosing = True Then Exit Sub
    Plotting = True
 
+   Dim ownG As Boolean = IsNothing(g)
    If IsNothing(g) Then g = Graphics.FromImage(PrintBMP)
    Pen1 = New Pen(Color.Black, 1)
 
@@ -578,6 +588,8 @@ nxtL:
     Pic1.Refresh()
 
     Plotting = False
+    Pen1.Dispose()
+    If ownG Then g.Dispose()
 
     Exit Sub
 ' This handler resets extents and scale but does not redraw.
@@ -588,6 +600,7 @@ L4:
    gExtents.pP.Y = 10
 
    SetScale(VP, Pic1, -10, -10, 20, 20)
+   Plotting = False
 End Sub
 
 Sub DrawEntity(VP As dViewport, gObj As GeometryEntity, pColor As Long)
@@ -614,7 +627,10 @@ Sub DrawEntity(VP As dViewport, gObj As GeometryEntity, pColor As Long)
     End If
     frmMain.Pic1.Image = useBMP
     frmMain.Pic1.Refresh()
+    If savedBMP IsNot ViewBMP Then savedBMP.Dispose()
     savedBMP = useBMP
+    g.Dispose()
+    pPen.Dispose()
 
 End Sub
 
@@ -793,8 +809,9 @@ Public Sub GrDrawArc(ByVal VP As dViewport, ByVal g As Graphics, ByVal gObj As G
     Dim RS3 As Double
 
     ' Single precision gives 0 when the radius is very large next to a pixel, and a zero step
-    ' would never advance AL, so the step falls back to 1 degree.
-    If DAng = 0 Then DAng = Math.PI / 180
+    ' would never advance AL, so the step falls back to 1 degree. A zero radius gives NaN (0 / 0),
+    ' which falls back the same way.
+    If DAng = 0 Or Single.IsNaN(DAng) Then DAng = Math.PI / 180
     ' While panning, steps are made 50% larger to speed up redraws, and RoughDraw records this.
     If PanActive Then
         RoughDraw = True
@@ -1286,6 +1303,7 @@ Dim xRatio As Double
    VP.VP.Y = Pic1.Height / 2
    Pic1.Image = ViewBMP
    Pic1.Refresh()
+   g.Dispose()
    Plotting = False
 End Sub
 
@@ -1294,10 +1312,12 @@ Public Function CloneImage(ByVal img As Image) As Image
     Dim dest As New Bitmap(100, 100)
 
     If Not IsNothing(img) Then
+        dest.Dispose()
         dest = New Bitmap(img.Width, img.Height)
 
         Dim gr As Graphics = Graphics.FromImage(dest)
         gr.DrawImageUnscaled(img, 0, 0)
+        gr.Dispose()
     End If
 
     Return dest
