@@ -194,6 +194,7 @@ Module modPocket
 				End With
 			End If
 			.WaitForExit()
+			.Dispose()
 		End With
 
 		' create geometry entity to load gcode into
@@ -224,6 +225,7 @@ Module modPocket
 ErrHandler:
 		' Clear the temporary objects here as well, so a failure leaves none behind.
 		ReDim TObjects(0)
+		If pp IsNot Nothing Then pp.Dispose()
 		ee = "Error in modPocket::CreatePocketToolpath_old!  " & Err.Number & ", " & Err.Description
 		AddToErrorLog(ee)
 
