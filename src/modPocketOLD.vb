@@ -81,6 +81,9 @@ Module modPocketOLD
 
         Dim PocketExtractProcess As New Process
 
+        ' Remove any output left from an earlier run so only this run's result is read.
+        System.IO.File.Delete(PocketOutputFilename)
+
         ' If pocket.exe is missing the process never starts, so WaitForExit raises an error and
         ' control goes to L0.
         If System.IO.File.Exists(PocketExtractPath) Then
@@ -95,6 +98,8 @@ Module modPocketOLD
 
         ' The output file is only complete once the process has exited.
         PocketExtractProcess.WaitForExit()
+        PocketExtractProcess.Dispose()
+        If Not System.IO.File.Exists(PocketOutputFilename) Then Err.Raise(53)
 
         ReDim TObjects(2).gFile(0)
         GCodeToGeometry(TObjects(2).gFile, PocketOutputFilename)
@@ -114,6 +119,7 @@ Module modPocketOLD
         Exit Sub
 
 L0:
+        If PocketExtractProcess IsNot Nothing Then PocketExtractProcess.Dispose()
         ReDim TObjects(0)
         Dim E As String = "Error in modPocket::CreatePocketToolpath_old!  " & Err.Number & ", " & Err.Description
         AddToErrorLog(E)
