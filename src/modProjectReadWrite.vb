@@ -40,6 +40,7 @@ Module modProjectReadWrite
                 myTimer.Restart()
             End If
         Loop While myThreadRunning And Not CancelOperation
+        dThread.Join()
         frmProgress.Value = 100
         frmProgress.Close()
     End Sub
