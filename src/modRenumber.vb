@@ -206,7 +206,9 @@ WriteLine:
                             ' BlkLen is the digit count less one. "GOTO 120 X" gives GotoPos 6 and
                             ' BlkLen 2, so Sufix is the last 11 - 6 - 2... that is, 10 - 6 - 2 = 2
                             ' characters, " X".
-                            BlkLen = Len(CStr(iblock)) - 1
+                            BlkLen = GotoPos
+                            Do While BlkLen <= Len(iStr) AndAlso DigitsOnly(Mid(iStr, BlkLen, 1)) : BlkLen += 1 : Loop
+                            BlkLen = BlkLen - GotoPos - 1
                             'find its new block number
                             For i = 1 To UBound(RefList)
                                 ' A target not in RefList is written back with its old number.
@@ -250,10 +252,10 @@ Finish:
         If CancelOperation = False Then
             iRTB.LoadFile(OutTempFile2, System.Windows.Forms.RichTextBoxStreamType.PlainText)
             ColorizeProgram(iRTB)
-            If InTempFile <> "" And IO.File.Exists(InTempFile) Then Kill(InTempFile)
-            If OutTempFile <> "" And IO.File.Exists(OutTempFile) Then Kill(OutTempFile)
-            If OutTempFile2 <> "" And IO.File.Exists(OutTempFile2) Then Kill(OutTempFile2)
         End If
+        If InTempFile <> "" And IO.File.Exists(InTempFile) Then Kill(InTempFile)
+        If OutTempFile <> "" And IO.File.Exists(OutTempFile) Then Kill(OutTempFile)
+        If OutTempFile2 <> "" And IO.File.Exists(OutTempFile2) Then Kill(OutTempFile2)
 
     End Sub
 
