@@ -17,7 +17,8 @@ Module modSVGImport
     Dim dVal As Double
     Dim ent As GeometryEntity
 
-    ' Any runtime error jumps to the label, which still trims gFile to lyrPtr before leaving.
+    ' Any runtime error jumps to the label, which logs it and trims gFile to lyrPtr, so the
+    ' entities read so far are kept, as in the DXF import.
     On Error GoTo EXITFUNCTION
 
     If File.Exists(fPath) = False Then Exit Sub
@@ -99,6 +100,7 @@ Module modSVGImport
     Exit Sub
 
 EXITFUNCTION:
+    AddToErrorLog("Error in modSVGImport::LoadSVGFile!  " & Err.Number & ", " & Err.Description)
     ReDim Preserve gFile(lyrPtr)
 Exit Sub
 
