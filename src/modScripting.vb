@@ -85,7 +85,7 @@ Module modScripting
                 End If
             Next iStr
 
-            sMsg = ex.ToString() & vbCrLf & vbCrLf
+            sMsg = value & vbCrLf & vbCrLf & ex.ToString() & vbCrLf & vbCrLf
             ' WriteAllText replaces the file, so it holds only the most recent error, and its
             ' write time restarts the 48-hour period checked above.
             File.WriteAllText(sPath, sMsg)
@@ -216,7 +216,7 @@ Module modScripting
                         If lastType <> 3 Then lastType = 3 'parameter command
                         'add SNC. prefix for all but selected functions and handle consecutive SNC functions
                         If bSNC_flag = False Then
-                            ' bSNC_flag stays set until the next keyword is consumed, whatever
+                            ' bSNC_flag stays set until the next word is consumed, whatever
                             ' lies between, so that keyword gets no prefix. Example: "SNC.
                             ' File_Save" stays as written even though the character before
                             ' File_Save is a space.
@@ -232,6 +232,7 @@ Module modScripting
                         If bSNC_flag And keyList(i) <> "SNC" Then bSNC_flag = False
                         Continue Do
                     End If
+                    bSNC_flag = False
                     'this is where variable name can be checked for SV_ prefix
                     If Left(sAlpha, 3).ToUpper = "SV_" Then
                         sAlpha = "SNC.SaveVar(""" & Mid(sAlpha, 4) & """)"
