@@ -583,6 +583,7 @@ ErrorHandler:
             fRealPath = strFontPath
         End If
 
+        Array.Clear(CFont, 0, CFont.Length)
         For Each fName In File.ReadAllLines(fRealPath)
             ' Lines read CHR_hh or NCHR_hh, where hh is the character code in hex and the rest of
             ' the line is its definition. Later lines for the same code overwrite earlier ones.
