@@ -87,6 +87,14 @@ Module modUndoRedo
         ' reused.
         If UndoTablePointer > UndoStackDepth Then
             UndoTablePointer = UndoStackDepth
+            If UndoStackDepth > 1 AndAlso UndoObjects(1).DrawingDataChanged AndAlso Not UndoObjects(2).DrawingDataChanged Then
+                UndoObjects(2).DrawingDataChanged = True
+                UndoObjects(2).gFile = UndoObjects(1).gFile
+            End If
+            If UndoStackDepth > 1 AndAlso UndoObjects(1).LayerDataChanged AndAlso Not UndoObjects(2).LayerDataChanged Then
+                UndoObjects(2).LayerDataChanged = True
+                UndoObjects(2).DXFLayers = UndoObjects(1).DXFLayers
+            End If
             For ptr = 1 To UndoStackDepth - 1
                 UndoObjects(ptr) = UndoObjects(ptr + 1)
             Next ptr
