@@ -28,6 +28,7 @@ Public Class ucSocketControl
 
     'Used on data arrival
     Private strRcvData As String
+    Private ReadOnly myRcvLock As New Object
 
     'Connection request flag
     Private blnConnectRequest As Boolean = False
@@ -200,7 +201,6 @@ Public Class ucSocketControl
                 'Check if a connection was obtained
                 If IsConnected Then
 
-                    RaiseEvent Connected(Me)
                     Return True
 
                 End If
@@ -251,6 +251,7 @@ Public Class ucSocketControl
 
                     myStream = Nothing
                     ' Parse throws on an empty or malformed address, which surfaces as error 3.
+                    If Not IsNothing(myTCPListener) Then myTCPListener.Stop()
                     myTCPListener = New TcpListener(IPAddress.Parse(ListenerIP), ListenerPort)
                     myTCPListener.Start()
 
@@ -294,7 +295,6 @@ Public Class ucSocketControl
                 If myTCPListener.Pending() Then
 
                     'New connection is requested
-                    myTCPClient = New TcpClient
                     myTCPClient = myTCPListener.AcceptTcpClient
                     mySocket = myTCPClient.Client
                     myStream = myTCPClient.GetStream
@@ -393,8 +393,10 @@ Public Class ucSocketControl
 
             Case ProtocolEnum.TCP, ProtocolEnum.UDP
 
-                GetData = strRcvData
-                strRcvData = ""
+                SyncLock myRcvLock
+                    GetData = strRcvData
+                    strRcvData = ""
+                End SyncLock
 
         End Select
 
@@ -531,7 +533,9 @@ Public Class ucSocketControl
                                 ' so the single zero byte written by ConnectionTest on a peer
                                 ' never reaches the receive buffer when it arrives alone.
                                 If sData <> vbNullChar And sData <> _DNUL Then
-                                    strRcvData += sData
+                                    SyncLock myRcvLock
+                                        strRcvData += sData
+                                    End SyncLock
                                 End If
                                 blnDataProcessed = True
 
@@ -578,7 +582,7 @@ DELAY:      System.Threading.Thread.Sleep(25)
 
         Dim sData As String
         ' Receive overwrites this endpoint with the sender's address on each message.
-        Dim remoteEP As New IPEndPoint(IPAddress.Parse(ListenerIP), ListenerPort)
+        Dim remoteEP As New IPEndPoint(IPAddress.Any, ListenerPort)
 
         Do While True
 
@@ -594,7 +598,9 @@ DELAY:      System.Threading.Thread.Sleep(25)
                 sData = ByteArrayToString(data, data.Length)
 
                 'Assemble general string to be processed byan upper level application
-                strRcvData += sData
+                SyncLock myRcvLock
+                    strRcvData += sData
+                End SyncLock
                 RaiseEvent DataArrival(Me)
 
             Catch ex As Exception
