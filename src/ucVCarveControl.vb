@@ -102,7 +102,7 @@ Public Class ucVCarveControl
         Dim CLen As Double = GetTotalLength(iFile)
         Dim i As Integer
         Dim ii, slen, segStep As Double
-        Dim segLen As Double = CurCFG.VCarveStepLength
+        Dim segLen As Double = myStepLength
         Dim sPrevIndex As Integer = 1
         Dim segCount As Integer
         Dim nextIndex As Integer = 1
@@ -352,7 +352,7 @@ Public Class ucVCarveControl
                 ' iPt and where lObj meets the entity's line.
                 If LineIntersect(lObj, intList(a), iPoint) Then
                     midpt = MidPoint(lObj.StartPt, iPoint)
-                    If PointOnLine(lObj, maxArc.Center, 0.0002) Then
+                    If PointOnLine(lObj, midpt, 0.0002) Then
                         dcenter = Math.Sqrt(((midpt.X - lObj.StartPt.X) ^ 2) + ((midpt.Y - lObj.StartPt.Y) ^ 2))
                         If dcenter > 0 And dcenter <= dmax Then
                             maxArc.Center = midpt
