@@ -204,6 +204,7 @@ Module modUndoRedo
                 If DXFLayers(ptr).GSettings.ZDepth <> .DXFLayers(ptr).GSettings.ZDepth Then Exit For
                 If DXFLayers(ptr).GSettings.FeedR <> .DXFLayers(ptr).GSettings.FeedR Then Exit For
                 If DXFLayers(ptr).GSettings.PlungeR <> .DXFLayers(ptr).GSettings.PlungeR Then Exit For
+                If DXFLayers(ptr).GSettings.ZLevelOutput <> .DXFLayers(ptr).GSettings.ZLevelOutput Then Exit For
             Next ptr
             'If data is different then update Undo storage
             If ptr <= UBound(DXFLayers) Then
