@@ -357,6 +357,7 @@ Next i
 Pic1.Image = ViewBMP
 Pic1.Refresh()
 
+If savedBMP IsNot Nothing AndAlso savedBMP IsNot ViewBMP Then savedBMP.Dispose()
 savedBMP = ViewBMP
 MouseDragging = False
 PlotTriggered = False
