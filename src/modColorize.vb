@@ -131,7 +131,7 @@ Module modColorize
         Dim prog As Integer, fLen As Integer
         fLen = FileLen(tempRTF)
 
-        Dim rtf() As String = File.ReadAllLines(tempRTF)
+        Dim rtf() As String = File.ReadAllLines(tempRTF, System.Text.Encoding.Default)
         For Each curLine In rtf
             PrintLine(fileNum, ColorizeLine(curLine) & "\par")
             ' Counting two characters per line break keeps totLen on the same scale as fLen. The
@@ -155,7 +155,7 @@ Module modColorize
         FileClose(fileNum)
 
         ' Read our rtf into the control
-        iRTB.Rtf = File.ReadAllText(tempRTF2)
+        iRTB.Rtf = File.ReadAllText(tempRTF2, System.Text.Encoding.Default)
 
         Finally
         If fileNum > 0 Then FileClose(fileNum)

@@ -69,7 +69,7 @@ Module modRenumber
 
         InTempFile = Path.GetTempFileName
         iRTB.SaveFile(InTempFile, System.Windows.Forms.RichTextBoxStreamType.PlainText)
-        For Each iStr In IO.File.ReadAllLines(InTempFile)
+        For Each iStr In IO.File.ReadAllLines(InTempFile, System.Text.Encoding.Default)
             tStr = iStr
             xStr = CleanupSearchBlock(tStr)
             k = InStr(xStr, "GOTO", CompareMethod.Text)
@@ -97,7 +97,7 @@ Module modRenumber
         FileOpen(InFil, OutTempFile, OpenMode.Output)
         ' k now holds the next new block number, not a text position.
         k = StartBlock
-        For Each iStr In IO.File.ReadAllLines(InTempFile)
+        For Each iStr In IO.File.ReadAllLines(InTempFile, System.Text.Encoding.Default)
             tStr = iStr
             xStr = CleanupSearchBlock(tStr)
             ' True when the line holds nothing but whitespace, comments or a leading slash code.
@@ -187,7 +187,7 @@ WriteLine:
         OutTempFile2 = Path.GetTempFileName
         FileOpen(OutFil, OutTempFile2, OpenMode.Output)
         ' Pass 3 works on the raw text, so positions found here match the written line.
-        For Each iStr In IO.File.ReadAllLines(OutTempFile)
+        For Each iStr In IO.File.ReadAllLines(OutTempFile, System.Text.Encoding.Default)
             tStr = iStr
             xStr = CleanupSearchBlock(iStr)
             If RStyle = 0 Then
