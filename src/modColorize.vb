@@ -184,13 +184,13 @@ Module modColorize
         ColorizeLine = ""
         inParen = False
 
-        ss = UCase(ast)
+        ss = UCase(ast) & Space(5)
         tempStr = ""
 
         iColor = -1
 
         iCount = 1
-        Do While iCount <= Len(ss)
+        Do While iCount <= Len(ast)
             Dim tastChar As String = Mid(ss, iCount, 1)
 
             If inParen Then
