@@ -181,6 +181,8 @@ DXFReadError:
                 aStopWatch.Restart()
             End If
         Loop While myThreadRunning And Not CancelOperation
+        ' On cancel the reader stops at its next line; wait so it no longer writes the drawing.
+        ReadThread.Join()
         frmProgress.Value = 100
         frmProgress.Close()
         Return myReturnVal
@@ -295,6 +297,8 @@ DXFReadError:
                 aStopWatch.Restart()
             End If
         Loop While myThreadRunning And Not CancelOperation
+        ' On cancel the reader stops at its next line; wait so it no longer writes the drawing.
+        ReadThread.Join()
         frmProgress.Value = 100
         frmProgress.Close()
         Return myReturnVal

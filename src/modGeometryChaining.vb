@@ -679,6 +679,8 @@ Module modGeometryChaining
             End If
 
         Loop While myThreadRunning And Not CancelOperation
+        ' On cancel the worker stops at its next check; wait so it no longer writes gFile.
+        T.Join()
 
         If CancelOperation Then
             frmProgress.Value = 0.0
