@@ -183,6 +183,8 @@ Module modPocket
 		FileClose(rc)
 
 		'execute headless pocket.exe
+		' Remove any output left from an earlier run so only this run's result is read.
+		File.Delete(oFile)
 		With pp
 			If File.Exists(pPath) Then
 				With pp
