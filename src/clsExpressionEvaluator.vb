@@ -533,10 +533,12 @@ scan_Restart:
                                         Ty = Int(s1)
                                     End If
                                 Case 23
-                                    ' Zero passes this check, and Math.Log(0) returns negative
-                                    ' infinity.
                                     If s1 < 0.0# Then
                                         errCode = ExpErrEnum.ERR_LN_OPERAND_IS_NEGATIVE
+                                        Return 0.0#
+                                    End If
+                                    If s1 = 0.0# Then
+                                        errCode = ExpErrEnum.ERR_OPERAND_OUT_OF_RANGE
                                         Return 0.0#
                                     End If
                                     Ty = Math.Log(s1)
