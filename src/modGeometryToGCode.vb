@@ -1295,9 +1295,8 @@ ErrHandler:
         FileSystem.PrintLine(ef, " Cut Start Code = " & iPost.CutStartCode)
         FileSystem.PrintLine(ef, " Cut End Code = " & iPost.CutEndCode)
         FileSystem.PrintLine(ef, " G-Code Header = " & iPost.GHeader)
-        ' No Tool Change Code line is written, so importing this file leaves ToolChangeCode as
-        ' it was.
         FileSystem.PrintLine(ef, " G-Code Footer = " & iPost.GFooter)
+        FileSystem.PrintLine(ef, " Tool Change Code = " & iPost.ToolChangeCode)
         FileSystem.PrintLine(ef, "")
         FileClose(ef)
         Exit Sub
