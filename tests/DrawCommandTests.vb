@@ -20,6 +20,10 @@ Public Class DrawCommandTests
         Clicks(3, 8)
         Assert.Equal(3, Count(entType.Point))
         Ends(6, 8, 6, 8, gFile(4))
+        ' a sign after MOD or AND belongs to the operand
+        App.Main.MnuDrawPoint.PerformClick()
+        Typed("7 MOD -3,6 AND -1")
+        Ends(1, 6, 1, 6, gFile(5))
     End Sub
 
     <Fact>
@@ -79,7 +83,13 @@ Public Class DrawCommandTests
     Public Sub CirclesByRadiusThreePointsAndTangentToTwoLines()
         Fresh()
         App.Main.MnuDrawCircle.PerformClick()
-        Typed("2,2", "R1")
+        ' a radius or diameter before the centre, or of zero, draws nothing and waits
+        CMDOption("R3")
+        Typed("2,2")
+        CMDOption("R0")
+        CMDOption("D0")
+        Assert.Equal(0, UBound(gFile))
+        Typed("R1")
         Near(2, gFile(1).Center.X) : Near(1, gFile(1).StartRadius)
         App.Main.MnuDrawCircleFrom3Points.PerformClick()
         Clicks(4, 0, 8, 0, 6, 2)

@@ -154,6 +154,11 @@ Public Class DrawingAreaTests
         Near(2.5, VP.CP.Y)
         Assert.True(Math.Abs(VP.Width - 2) < 0.1 Or Math.Abs(VP.Height - 1) < 0.1)
         Assert.False(ZoomActive Or PanActive)
+        ' a redraw that fails again after its reset leaves the view free to redraw
+        AddLine(0, 0, 10, 0)
+        gFile(1).Layer = 7
+        Assert.ThrowsAny(Of Exception)(Sub() DrawViewport(VP, App.Main.Pic1, Nothing))
+        Assert.False(Plotting)
     End Sub
 
     <Fact>

@@ -93,6 +93,22 @@ Public Class EditCommandTests
         Assert.Equal(5, UBound(gFile))
         f.MnuEditRemoveDuplicateEntities.PerformClick()
         Assert.Equal(4, UBound(gFile))
+
+        ' two 120 degree arcs of one circle join into the 240 degree arc about its centre, and
+        ' arcs whose centres differ a little into one arc that ends on its circle
+        Dim c = 10 * Math.Cos(2 * Math.PI / 3), s = 10 * Math.Sin(2 * Math.PI / 3)
+        For Each centre2 In {New dPoint(0, 0), New dPoint(0.1, 0)}
+            Start()
+            AddEntity(New GeometryEntity(entType.CCWArc, New dPoint(10, 0), New dPoint(c, s), New dPoint(0, 0)))
+            AddEntity(New GeometryEntity(entType.CCWArc, New dPoint(c, s), New dPoint(c, -s), centre2))
+            gFile(2).EndPt = New dPoint(centre2.X + gFile(2).StartRadius * Math.Cos(4 * Math.PI / 3), -gFile(2).StartRadius * Math.Sin(2 * Math.PI / 3))
+            Baseline()
+            f.tbToolsCleanup.PerformButtonClick()
+            Assert.Equal(1, UBound(gFile))
+            Assert.Equal(gFile(1).StartRadius, gFile(1).EndRadius, 3)
+            Assert.InRange(gFile(1).Center.DistanceTo(centre2), 0, 0.2)
+            Assert.Equal(4 * Math.PI / 3, gFile(1).SweepAngle, 1)
+        Next
     End Sub
 
     <Fact>
@@ -203,6 +219,11 @@ Public Class EditCommandTests
         Typed("50,50")
         Assert.Equal(5, UBound(gFile))
         Assert.Contains("new entities", f.stMessage.Text)
+        ' a crossing at the origin is split too
+        Start()
+        AddLine(-5, 3, 5, 3) : AddLine(0, -5, 0, 5) : AddLine(-5, 0, 5, 0)
+        Assert.Equal(2, UBound(SplitGeometry(gFile)))
+        Assert.Equal(7, UBound(gFile))
 
         Start()
         AddLine(0, 0, 10, 0) : AddLine(5, -5, 5, 5) : AddLine(20, 0, 24, 0) : AddLine(25, 1, 25, 10)

@@ -104,6 +104,17 @@ Public Class NCProgramTests
         For Each z In {"Z-0.1", "Z-0.2", "Z-0.3"}
             Assert.Contains(z, Ed.rtPgm.Text)
         Next
+        ' level by level with no approach height, each shape is plunged into after the retract before it
+        DXFLayers(0).GSettings.ZStep = 0.3 : DXFLayers(0).GSettings.ZApproach = DXFLayers(0).GSettings.ZRetract
+        DXFLayers(0).GSettings.ZLevelOutput = True
+        Ed.MnuGCodeConvertAll.PerformClick()
+        Assert.Equal(2, Lines().Count(Function(l) l.StartsWith("G01Z-0.3")))
+        ' a step of 0, refused with a warning, still ends at the final depth
+        GLayer = DXFLayers(0).GSettings
+        GLayer.ZStep = 0
+        Dim zeroStep = Threading.Tasks.Task.Run(Function() GeometryToGCodeMultipleZStep(gFile))
+        Assert.True(zeroStep.Wait(5000))
+        Assert.Contains("Z-0.3", zeroStep.Result)
         App.NewDrawing()
         AddEntity(New GeometryEntity(entType.Feed, New dPoint(0, 0, -0.5), New dPoint(3, 0, -0.25)))
         Ed.MnuGCodeConvertAll.PerformClick()
@@ -168,6 +179,14 @@ Public Class NCProgramTests
         Assert.Equal("G00X1Y1" & vbLf & "G01X2Y1" & vbLf & "G1X2Y2" & vbLf & "G01X1Y2" & vbLf, Ed.rtPgm.Text)
         Assert.Equal({"Finished"}, Boxes(Sub() f.btnReplaceAll.PerformClick()))
         Assert.DoesNotContain("G01", Ed.rtPgm.Text)
+        ' a whole word leaves the longer words that begin with it
+        Ed.rtPgm.Text = "G1 X1 Y1" & vbLf & "G1 X10 Y1" & vbLf
+        f.txtFind.Text = "X1"
+        f.txtReplace.Text = "X2"
+        f.chkWholeWord.Checked = True
+        Assert.Equal({"Finished"}, Boxes(Sub() f.btnReplaceAll.PerformClick()))
+        f.chkWholeWord.Checked = False
+        Assert.Equal({"G1 X2 Y1", "G1 X10 Y1"}, Lines())
         ' with no find text, Replace All, like Find Next, does nothing
         Dim replaced = Ed.rtPgm.Text
         f.txtFind.Text = ""
@@ -216,6 +235,12 @@ Public Class NCProgramTests
         r.btnCancel.PerformClick()
         Assert.Equal({"N100G00X1Y1", "N105G01X2Y1"}, Lines())
         Assert.Equal(100, CurCFG.Renumber_StartBlockNumber)
+        ' a jump keeps its digits: GOTO020 goes to the new number of N020
+        Ed.rtPgm.Text = "N020G01X2Y1" & vbLf & "GOTO020" & vbLf
+        Ed.MnuFormatRenumber.PerformClick()
+        r.btnRenumber.PerformClick()
+        r.btnCancel.PerformClick()
+        Assert.Equal({"N100G01X2Y1", "N105GOTO100"}, Lines())
     End Sub
 
     <Fact>
@@ -230,6 +255,11 @@ Public Class NCProgramTests
         Assert.Equal("G01X2Y1(cut)", Ed.rtPgm.Text.TrimEnd)
         Ed.MnuFormatRemoveComments.PerformClick()
         Assert.Equal("G01X2Y1", Ed.rtPgm.Text.TrimEnd)
+        ' coloured text keeps backslashes and braces in comments
+        CurCFG.Editor_ColorizeEnable = True
+        Ed.rtPgm.Text = "g01x2(c:\cut {a})" & vbLf
+        Ed.MnuFormatAllCaps.PerformClick()
+        Assert.Equal("G01X2(c:\cut {a})", Ed.rtPgm.Text.TrimEnd)
     End Sub
 
     <Fact>

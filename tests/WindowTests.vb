@@ -78,6 +78,10 @@ Public Class WindowTests
         Assert.Equal(1, gFile(1).Layer)
         p.optColorByType.PerformClick()
         Assert.Equal(ColorByType, gFile(1).Color)
+        ' a layer past the end of the list shows the first
+        gFile(1).Layer = 2
+        ShowEntityInfo(gFile(1))
+        Assert.Equal(0, p.cmbLayer.SelectedIndex)
     End Sub
 
     <Fact>
