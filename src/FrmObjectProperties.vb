@@ -301,18 +301,18 @@ ERROR_HANDLER:
                 '*** angle ***
                 If ActiveCommand = cmdType.CMD_MEASURE_ANGLE And NPoints = 2 Then
                     SnapToEntity(MouseCurrentX, MouseCurrentY)
-                    sT = RegionalFormat(GetRelAngle(PPoints(2), PPoints(1), New dPoint(MouseCurrentX, MouseCurrentY, 0)) / 0.017453292519943295, sFmt)
+                    sT = RegionalFormat(GetRelAngle(PPoints(2), PPoints(1), New dPoint(MouseCurrentX, MouseCurrentY, 0)) / RadCnvt, sFmt)
                 Else
                     Select Case .Type
 
                         Case entType.Rapid, entType.Feed
                             '*** show absolute angle for line
-                            sT = RegionalFormat(GetAngle(.StartPt, .EndPt) / 0.017453292519943295, sFmt)
+                            sT = RegionalFormat(GetAngle(.StartPt, .EndPt) / RadCnvt, sFmt)
 
                         Case entType.CWArc, entType.CCWArc
                             '*** show start, end for arc ****
-                            s1 = RegionalFormat(GetAngle(.Center, .StartPt) / 0.017453292519943295, sFmt)
-                            s1 = s1 & ", " & RegionalFormat(GetAngle(.Center, .EndPt) / 0.017453292519943295, sFmt)
+                            s1 = RegionalFormat(GetAngle(.Center, .StartPt) / RadCnvt, sFmt)
+                            s1 = s1 & ", " & RegionalFormat(GetAngle(.Center, .EndPt) / RadCnvt, sFmt)
                             sT = s1
 
                         Case Else

@@ -606,9 +606,9 @@ Module modColors
          Case 0 'Single Color
             tColor = PREFS.clDefaultColor
          Case 1 'ByLayer
-            tColor = -257&
+            tColor = ColorByLayer
          Case 2 'ByBlock
-            tColor = -258&
+            tColor = ColorByType
       End Select
       Return tColor
 

@@ -157,7 +157,7 @@ Module modCommands_Translate
             ' Dividing by pi/180 turns the radian difference into the degrees RotateGeometry
             ' takes, as with a typed angle. Centre (0,0), reference (1,0), click (0,1): 0 and pi/2
             ' give 90.
-            US = EntAngle / 0.017453292519943295
+            US = EntAngle / RadCnvt
             RotateGeometry(gFile, PPoints(1), US, CurCFG.CopyGeometry, True)
             DrawViewport(VP, frmMain.Pic1, Nothing)
             ' In copy mode the count stays at two, so each further click adds another copy using

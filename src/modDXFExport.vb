@@ -172,8 +172,8 @@ Module modDXFExport
                             End If
                             ' Dividing by pi/180 turns radians into degrees, e.g. 1.5707963 rad
                             ' gives 90.
-                            dSA = GetAngle(iEnt.Center, iEnt.StartPt) / 0.017453292519943295
-                            dEA = GetAngle(iEnt.Center, iEnt.EndPt) / 0.017453292519943295
+                            dSA = GetAngle(iEnt.Center, iEnt.StartPt) / RadCnvt
+                            dEA = GetAngle(iEnt.Center, iEnt.EndPt) / RadCnvt
                             PrintLine(nTFID, " 10")
                             PrintLine(nTFID, RegionalFormat(iEnt.Center.X, modMain.vF))
                             PrintLine(nTFID, " 20")

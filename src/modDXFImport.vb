@@ -408,7 +408,7 @@ DXFReadError:
                         ProcessEntity()
                         ' -257 is color 256 (BYLAYER) in the same negated encoding, and it stays
                         ' if the entity has no 62 code.
-                        cColor = -257 : DXFEntType = GrData
+                        cColor = ColorByLayer : DXFEntType = GrData
                         LWToggle = False : LWClosed = False 'make sure lwpolyline vars are set
                     End If
                     If GrCode = 5 Then EntHandle = GrData
@@ -675,9 +675,9 @@ DXFReadError:
                                     ' Start and end parameters arrive in radians and are kept in
                                     ' degrees (divided by pi/180) for the 3-degree stepping in
                                     ' ProcessEntity.
-                                    ELStart = Val(GrData) / 0.017453292519943295
+                                    ELStart = Val(GrData) / RadCnvt
                                 Case 42
-                                    ELEnd = Val(GrData) / 0.017453292519943295
+                                    ELEnd = Val(GrData) / RadCnvt
                             End Select
 
                         Case "ARC"
@@ -853,15 +853,15 @@ DXFReadError:
                 'ELLIPSE Processing!!!
                 ELMajor = ELCenter.DistanceTo(ELMajorEnd)
                 ELMinor = ELMajor * ELRatio
-                ELAngle = GetAngle(ELCenter, ELMajorEnd) / 0.017453292519943295
+                ELAngle = GetAngle(ELCenter, ELMajorEnd) / RadCnvt
                 gObj.SetDefaultProperties()
 
                 gObj.StartPt = ELMajorEnd
-                ELPoint.X = Cos(ELStart * 0.017453292519943295) * ELMajor
+                ELPoint.X = Cos(ELStart * RadCnvt) * ELMajor
                 ' Points are taken on the unrotated ellipse at the parameter angle and then
                 ' rotated by the major axis angle. Example: major 10, ratio 0.5 and parameter 90
                 ' give (0,5) before rotation.
-                ELPoint.Y = Sin(ELStart * 0.017453292519943295) * ELMajor * ELRatio
+                ELPoint.Y = Sin(ELStart * RadCnvt) * ELMajor * ELRatio
                 ELPoint = RotatePoint(ZeroPt, ELPoint, ELAngle)
                 gObj.Type = entType.Feed
                 gObj.StartPt.X = ELCenter.X + ELPoint.X
@@ -869,8 +869,8 @@ DXFReadError:
                 ' The parameter advances in 3-degree steps, and each point becomes the end of one
                 ' segment and the start of the next.
                 For ELStep = ELStart To ELEnd Step 3
-                    ELPoint.X = Cos(ELStep * 0.017453292519943295) * ELMajor
-                    ELPoint.Y = Sin(ELStep * 0.017453292519943295) * ELMajor * ELRatio
+                    ELPoint.X = Cos(ELStep * RadCnvt) * ELMajor
+                    ELPoint.Y = Sin(ELStep * RadCnvt) * ELMajor * ELRatio
                     ELPoint = RotatePoint(ZeroPt, ELPoint, ELAngle)
                     gObj.EndPt.X = ELCenter.X + ELPoint.X
                     gObj.EndPt.Y = ELCenter.Y + ELPoint.Y
@@ -884,8 +884,8 @@ DXFReadError:
                 If ELStep <> ELEnd + 3 Then
                     'make sure last point is added
                     ELStep = ELEnd
-                    ELPoint.X = Cos(ELStep * 0.017453292519943295) * ELMajor
-                    ELPoint.Y = Sin(ELStep * 0.017453292519943295) * ELMajor * ELRatio
+                    ELPoint.X = Cos(ELStep * RadCnvt) * ELMajor
+                    ELPoint.Y = Sin(ELStep * RadCnvt) * ELMajor * ELRatio
                     ELPoint = RotatePoint(ZeroPt, ELPoint, ELAngle)
                     gObj.EndPt.X = ELCenter.X + ELPoint.X
                     gObj.EndPt.Y = ELCenter.Y + ELPoint.Y
@@ -1019,8 +1019,8 @@ DXFReadError:
     Private Function GetArcStartEndP(iArc As GeometryEntity) As GeometryEntity
         Dim SA, EA, R As Double
         Dim tmpObj As GeometryEntity
-        SA = iArc.StartPt.X * 0.017453292519943295
-        EA = iArc.StartPt.Y * 0.017453292519943295
+        SA = iArc.StartPt.X * RadCnvt
+        EA = iArc.StartPt.Y * RadCnvt
         R = iArc.EndPt.X
         tmpObj = iArc
         tmpObj.StartPt = New dPoint(iArc.Center.X + Cos(SA) * R, iArc.Center.Y + Sin(SA) * R, 0)

@@ -16,7 +16,7 @@ Module modLogging
     ''' Slots 1..MessageQSize form the ring. Both pointers start at 1 and wrap back to 1, so slot 0
     ''' is never used. The queue is empty when the pointers are equal.
     ''' </summary>
-    Public MessageQ(250) As String
+    Public MessageQ(MessageQSize) As String
     Public Const MessageQSize As Integer = 250
     Public MessageIPtr As Integer = 1  'circular buffer input pointer
     Public MessageOPtr As Integer = 1  'circular pointer output pointer

@@ -154,10 +154,10 @@ Module modPlotCommandPreview
                         If LineConstrainAngle = True Then
                             PPt = New dPoint(MouseX, MouseY, 0)
                             tArc.Center = PPoints(1)
-                            ' 0.017453292519943295 is pi/180, turning degrees into radians.
+                            ' RadCnvt is pi/180, turning degrees into radians.
                             ' Example: 90 becomes 1.5708. The length still follows the mouse
                             ' distance.
-                            PPt = GetPointOnCircle(tArc, LineConstrainedAngle * 0.017453292519943295, tArc.Center.DistanceTo(PPt))
+                            PPt = GetPointOnCircle(tArc, LineConstrainedAngle * RadCnvt, tArc.Center.DistanceTo(PPt))
                             GrTranslate(VP, PPoints(1), tempX1, tempY1, PPt, tempX2, tempY2)
                             gr.DrawLine(MyPen, tempX1, tempY1, tempX2, tempY2)
                         Else
@@ -431,7 +431,7 @@ Module modPlotCommandPreview
                     End If
                     ' Dividing by pi/180 gives degrees. Rotating the selection copy by -s1 aligns
                     ' its extents with the mouse direction.
-                    s1 = GetAngle(tPt1, PPt) / 0.017453292519943295
+                    s1 = GetAngle(tPt1, PPt) / RadCnvt
                     CopySelected(gFile, tFile1)
                     tM = GetRotatedExtents(tFile1, -s1)
                     ' The product of two adjacent side lengths is the area. Example: sides 4 and 3
@@ -1401,7 +1401,7 @@ Module modPlotCommandPreview
                     ' The angle between the reference point and the mouse, both measured around
                     ' P1, is converted to degrees. Example: P2 at 0 degrees and the mouse at 90
                     ' degrees rotate by 90.
-                    RotateGeometry(tFile1, PPoints(1), (s2 - s1) / 0.017453292519943295, False, True)
+                    RotateGeometry(tFile1, PPoints(1), (s2 - s1) / RadCnvt, False, True)
                     DrawPreviewShape(gr, tFile1)
                 End If
                 If NPoints > 0 Then

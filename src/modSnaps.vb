@@ -61,7 +61,7 @@ Module modSnaps
         Dim a, b As Double
 
         'Adjusts X,Y to nearest ortho increment
-        a = GetAngle(X - bX, Y - bY) / 0.017453292519943295
+        a = GetAngle(X - bX, Y - bY) / RadCnvt
         b = (a / PREFS.OrthoAngle) - Fix((a / PREFS.OrthoAngle))
         If b > 0.5 Then
             a = Fix(a / PREFS.OrthoAngle) * PREFS.OrthoAngle + PREFS.OrthoAngle
@@ -69,8 +69,8 @@ Module modSnaps
             a = Fix(a / PREFS.OrthoAngle) * PREFS.OrthoAngle
         End If
         b = Math.Sqrt((X - bX) ^ 2 + (Y - bY) ^ 2)
-        X = bX + Math.Cos(a * 0.017453292519943295) * b
-        Y = bY + Math.Sin(a * 0.017453292519943295) * b
+        X = bX + Math.Cos(a * RadCnvt) * b
+        Y = bY + Math.Sin(a * RadCnvt) * b
 
     End Sub
 
