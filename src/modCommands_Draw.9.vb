@@ -382,7 +382,7 @@ Partial Module modCommands_Draw
         'command prompt
         MsgM = MsgM & "max [R]adius=" & RegionalFormat(CurCFG.FitArcMaxRadius, vF)
         MsgM = MsgM & ", [M]ark center="
-        If CBool(CurCFG.MarkCenter) Then
+        If CurCFG.MarkCenter Then
             MsgM = MsgM & "yes"
         Else
             MsgM = MsgM & "no"
@@ -406,7 +406,7 @@ Partial Module modCommands_Draw
         End If
 
         If cmdStr = "M" Then
-            If CBool(CurCFG.MarkCenter) Then
+            If CurCFG.MarkCenter Then
                 CurCFG.MarkCenter = False
             Else
                 CurCFG.MarkCenter = True
@@ -477,7 +477,7 @@ Partial Module modCommands_Draw
             AddEntity(newEnt)
 
             'if requested, put a point in the center
-            If CBool(CurCFG.MarkCenter) Then MarkPoint(newEnt.Center)
+            If CurCFG.MarkCenter Then MarkPoint(newEnt.Center)
 
             DrawViewport(VP, frmMain.Pic1, Nothing)
             TerminateCommand(False)

@@ -1017,7 +1017,7 @@ Module modConfiguration
             SaveSetting("SketchNC.v1", lCapt, "View start points when selected", CStr(CInt(.ViewStartPointsWhenSelected)))
             SaveSetting("SketchNC.v1", lCapt, "View all points when selected", CStr(CInt(.ViewAllPointsWhenSelected)))
             SaveSetting("SketchNC.v1", lCapt, "Object snap on", CStr(CInt(.OSnapOn)))
-            SaveSetting("SketchNC.v1", lCapt, "Show which points", CStr(CInt(.ShowWhichPoints)))
+            SaveSetting("SketchNC.v1", lCapt, "Show which points", CStr(.ShowWhichPoints))
 #End Region
 #Region "Fonts"
             lCapt = "Fonts"

@@ -424,7 +424,7 @@ EndImport:
             Loop
 
             'look for end of file commands (M02 - M30)
-            Pos = CInt(InStr(1, LineIn, "M", CompareMethod.Text))
+            Pos = InStr(1, LineIn, "M", CompareMethod.Text)
             While Pos > 0
                 Select Case CInt(GetValue(LineIn, Pos + 1))
                     Case 2, 30  'end of program or file
@@ -432,7 +432,7 @@ EndImport:
                         ' progress form closed.
                         Exit For
                 End Select
-                Pos = CInt(InStr(Pos + 1, LineIn, "M", CompareMethod.Text))
+                Pos = InStr(Pos + 1, LineIn, "M", CompareMethod.Text)
             End While
 
             'If Any X, Y or Z  coordinates, put them into entity Obj.

@@ -642,7 +642,7 @@ Public Class ucVCarveControl
         Return retPoint
     End Function
     Private Function MidPoint(ByVal sPt As dPoint, ByVal ePt As dPoint) As dPoint
-        Return New dPoint(CDbl(sPt.X + ePt.X) / 2, CDbl(sPt.Y + ePt.Y) / 2)
+        Return New dPoint((sPt.X + ePt.X) / 2, (sPt.Y + ePt.Y) / 2)
 
     End Function
     ''' <summary>
@@ -652,8 +652,8 @@ Public Class ucVCarveControl
         Dim retPt As dPoint
         Dim pPercent As Double
         pPercent = pDist / Math.Sqrt(((iLine.EndPt.X - iLine.StartPt.X) ^ 2) + ((iLine.EndPt.Y - iLine.StartPt.Y) ^ 2))
-        retPt.X = CDbl(iLine.StartPt.X) + CDbl(((CDbl(iLine.EndPt.X) - CDbl(iLine.StartPt.X)) * pPercent))
-        retPt.Y = CDbl(iLine.StartPt.Y) + CDbl(((CDbl(iLine.EndPt.Y) - CDbl(iLine.StartPt.Y)) * pPercent))
+        retPt.X = iLine.StartPt.X + ((iLine.EndPt.X - iLine.StartPt.X) * pPercent)
+        retPt.Y = iLine.StartPt.Y + ((iLine.EndPt.Y - iLine.StartPt.Y) * pPercent)
         Return retPt
     End Function
     Private Function GetPointAtAngle(ByVal iPt As dPoint, ByVal iAngle As Double, ByVal iLength As Double) As dPoint
