@@ -1280,8 +1280,7 @@ Module modCommands_Edit
     ' Fillets two straight entities
     Public Sub CMD_Fillet_Click(ByVal X As Single, ByVal Y As Single, ByVal Shift As Integer, ByVal NoSnap As Boolean)
         myDebugString = X & Y & Shift & NoSnap
-        Dim NewRadius As Double, IR As Double
-        Dim pickPt As dPoint
+        Dim NFig As Double, IR As Double
         Dim iFig As GeometryEntity
 
         Dim tmpFig() As GeometryEntity = New GeometryEntity(0) {}
@@ -1326,11 +1325,10 @@ Module modCommands_Edit
             FindNearestEntity(gFile, cP, IR, True)
             ' The return value is the number of tangent circles found for that radius, not a
             ' radius. Zero means no fillet fits and the click is ignored.
-            NewRadius = GetCircleTanTanRadius(gFile(PObj(1)), gFile(PObj(2)), IR, tmpFig)
+            NFig = GetCircleTanTanRadius(gFile(PObj(1)), gFile(PObj(2)), IR, tmpFig)
 
-            If NewRadius > 0 Then
-                pickPt = cP
-                iFig = GetNearestCircle(pickPt, tmpFig)
+            If NFig > 0 Then
+                iFig = GetNearestCircle(cP, tmpFig)
                 If FilletEntities(gFile(PObj(1)), PPoints(1), gFile(PObj(2)), PPoints(2), iFig) Then
                     iFig.Color = GetDefaultColor()
                     iFig.Layer = ActiveLayer
@@ -1468,8 +1466,7 @@ Module modCommands_Edit
     ' Chamfers two straight entities
     Public Sub CMD_Chamfer_Click(ByVal X As Single, ByVal Y As Single, ByVal Shift As Integer, ByVal NoSnap As Boolean)
         myDebugString = X & Y & Shift & NoSnap
-        Dim NewLength As Double, IR As Double
-        Dim pickPt As dPoint
+        Dim NFig As Double, IR As Double
         Dim iFig As modGeometryDefinitions.GeometryEntity
 
         Dim tmpFig() As modGeometryDefinitions.GeometryEntity = New modGeometryDefinitions.GeometryEntity(0) {}
@@ -1512,11 +1509,10 @@ Module modCommands_Edit
             ' As for the fillet, the distance from the snapped click to the nearest entity becomes
             ' the radius of the tangent circle the chamfer is built from.
             FindNearestEntity(gFile, cP, IR, True)
-            NewLength = GetCircleTanTanRadius(gFile(PObj(1)), gFile(PObj(2)), IR, tmpFig)
+            NFig = GetCircleTanTanRadius(gFile(PObj(1)), gFile(PObj(2)), IR, tmpFig)
 
-            If NewLength > 0 Then
-                pickPt = cP
-                iFig = GetNearestCircle(pickPt, tmpFig)
+            If NFig > 0 Then
+                iFig = GetNearestCircle(cP, tmpFig)
                 If FilletEntities(gFile(PObj(1)), PPoints(1), gFile(PObj(2)), PPoints(2), iFig) Then
 
                     ' As in the option handler, the chamfer is a straight feed between the end
