@@ -1556,18 +1556,18 @@ ErrorHandler:
     Public Function [SecondsToTime](ByVal lSeconds) As Object
         On Error GoTo ErrorHandler
         Dim hrs As Long
-        Dim Secs As Long
         Dim mins As Long
+        Dim secs As Long
         'this routine takes a value of seconds in long format and converts 
         'it into a time string with hours, minutes, and seconds 
         hrs = lSeconds \ 3600
-        ' Secs holds whole minutes and mins holds leftover seconds from here on, so the output
-        ' reads h:mm:ss. For example, 3725 gives hrs 1, then Secs 2 and mins 5, which is
+        ' mins holds whole minutes and secs holds leftover seconds from here on, so the output
+        ' reads h:mm:ss. For example, 3725 gives hrs 1, then mins 2 and secs 5, which is
         ' "1:02:05". Hours are not zero-padded and do not wrap at 24.
-        mins = lSeconds - (hrs * 3600)
-        Secs = mins \ 60
-        mins = mins - (Secs * 60)
-        SecondsToTime = hrs & ":" & Format(Secs, "00") & ":" & Format(mins, "00")
+        secs = lSeconds - (hrs * 3600)
+        mins = secs \ 60
+        secs = secs - (mins * 60)
+        SecondsToTime = hrs & ":" & Format(mins, "00") & ":" & Format(secs, "00")
         Exit Function
 ErrorHandler:
         Return ""

@@ -117,7 +117,7 @@ Public Class FrmLayers
 
     Private Sub LblLayerColor_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblLayerColor.Click
         Dim s As String
-        On Error GoTo GTNError
+        On Error GoTo ErrHandler
         PickedColor = ColorToLong(lblLayerColor.BackColor)
         Call frmColorPicker.ShowDialog()
         ' -1000 means no colour was picked; the layer stays unchanged.
@@ -132,7 +132,7 @@ Public Class FrmLayers
         Call DrawViewport(VP, frmMain.Pic1)
         Exit Sub
 
-GTNError:                   'Errors brought here
+ErrHandler:                 'Errors brought here
         s = "Error in frmLayers::LblLayerColor_Click!  " & Format$(Err.Number) & ", " & Err.Description
         AddToErrorLog(s)
     End Sub

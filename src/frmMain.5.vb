@@ -554,19 +554,19 @@ ErrHandler:
     End Sub
 
 
-    Public Function LoadDXFFile(ByVal ast As String, Optional ByVal bInsert As Boolean = False) As Boolean
+    Public Function LoadDXFFile(ByVal fPath As String, Optional ByVal bInsert As Boolean = False) As Boolean
 
         On Error GoTo ErrHandler
 
         ' read and convert DXF to gCode
-        If TestForBinaryDXF(ast) Then
-            MsgM = "The file """ & ast & """" & vbCrLf
+        If TestForBinaryDXF(fPath) Then
+            MsgM = "The file """ & fPath & """" & vbCrLf
             MsgM = MsgM & "is a binary DXF file and cannot be loaded by SketchNC"
             MsgR = MsgBox(MsgM, MsgBoxStyle.Exclamation, "SketchNC")
             Return False
         End If
 
-        If Not System.IO.File.Exists(ast) Then Return False
+        If Not System.IO.File.Exists(fPath) Then Return False
 
         If Not bInsert Then
             ClearDrawing(VP, Pic1)
@@ -574,12 +574,12 @@ ErrHandler:
         End If
 
         ' get layer names
-        Call GetLayerNames(ast, Not bInsert)
+        Call GetLayerNames(fPath, Not bInsert)
 
         If CancelOperation Then Return False
 
         ' preload blocks
-        Call LoadDXFLayer(ast, "", Not bInsert, True)
+        Call LoadDXFLayer(fPath, "", Not bInsert, True)
         If CancelOperation Then
             ClearDrawing(VP, Pic1)
             stMessage.Text = ""
@@ -587,7 +587,7 @@ ErrHandler:
         End If
 
         ' load drawing
-        Call LoadDXFLayer(ast, "", False, False)
+        Call LoadDXFLayer(fPath, "", False, False)
 
         ' sort geometry
         Call SortGeometryByLayer(gFile)
@@ -770,17 +770,17 @@ ErrHandler:
     ''' Shows a drawing position in the status bar.
     ''' </summary>
     Private Sub ShowPosition(X As Double, Y As Double)
-        Dim bakText, vText As String
+        Dim hText, vText As String
 
-        bakText = RegionalFormat(X, "###0.0000")
+        hText = RegionalFormat(X, "###0.0000")
         vText = RegionalFormat(Y, "###0.0000")
 
         ' The Y value is left-padded to 10 characters. For example, "12.5000" (7 characters) gets
         ' 3 spaces.
         If vText.Length > 10 Then
-            sbarPos.Text = bakText & ", " & vText
+            sbarPos.Text = hText & ", " & vText
         Else
-            sbarPos.Text = bakText & ", " & Space(10 - vText.Length) & vText
+            sbarPos.Text = hText & ", " & Space(10 - vText.Length) & vText
         End If
     End Sub
 

@@ -79,7 +79,7 @@ Partial Public Class frmMain
 
         Dim ii As Integer
         Dim E As GeometryEntity
-        Dim dR As Single
+        Dim dProgressVal As Single
         Dim sw As Stopwatch = Stopwatch.StartNew()
 
         CMDActive = True
@@ -116,8 +116,8 @@ Partial Public Class frmMain
             ' Progress is refreshed at most every 250 ms so that DoEvents does not dominate the
             ' loop. For example, ii = 500 of 2000 gives Fix(25.0) = 25%.
             If sw.ElapsedMilliseconds > 250 Then
-                dR = Fix(ii / UBound(gFile) * 100)
-                frmProgress.Value = dR
+                dProgressVal = Fix(ii / UBound(gFile) * 100)
+                frmProgress.Value = dProgressVal
                 Application.DoEvents()
                 sw.Restart()
                 ' CancelOperation can only change while DoEvents runs. Exiting keeps whatever was
@@ -163,7 +163,7 @@ Partial Public Class frmMain
         Application.DoEvents()
 
         Dim sw As Stopwatch = Stopwatch.StartNew()
-        Dim dR As Single
+        Dim dProgressVal As Single
         Dim ii As Integer
         Dim E As GeometryEntity
 
@@ -182,8 +182,8 @@ Partial Public Class frmMain
             End If
 
             If sw.ElapsedMilliseconds > 250 Then
-                dR = Fix(ii / UBound(gFile) * 100)
-                frmProgress.Value = dR
+                dProgressVal = Fix(ii / UBound(gFile) * 100)
+                frmProgress.Value = dProgressVal
                 Application.DoEvents()
                 sw.Restart()
                 If CancelOperation Then Exit For
@@ -524,9 +524,8 @@ Partial Public Class frmMain
         DrawViewport(VP, Pic1, Nothing)
     End Sub
     Private Sub ShowSelectionCount(CountBefore As Integer, CountAfter As Integer, selIndex As Integer)
-        ' This is an Integer despite its name. It holds the size of the selection change
-        ' regardless of direction.
-        Dim strCount As Integer = Math.Abs(CountAfter - CountBefore)
+        ' This holds the size of the selection change regardless of direction.
+        Dim iCount As Integer = Math.Abs(CountAfter - CountBefore)
         GetUsedGroups(gFile)
         Dim strMsg As String
         Dim ixGrp As Integer
@@ -547,10 +546,10 @@ Partial Public Class frmMain
             End If
         ElseIf ixGrp > 0 And uGroups(ixGrp) = (CountAfter - CountBefore) Then
             'is a group
-            If strCount = 1 Then
+            If iCount = 1 Then
                 strMsg &= "Group " & gFile(selIndex).Group & " selected, containing 1 entity"
             Else
-                strMsg &= "Group " & gFile(selIndex).Group & " selected, containing " & strCount & " entities"
+                strMsg &= "Group " & gFile(selIndex).Group & " selected, containing " & iCount & " entities"
             End If
 
         Else

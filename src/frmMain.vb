@@ -23,7 +23,7 @@ Partial Public Class frmMain
     ''' This starts at 0, not -1, so before the layer combobox is first used it names the first item
     ''' rather than "no selection".
     ''' </summary>
-    Private LastSelectedIndex As Integer 'keep track of the last selected item in the layer combobox to use in edit layers
+    Private LastSelectedIndex As Integer 'the last entity index that Select By Index or Select Next picked
 #End Region
 
 #Region "public variables"

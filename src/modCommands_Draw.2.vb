@@ -153,7 +153,7 @@ Partial Module modCommands_Draw
         Dim TempGeom As GeometryEntity
         Dim TempPt As dPoint
         Dim dR As Double
-        Dim TempCirc1, TempCirc2 As GeometryEntity
+        Dim TempLine1, TempLine2 As GeometryEntity
 
         'processing for rectangle defined corner point, corner point and width
 
@@ -201,22 +201,22 @@ Partial Module modCommands_Draw
                 TempPt = PointPerp(TempGeom, cP)
                 dR = cP.DistanceTo(TempPt)
 
-                TempCirc1 = CreateLineAtAngle(PPoints(1), GetAngle(TempPt, cP), dR)
-                TempCirc2 = CreateLineAtAngle(PPoints(2), GetAngle(TempPt, cP), dR)
+                TempLine1 = CreateLineAtAngle(PPoints(1), GetAngle(TempPt, cP), dR)
+                TempLine2 = CreateLineAtAngle(PPoints(2), GetAngle(TempPt, cP), dR)
 
-                TempGeom = New GeometryEntity(entType.Feed, TempCirc2.StartPt, TempCirc2.EndPt, Nothing, 0, CommandGroup, -1)
+                TempGeom = New GeometryEntity(entType.Feed, TempLine2.StartPt, TempLine2.EndPt, Nothing, 0, CommandGroup, -1)
                 AddEntity(TempGeom)
 
-                TempGeom = New GeometryEntity(entType.Feed, TempCirc2.EndPt, TempCirc1.EndPt, Nothing, 0, CommandGroup, -1)
+                TempGeom = New GeometryEntity(entType.Feed, TempLine2.EndPt, TempLine1.EndPt, Nothing, 0, CommandGroup, -1)
                 AddEntity(TempGeom)
 
-                TempGeom = New GeometryEntity(entType.Feed, TempCirc1.EndPt, PPoints(1), Nothing, 0, CommandGroup, -1)
+                TempGeom = New GeometryEntity(entType.Feed, TempLine1.EndPt, PPoints(1), Nothing, 0, CommandGroup, -1)
                 AddEntity(TempGeom)
 
                 If CurCFG.MarkCenter = True Then
                     ' The first corner and the offset second corner are diagonal opposites, so
                     ' their midpoint is the centre.
-                    MarkPoint(GetLineMidPoint(PPoints(1), TempCirc2.EndPt), CommandGroup)
+                    MarkPoint(GetLineMidPoint(PPoints(1), TempLine2.EndPt), CommandGroup)
                 End If
 
             End If

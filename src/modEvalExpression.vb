@@ -82,7 +82,7 @@ Module modEvalExpression
         '--Test to determine if an expression needs to be evaluated
         Dim Temp As String
         Dim Lp As Integer
-        Dim FoundDP As Boolean = False
+        Dim FoundNonNumeric As Boolean = False
 
         For Lp = 1 To Len(xStr)
             Temp = Mid(xStr, Lp, 1)
@@ -90,8 +90,8 @@ Module modEvalExpression
                 If InStr(1, "-+", Temp, vbTextCompare) > 0 Then
                     If Lp > 1 Then Return True
                 End If
-                If FoundDP Then Return True
-                FoundDP = True
+                If FoundNonNumeric Then Return True
+                FoundNonNumeric = True
             End If
         Next
 

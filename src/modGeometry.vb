@@ -3427,7 +3427,7 @@ Sortstart:
         Dim SumXsqd As Double
         Dim A1 As Double
         Dim B1 As Double
-        Dim iArc As New GeometryEntity
+        Dim iLine As New GeometryEntity
 
         For R = sIndex To eIndex
             If R = sIndex Or dPts(R).X < XMn Then XMn = dPts(R).X
@@ -3445,10 +3445,10 @@ Sortstart:
         ' All X equal gives a vertical line through the average X, from the lowest to the highest
         ' Y. This also covers all points being the same.
         If XMn = XMx Then
-            iArc.StartPt.X = XAvg
-            iArc.StartPt.Y = YMn
-            iArc.EndPt.X = XAvg
-            iArc.EndPt.Y = YMx
+            iLine.StartPt.X = XAvg
+            iLine.StartPt.Y = YMn
+            iLine.EndPt.X = XAvg
+            iLine.EndPt.Y = YMx
 
         ElseIf Math.Abs(XMx - XMn) > Math.Abs(YMx - YMn) Then
             ' points spread mostly horizontal
@@ -3463,10 +3463,10 @@ Sortstart:
             A1 = SumMult / SumXsqd
             B1 = YAvg - A1 * XAvg
 
-            iArc.StartPt.X = XMn
-            iArc.StartPt.Y = (XMn * A1) + B1
-            iArc.EndPt.X = XMx
-            iArc.EndPt.Y = (XMx * A1) + B1
+            iLine.StartPt.X = XMn
+            iLine.StartPt.Y = (XMn * A1) + B1
+            iLine.EndPt.X = XMx
+            iLine.EndPt.Y = (XMx * A1) + B1
 
         Else
             ' vertical line (or something like that)
@@ -3479,14 +3479,14 @@ Sortstart:
             A1 = SumMult / SumXsqd
             B1 = XAvg - (A1 * YAvg)
 
-            iArc.StartPt.Y = YMn
-            iArc.StartPt.X = (YMn * A1) + B1
-            iArc.EndPt.Y = YMx
-            iArc.EndPt.X = (YMx * A1) + B1
+            iLine.StartPt.Y = YMn
+            iLine.StartPt.X = (YMn * A1) + B1
+            iLine.EndPt.Y = YMx
+            iLine.EndPt.X = (YMx * A1) + B1
 
         End If
 
-        Return iArc
+        Return iLine
 
     End Function
 

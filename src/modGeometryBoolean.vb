@@ -220,7 +220,7 @@ Module modGeometryBoolean
     '2=Subtract : Subtract profile 1 with profile 2
     '3=Difference : Join profiles but cut off their intersections
     Public Sub JoinProfiles(ByRef iFile() As GeometryEntity, ByRef jFile() As GeometryEntity, ByVal bJoin As Integer)
-        Dim i As Integer, LeftOut As Boolean, RightOut As Boolean
+        Dim i As Integer, LeftInside As Boolean, RightInside As Boolean
 
         Dim ArcStartPt As dPoint
 
@@ -242,24 +242,24 @@ Module modGeometryBoolean
         SplitProfiles(iFile, jFile)
 
         'Mark the first segment of profile i being inside/outside profile j
-        LeftOut = IsPointInsideProfile(iFile(1).StartPt, jFile)
-        RightOut = IsPointInsideProfile(iFile(1).EndPt, jFile)
+        LeftInside = IsPointInsideProfile(iFile(1).StartPt, jFile)
+        RightInside = IsPointInsideProfile(iFile(1).EndPt, jFile)
 
         Select Case bJoin
             ' Union and Difference delete the segments of i lying inside j. Subtract keeps exactly
             ' those segments and deletes the rest.
-            Case 1, 3 : iFile(1).Selected = (LeftOut = True) And (RightOut = True)
-            Case 2 : iFile(1).Selected = ((LeftOut = True) And (RightOut = True)) = False
+            Case 1, 3 : iFile(1).Selected = (LeftInside = True) And (RightInside = True)
+            Case 2 : iFile(1).Selected = ((LeftInside = True) And (RightInside = True)) = False
         End Select
 
         'Run through all segments of the profile and find their location based on their endpoints
         For i = 2 To UBound(iFile)
             'Mark the entity based on the purpose of the join
-            LeftOut = RightOut
-            RightOut = IsPointInsideProfile(iFile(i).EndPt, jFile)
+            LeftInside = RightInside
+            RightInside = IsPointInsideProfile(iFile(i).EndPt, jFile)
             Select Case bJoin
-                Case 1, 3 : iFile(i).Selected = (LeftOut = True) And (RightOut = True)
-                Case 2 : iFile(i).Selected = ((LeftOut = True) And (RightOut = True)) = False
+                Case 1, 3 : iFile(i).Selected = (LeftInside = True) And (RightInside = True)
+                Case 2 : iFile(i).Selected = ((LeftInside = True) And (RightInside = True)) = False
             End Select
         Next i
 
@@ -283,24 +283,24 @@ Module modGeometryBoolean
         Next i
 
         'Mark the first segment of profile j being inside/outside profile i
-        LeftOut = IsPointInsideProfile(jFile(1).StartPt, iFile)
-        RightOut = IsPointInsideProfile(jFile(1).EndPt, iFile)
+        LeftInside = IsPointInsideProfile(jFile(1).StartPt, iFile)
+        RightInside = IsPointInsideProfile(jFile(1).EndPt, iFile)
 
         ' Mode 3 treats profile j as in Subtract, deleting its outside segments, while profile i
         ' was treated as in Union.
         Select Case bJoin
-            Case 1 : jFile(1).Selected = (LeftOut = True) And (RightOut = True) 'Union
-            Case 2, 3 : jFile(1).Selected = ((LeftOut = True) And (RightOut = True)) = False 'Subtract
+            Case 1 : jFile(1).Selected = (LeftInside = True) And (RightInside = True) 'Union
+            Case 2, 3 : jFile(1).Selected = ((LeftInside = True) And (RightInside = True)) = False 'Subtract
         End Select
 
         'Run through all segments of the profile and find their location based on their endpoints
         For i = 2 To UBound(jFile)
             'Mark the entity based on the purpose of the join
-            LeftOut = RightOut
-            RightOut = IsPointInsideProfile(jFile(i).EndPt, iFile)
+            LeftInside = RightInside
+            RightInside = IsPointInsideProfile(jFile(i).EndPt, iFile)
             Select Case bJoin
-                Case 1 : jFile(i).Selected = (LeftOut = True) And (RightOut = True)
-                Case 2, 3 : jFile(i).Selected = ((LeftOut = True) And (RightOut = True)) = False
+                Case 1 : jFile(i).Selected = (LeftInside = True) And (RightInside = True)
+                Case 2, 3 : jFile(i).Selected = ((LeftInside = True) And (RightInside = True)) = False
             End Select
         Next i
 

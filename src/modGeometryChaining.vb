@@ -705,9 +705,9 @@ Module modGeometryChaining
         Dim sIndex, tIndex, Count1, CntOut As Integer
 
         Dim GapChainTolerance As Double
-        Dim eDist, eStartDist As Double
+        Dim sEndDist, eStartDist As Double
         Dim sEndIndex, sStartIndex, eEndIndex As Integer
-        Dim sDist, sStartDist, tDist As Double
+        Dim eEndDist, sStartDist, tDist As Double
         Dim Used As Boolean
         Dim Cnt As Integer
         Dim tProgress As Single
@@ -804,11 +804,11 @@ TryAgain:
         ' stay 1.0 and all indexes -1. Both "<" tests are then False and nothing is added.
         sStartDist = 1.0
         sStartIndex = -1
-        eDist = 1.0
+        sEndDist = 1.0
         sEndIndex = -1
         eStartDist = 1.0
         Ie2Index = -1
-        sDist = 1.0
+        eEndDist = 1.0
         eEndIndex = -1
 
         ' One scan of the unconsumed entities finds four nearest matches: a start and an end near
@@ -827,8 +827,8 @@ TryAgain:
                 End If
 
                 tDist = Ie1.StartPt.DistanceTo(Ie2.EndPt)
-                If tDist < eDist Or sEndIndex < 0 Then
-                    eDist = tDist
+                If tDist < sEndDist Or sEndIndex < 0 Then
+                    sEndDist = tDist
                     sEndIndex = sIndex
                 End If
 
@@ -842,15 +842,15 @@ TryAgain:
                 End If
 
                 tDist = Ie.EndPt.DistanceTo(Ie2.EndPt)
-                If tDist < sDist Or eEndIndex < 0 Then
-                    sDist = tDist
+                If tDist < eEndDist Or eEndIndex < 0 Then
+                    eEndDist = tDist
                     eEndIndex = sIndex
                 End If
             End If
         Next
 
         ' Add this line segment to the temporary file array.
-        If eStartDist < sDist Then
+        If eStartDist < eEndDist Then
 
             If Ie2Index >= 0 Then
                 ' Ie2 queries the end of Ie.  see if it is within the tolerance
@@ -867,7 +867,7 @@ TryAgain:
 
             If eEndIndex >= 0 Then
                 ' Ie2 queries the end of Ie. See if it is within the tolerance
-                If sDist < GapChainTolerance And Not gFile(eEndIndex).Selected Then
+                If eEndDist < GapChainTolerance And Not gFile(eEndIndex).Selected Then
                     ' Reverse the direction.
                     Ie1File(Cnt) = ReverseObjDir(gFile(eEndIndex))
                     gFile(eEndIndex).Selected = True
@@ -878,7 +878,7 @@ TryAgain:
             End If
         End If
 
-        If sStartDist < eDist Then
+        If sStartDist < sEndDist Then
 
             ' The tail step above may already have taken this same entity in this pass.
             ' Re-checking Selected here and at the other head branch stops one entity being added
@@ -906,7 +906,7 @@ TryAgain:
 
             If sEndIndex >= 0 Then
                 ' IE2 queries the start of Ie1.  see if it is within the tolerance
-                If eDist < GapChainTolerance And Not gFile(sEndIndex).Selected Then
+                If sEndDist < GapChainTolerance And Not gFile(sEndIndex).Selected Then
                     ' place ie2 before ie1
                     For I = Cnt To 1 Step -1
                         Ie1File(I) = Ie1File(I - 1)
@@ -988,9 +988,9 @@ DebugPoint:
         Dim sIndex, tIndex, Count1, CntOut As Integer
 
         Dim GapChainTolerance As Double
-        Dim eDist, eStartDist As Double
+        Dim sEndDist, eStartDist As Double
         Dim sEndIndex, sStartIndex, eEndIndex As Integer
-        Dim sDist, sStartDist, tDist As Double
+        Dim eEndDist, sStartDist, tDist As Double
         Dim Used As Boolean
         Dim Cnt As Integer
         Dim tProgress As Single
@@ -1072,11 +1072,11 @@ TryAgain:
 
         sStartDist = 1.0
         sStartIndex = -1
-        eDist = 1.0
+        sEndDist = 1.0
         sEndIndex = -1
         eStartDist = 1.0
         Ie2Index = -1
-        sDist = 1.0
+        eEndDist = 1.0
         eEndIndex = -1
 
         For sIndex = myStartIndex To myEndIndex
@@ -1092,8 +1092,8 @@ TryAgain:
                 End If
 
                 tDist = Ie1.StartPt.DistanceTo(Ie2.EndPt)
-                If tDist < eDist Or sEndIndex < 0 Then
-                    eDist = tDist
+                If tDist < sEndDist Or sEndIndex < 0 Then
+                    sEndDist = tDist
                     sEndIndex = sIndex
                 End If
 
@@ -1104,15 +1104,15 @@ TryAgain:
                 End If
 
                 tDist = Ie.EndPt.DistanceTo(Ie2.EndPt)
-                If tDist < sDist Or eEndIndex < 0 Then
-                    sDist = tDist
+                If tDist < eEndDist Or eEndIndex < 0 Then
+                    eEndDist = tDist
                     eEndIndex = sIndex
                 End If
             End If
         Next
 
         ' Add this line segment to the temporary file array.
-        If eStartDist < sDist Then
+        If eStartDist < eEndDist Then
 
             If Ie2Index >= 0 Then
                 ' Ie2 queries the end of Ie.  see if it is within the tolerance
@@ -1129,7 +1129,7 @@ TryAgain:
 
             If eEndIndex >= 0 Then
                 ' Ie2 queries the end of Ie. See if it is within the tolerance
-                If sDist < GapChainTolerance And Not iFile(eEndIndex).Selected Then
+                If eEndDist < GapChainTolerance And Not iFile(eEndIndex).Selected Then
                     ' Reverse the direction.
                     Ie1File(Cnt) = ReverseObjDir(iFile(eEndIndex))
                     iFile(eEndIndex).Selected = True
@@ -1140,7 +1140,7 @@ TryAgain:
             End If
         End If
 
-        If sStartDist < eDist Then
+        If sStartDist < sEndDist Then
 
             If sStartIndex >= 0 Then
                 ' Ie2 queries the start of Ie1.  see if it is within the tolerance
@@ -1163,7 +1163,7 @@ TryAgain:
 
             If sEndIndex >= 0 Then
                 ' IE2 queries the start of Ie1.  see if it is within the tolerance
-                If eDist < GapChainTolerance And Not iFile(sEndIndex).Selected Then
+                If sEndDist < GapChainTolerance And Not iFile(sEndIndex).Selected Then
                     ' place ie2 before ie1
                     For I = Cnt To 1 Step -1
                         Ie1File(I) = Ie1File(I - 1)

@@ -46,7 +46,7 @@ Module modGeometryOffsetting
 
         Dim selCount As Integer
         Dim thr As Threading.Thread
-        Dim resSquare() As GeometryEntity
+        Dim resCopy() As GeometryEntity
         Const ProgressThresh As Integer = 100
         Dim SWatch As New Stopwatch
 
@@ -148,14 +148,14 @@ Module modGeometryOffsetting
             End If
 
             ' Copy the results out and reset the module array so the next call starts empty.
-            resSquare = CType(offsetResults.Clone, GeometryEntity())
+            resCopy = CType(offsetResults.Clone, GeometryEntity())
             ReDim offsetResults(0)
 
-            If AutoChain Then Call ChainGeometry(resSquare)
+            If AutoChain Then Call ChainGeometry(resCopy)
 
             OffsetInProgress = False
 
-            Return resSquare
+            Return resCopy
 
         End If
 

@@ -1174,7 +1174,7 @@ ErrHandler:
         Dim dlgOpenFile As New OpenFileDialog()
         Dim sTitle As String
         Dim sLine, usLine As String
-        Dim commentIndex As Integer
+        Dim equalsIndex As Integer
         Dim section As String = ""
         Dim key As String
         Dim sval As Double
@@ -1195,15 +1195,15 @@ ErrHandler:
 
             Select Case section
                 Case "G-CODE SETTINGS"
-                    commentIndex = InStr(1, usLine, "=")
-                    If commentIndex > 0 Then
+                    equalsIndex = InStr(1, usLine, "=")
+                    If equalsIndex > 0 Then
                         ' The key is the text before the first "=", for example "DECIMALS"
                         ' from "Decimals = 3".
-                        key = Trim(usLine.Substring(0, commentIndex - 1))
-                        If commentIndex < Len(usLine) Then
+                        key = Trim(usLine.Substring(0, equalsIndex - 1))
+                        If equalsIndex < Len(usLine) Then
                             ' Val reads only the leading number and uses a period as the
                             ' decimal point.
-                            sval = Val(Trim(Mid(usLine, commentIndex + 1)))
+                            sval = Val(Trim(Mid(usLine, equalsIndex + 1)))
                         Else
                             ' When "=" is the last character the key is cleared, so an empty
                             ' value leaves that setting unchanged.

@@ -34,7 +34,7 @@ Module modGeometryVCarve
         Dim tCount As Integer = 0
         Dim chn As Integer = 0
         Dim alldone As Boolean = False
-        Const pixelCutoff As Double = 100
+        Const progressInterval As Double = 100
         Dim swView As New Stopwatch
         swView.Start()
 
@@ -61,10 +61,10 @@ Module modGeometryVCarve
         chainCount = tCount 'reset to actual count
 
         ' This loop waits on the UI thread. The form is updated and DoEvents is pumped only after
-        ' more than pixelCutoff (100 ms) has passed, so the poll stays cheap while the form stays
+        ' more than progressInterval (100 ms) has passed, so the poll stays cheap while the form stays
         ' responsive.
         Do
-            If swView.ElapsedMilliseconds > pixelCutoff Then
+            If swView.ElapsedMilliseconds > progressInterval Then
                 ' Shows the average computed on the previous pass; the first display uses the
                 ' initial 0.
                 frmProgress.Value = progressValue
@@ -145,7 +145,7 @@ L0:
         ' Tangent of half the included angle, with degrees converted to radians. A 90 degree bit
         ' gives 1, so depth equals the radius; a 60 degree bit gives about 0.577, so radius 0.5
         ' cuts about 0.866 deep.
-        angle = Math.Tan(ToolAngle * 0.017453292519943295 * 0.5)
+        angle = Math.Tan(ToolAngle * RadCnvt * 0.5)
 
         ReDim rFile(0)
 

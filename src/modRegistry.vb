@@ -48,7 +48,7 @@ Module modRegistry
         Dim MaxVar As Integer = MaxVarLength()
         Dim i As Integer
         Dim varCount As Integer = 0
-        Dim EsT(0) As String
+        Dim varNames(0) As String
 
         allsettings = GetAllSettings("SketchNC.v1", "Script Variables")
         If Not IsNothing(allsettings) Then
@@ -57,19 +57,19 @@ Module modRegistry
                 strVarValue = allsettings(i, 1)
                 If Not IsNothing(strVarName) Then
                     varCount += 1
-                    If varCount > UBound(EsT) Then
+                    If varCount > UBound(varNames) Then
                         ' Grows 21 slots at a time; the trim below cuts the array to exactly
                         ' varCount + 1 elements.
-                        ReDim Preserve EsT(varCount + 20)
+                        ReDim Preserve varNames(varCount + 20)
                     End If
                     If IncludeValue Then strVarName = PadStringAfter(strVarName, MaxVar, " ") & " = " & strVarValue
-                    EsT(varCount) = strVarName
+                    varNames(varCount) = strVarName
                 End If
             Next
         End If
 
-        ReDim Preserve EsT(varCount)
-        Return EsT
+        ReDim Preserve varNames(varCount)
+        Return varNames
 
     End Function
 

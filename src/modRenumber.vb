@@ -29,7 +29,7 @@ Module modRenumber
     Public Sub RenumberFile(ByVal iRTB As System.Windows.Forms.RichTextBox,
                             ByVal StartBlock As Integer, ByVal BlockInc As Integer, ByVal MaxDigits As Integer,
                             ByVal RStyle As Integer, ByVal AddSpc As Boolean)
-        Dim InFil As Integer = 0
+        Dim OutFil1 As Integer = 0
         Dim OutFil As Integer = 0
         Dim OutTempFile As String = ""
 
@@ -92,9 +92,9 @@ Module modRenumber
             If CancelOperation Then GoTo Finish
         Next iStr
 
-        InFil = FreeFile()
+        OutFil1 = FreeFile()
         OutTempFile = Path.GetTempFileName
-        FileOpen(InFil, OutTempFile, OpenMode.Output)
+        FileOpen(OutFil1, OutTempFile, OpenMode.Output)
         ' k now holds the next new block number, not a text position.
         k = StartBlock
         For Each iStr In IO.File.ReadAllLines(InTempFile, System.Text.Encoding.Default)
@@ -176,12 +176,12 @@ Module modRenumber
                 End If
             End If
 WriteLine:
-            PrintLine(InFil, ast)
+            PrintLine(OutFil1, ast)
             PrCount += 1
             If PrCount Mod 50 = 0 Then Application.DoEvents()
             If CancelOperation Then GoTo Finish
         Next iStr
-        FileClose(InFil)
+        FileClose(OutFil1)
 
         OutFil = FreeFile()
         OutTempFile2 = Path.GetTempFileName

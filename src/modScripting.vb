@@ -105,7 +105,7 @@ Module modScripting
         Dim data As String
         Dim chr As String
         Dim sLists() As String
-        Dim bCanFilter As Boolean
+        Dim bInQuotes As Boolean
         'procedure:
         '     all comments are removed
         '     all lines separated by CR/LF
@@ -120,25 +120,25 @@ Module modScripting
         For Each data In sLists
             ' Quote state starts fresh on every line, so an unclosed quote does not carry into the
             ' next line.
-            bCanFilter = False
+            bInQuotes = False
             lineout = ""
             For i = 1 To data.Length
                 chr = Mid(data, i, 1)
-                ' bCanFilter is True while inside a string literal. A doubled quote toggles it
+                ' bInQuotes is True while inside a string literal. A doubled quote toggles it
                 ' twice, so the state stays correct. Example: x = "it's" ' note keeps x = "it's"
                 ' with its trailing space.
                 If chr = """" Then
                     'leading quote - stop character filtering for lines until next quote
                     lineout = lineout & chr
-                    If bCanFilter Then
-                        bCanFilter = False
+                    If bInQuotes Then
+                        bInQuotes = False
                     Else
-                        bCanFilter = True
+                        bInQuotes = True
                     End If
                 Else
                     If chr = "'" Then
                         'start of comment section - just exit loop
-                        If Not bCanFilter Then Exit For
+                        If Not bInQuotes Then Exit For
                         lineout = lineout & chr
                     Else
                         lineout = lineout & chr
