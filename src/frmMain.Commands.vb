@@ -103,7 +103,7 @@ Partial Public Class frmMain
             If DXFLayers(E.Layer).Enable Then
                 Select Case E.Type
                     Case entType.CWArc, entType.CCWArc
-                        If Math.Abs(E.StartRadius() - E.EndRadius()) > 0.0001 Then
+                        If Math.Abs(E.StartRadius() - E.EndRadius()) > minR Then
                             ' The arc is changed as well as selected: its end point is moved onto
                             ' the start radius at the same end angle, so the entity no longer
                             ' spirals.

@@ -65,6 +65,23 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub SelectSpiralArcsTakesTheMinimumRadiusDifferenceTypedInTheInputBox()
+        Dim f = App.Main
+        App.NewDrawing()
+        ' end radii 10.01 and 10.0003 against start radius 10
+        AddEntity(New GeometryEntity(entType.CCWArc, New dPoint(10, 0), New dPoint(0, 10.01), New dPoint(0, 0)))
+        AddEntity(New GeometryEntity(entType.CCWArc, New dPoint(10, 0), New dPoint(0, 10.0003), New dPoint(0, 0)))
+        Dim box = Forms.frmInputBox
+        Answer(box, Sub()
+                        box.txtInput.Text = "0.005"
+                        box.btnOk.PerformClick()
+                    End Sub, Sub() f.MnuEditSelectSpiralArcs.PerformClick())
+        Assert.Equal("1", SelectedIndexes())
+        Assert.Equal(10, gFile(1).EndRadius, 6)
+        Assert.Equal(10.0003, gFile(2).EndRadius, 6)
+    End Sub
+
+    <Fact>
     Public Sub SelectByIndexChangesNothingOnCancelOrEmptyInput()
         Dim f = App.Main
         App.NewDrawing()
