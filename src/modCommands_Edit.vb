@@ -463,6 +463,11 @@ Module modCommands_Edit
                             strList(addCnt) = Current
                         End If
                     Case Else
+                        ' Points and other entities that cannot be split are copied across as
+                        ' they are.
+                        addCnt += 1
+                        ReDim Preserve strList(addCnt)
+                        strList(addCnt) = Current
                 End Select
             Else
                 addCnt += 1
@@ -1651,6 +1656,7 @@ Module modCommands_Edit
                 ' becomes 13.
                 NewRadius = gFile(PObj(1)).Center.DistanceTo(cP)
                 gFile(PObj(1)).StartPt.X = gFile(PObj(1)).Center.X + NewRadius
+                gFile(PObj(1)).StartPt.Y = gFile(PObj(1)).Center.Y
                 gFile(PObj(1)).EndPt = gFile(PObj(1)).StartPt
             Else
                 ' For an arc, the end points stay fixed and the centre is recomputed through start

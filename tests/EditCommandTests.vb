@@ -219,6 +219,13 @@ Public Class EditCommandTests
         Typed("50,50")
         Assert.Equal(5, UBound(gFile))
         Assert.Contains("new entities", f.stMessage.Text)
+        ' a point selected with a line stays in the drawing
+        Start()
+        AddLine(0, 0, 10, 0) : AddEntity(New GeometryEntity(entType.Point, New dPoint(3, 3), New dPoint(3, 3), Nothing, 0, 0, -1))
+        SelectAll(gFile)
+        f.tbToolsSplitMid.PerformClick()
+        Assert.Equal(3, UBound(gFile))
+        AssertPt(3, 3, gFile(3).StartPt)
         ' a crossing at the origin is split too
         Start()
         AddLine(-5, 3, 5, 3) : AddLine(0, -5, 0, 5) : AddLine(-5, 0, 5, 0)
@@ -291,6 +298,15 @@ Public Class EditCommandTests
         Assert.True(UBound(gFile) > 3)
         Assert.Equal(entType.Feed, gFile(2).Type)
         AssertPt(0, 10, gFile(UBound(gFile)).EndPt)
+        ' a circle starting at its top is given the clicked radius, starting on +X
+        Start()
+        AddEntity(New GeometryEntity(entType.CCWArc, New dPoint(0, 30), New dPoint(0, 30), New dPoint(0, 20)))
+        f.tbToolsAdjustRadius.PerformClick()
+        Typed("0,30")
+        Typed("4,20")
+        TerminateCommand(False)
+        Assert.Equal(4, gFile(1).StartRadius, 6)
+        AssertPt(4, 20, gFile(1).EndPt)
 
         Start()
         AddLine(0, 0, 10, 0) : AddLine(10, 0, 10, 10)
