@@ -807,10 +807,11 @@ DXFReadError:
             If DXFBlocks(i).BlockName = BlockName Then
                 For j = 1 To UBound(DXFBlocks(i).BFile)
                     gObj = DXFBlocks(i).BFile(j)
-                    ' Rotation and scale are applied about the origin before the move to the
+                    ' Scale and rotation are applied about the origin before the move to the
                     ' insertion point. Moving first would rotate and scale the offset as well.
-                    gObj = RotateEntity(zP, gObj, BlockRotation)
+                    ' Scaling comes first, so X and Y scales act along the block's own axes.
                     gObj = ScaleEntity(gObj, zP, BlockScale)
+                    gObj = RotateEntity(zP, gObj, BlockRotation)
                     gObj = ShiftEntity(gObj, BlockInsPt)
                     AddEntity()
                 Next
@@ -955,6 +956,13 @@ DXFReadError:
             'mirror entity about the X axis
             gObj.StartPt.X = -gObj.StartPt.X
             gObj.EndPt.X = -gObj.EndPt.X
+            ' An arc's centre is mirrored with its ends, and the mirror turns its direction.
+            gObj.Center.X = -gObj.Center.X
+            If gObj.Type = entType.CCWArc Then
+                gObj.Type = entType.CWArc
+            ElseIf gObj.Type = entType.CWArc Then
+                gObj.Type = entType.CCWArc
+            End If
         End If
         If myBlocksOnly Then
             ReDim Preserve DXFBlocks(UBound(DXFBlocks)).BFile(UBound(DXFBlocks(UBound(DXFBlocks)).BFile) + 1)
