@@ -355,7 +355,10 @@ chk_symbols:
                             If Lp < Len(iString) Then
                                 Op2 = Mid(iString, Lp + 1, 1)
                                 If Op2 >= "0" And Op2 <= "9" Then
-                                    ExpOp(OpNo).OpVal = GetValue(iString, Lp, w2)
+                                    ' The number after "#" names the variable, and its value is
+                                    ' the operand.
+                                    Lp += 1
+                                    ExpOp(OpNo).OpVal = GetVariable(GetValue(iString, Lp, w2), w2)
                                     ExpOp(OpNo).Op = 1
                                     ExpOp(OpNo).OpNull = w2
                                     GoTo next_ParseExpLoop
@@ -544,6 +547,10 @@ scan_Restart:
                                     Ty = Math.Log(s1)
                                 Case 24
                                     Ty = Math.Exp(s1)
+                                ' "#[n]" and "##n" read the variable whose number is the value
+                                ' that follows.
+                                Case 29
+                                    Ty = GetVariable(s1, w5)
                                     '--------------------- Dyadic Functions ---------------------
                                 Case 31
                                     Ty = Math.Pow(F1, s1)
@@ -579,7 +586,8 @@ scan_Restart:
                                     Ty = CLng(F1) Xor CLng(s1)
                                 ' With a null flag on either side, EQ gives 1 only when both are
                                 ' null, and NE gives the reverse. LT, LE, GT and GE ignore the
-                                ' flags. w5 stays False, so no result carries the null flag.
+                                ' flags. w5 stays False, so only an empty variable read by op 29
+                                ' carries the null flag.
                                 Case 51
                                     Ty = 0.0#
                                     If N1 Or w4 Then
@@ -743,6 +751,17 @@ value_End:
 
         If NegFlag Then RetVal = -RetVal
         Return RetVal
+    End Function
+
+    ''' <summary>
+    ''' The value of variable vNum in the store that SetExtendedSysVar fills. A variable that was
+    ''' never set, or was set to "", is empty: it yields 0 with IsNull set.
+    ''' </summary>
+    Private Function GetVariable(ByVal vNum As Double, ByRef IsNull As Boolean) As Double
+        Dim sVal As String = ""
+        If Not IsNothing(XSysVarNum) Then sVal = GetExtendedSysVar(CInt(vNum))
+        IsNull = (sVal = "")
+        Return Val(sVal)
     End Function
 
     ''' <summary>

@@ -317,7 +317,10 @@ HandleError:
                         If Lp < Len(iString) Then
                             C2 = Mid(iString, Lp + 1, 1)
                             If C2 >= "0" And C2 <= "9" Then
-                                ExpOp(FNCDepth).OpVal = GetValue(iString, Lp, ExpOp(FNCDepth).OpNull)
+                                ' The number after "#" names the variable, and its value is the
+                                ' operand.
+                                Lp += 1
+                                ExpOp(FNCDepth).OpVal = GetVariable(GetValue(iString, Lp, ExpOp(FNCDepth).OpNull), ExpOp(FNCDepth).OpNull)
                                 ExpOp(FNCDepth).Op = 1
                                 GoTo Lp1
                             ElseIf C2 = "[" Or C2 = "#" Then
@@ -541,7 +544,8 @@ HandleExit:
 
                             TmpNull = ExpOp(i + 1).OpNull
                             pRight = ExpOp(i + 1).OpVal
-                            ' Every computed result is marked as a non-empty value.
+                            ' Every computed result is marked as a non-empty value, except an
+                            ' empty variable read by code 29.
                             TmpIsNull = False
 
                             Select Case ExpOp(i).Op
@@ -640,6 +644,8 @@ HandleExit:
                                     Tmp = Math.Log(pRight)
                                 Case 24  '--EXP
                                     Tmp = Exp(pRight)
+                                Case 29  '--"#[n]" and "##n" read the variable numbered by the value after them
+                                    Tmp = GetVariable(pRight, TmpIsNull)
 
                                     '--2 Operand Functions
                                 Case 31  '--Power
@@ -951,6 +957,17 @@ Lp1:
         If TmpSet <> "" Then GetValue = Val(TmpSet) Else GetValue = 0
 
         If NegVal Then GetValue = -GetValue
+    End Function
+
+    ''' <summary>
+    ''' The value of variable vNum in the store that SetExtendedSysVar fills. A variable that was
+    ''' never set, or was set to "", is empty: it yields 0 with IsNull set.
+    ''' </summary>
+    Private Function GetVariable(ByVal vNum As Double, ByRef IsNull As Boolean) As Double
+        Dim sVal As String = ""
+        If Not IsNothing(XSysVarNum) Then sVal = GetExtendedSysVar(CInt(vNum))
+        IsNull = (sVal = "")
+        Return Val(sVal)
     End Function
 
     ''' <summary>

@@ -50,6 +50,20 @@ Public Class WindowTests
         Forms.FrmLayers.btnPasteLayer.PerformClick()
         Assert.Equal(40.0, DXFLayers(1).GSettings.FeedR)
         Assert.Equal(40.0, Val(Forms.FrmLayers.txtFeedRate.Text))
+        ' an expression is worked out on Enter; #100 and #[99+1] read variable 100
+        ReDim modEvalExpression.XSysVarNum(0) : ReDim modEvalExpression.XSysVarVal(0)
+        modEvalExpression.SetExtendedSysVar(100, "20")
+        Forms.FrmLayers.txtZStep.Text = "#100*2+#[99+1]"
+        Raise(Forms.FrmLayers.txtZStep, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+        Assert.Equal(60.0, DXFLayers(1).GSettings.ZStep)
+        ' the expression class reads its own variables the same way
+        Dim ev As New clsExpressionEvaluator
+        ReDim ev.XSysVarNum(0) : ReDim ev.XSysVarVal(0)
+        ev.SetExtendedSysVar(100, "20")
+        Dim r As String = ""
+        Assert.Equal(clsExpressionEvaluator.ExpErrEnum.ERR_NONE, ev.DoCalc("#100*2+#[99+1]", r))
+        Assert.Equal("60.0", r)
+        modEvalExpression.XSysVarNum = Nothing
     End Sub
 
     <Fact>
