@@ -673,7 +673,7 @@ Module modScripting
         sOut = sOut & "NC_GCodeConvertSelected|"
 
         sOut = sOut & "ApplicationPath|"
-        sOut = sOut & "ApplicationVersion|"
+        sOut = sOut & "AppVersion|"
         sOut = sOut & "Base8To10(value)|"
         sOut = sOut & "Base10To8(value,length)|"
         sOut = sOut & "Base10To16(value,length)|"

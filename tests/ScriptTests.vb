@@ -122,10 +122,14 @@ Public Class ScriptTests
         Dim p = App.TempFile("part.snc")
         ExecuteVBScript("SV_ScriptTestMixed = File_GetPath(""" & p & """)" & vbCrLf & "SV_ScriptTestName = File_GetName(""" & p & """)" & vbCrLf &
                         "SV_ScriptTestFree = HDDFreeSpace" & vbCrLf & "SV_ScriptTestCopy = SaveVar(""ScriptTestMixed"")")
+        ' the version as the editor's function list names it
+        Dim versionName As String = SketchNCFunctionList().First(Function(s) s IsNot Nothing AndAlso s.EndsWith("Version"))
+        Assert.Empty(Run("SV_ScriptTestVersion = " & versionName))
+        Assert.Equal(myAppVersion, GetSetting("SketchNC.v1", "Script Variables", "ScriptTestVersion", "?"))
         Assert.Equal(Path.GetDirectoryName(p), GetSetting("SketchNC.v1", "Script Variables", "ScriptTestCopy", ""))
         Assert.Equal("part.snc", GetSetting("SketchNC.v1", "Script Variables", "ScriptTestName", ""))
         Assert.True(CDbl(GetSetting("SketchNC.v1", "Script Variables", "ScriptTestFree", "0")) > 0)
-        For Each v In {"ScriptTestMixed", "ScriptTestName", "ScriptTestFree", "ScriptTestCopy"}
+        For Each v In {"ScriptTestMixed", "ScriptTestName", "ScriptTestFree", "ScriptTestCopy", "ScriptTestVersion"}
             DeleteSavedVariable(v)
         Next
     End Sub
