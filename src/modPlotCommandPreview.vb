@@ -33,6 +33,7 @@ Module modPlotCommandPreview
         ' survives.
         Dim gr As Graphics = Graphics.FromImage(tmpBMP)
         Dim MyPen As New Pen(LongToColor(PREFS.clPreview), 1)
+        Dim oldImage As Image
         Dim snapped As Boolean = False
         Dim lEntity As New GeometryEntity
         ' Slot 0 is never used; the arrays are read from index 1.
@@ -73,8 +74,10 @@ Module modPlotCommandPreview
                 mYpos = Y
             End If
             gr.DrawRectangle(MyPen, mX, mYpos, Math.Abs(X - ZoomCorner.X), Math.Abs(Y - ZoomCorner.Y))
+            oldImage = frmMain.Pic1.Image
             frmMain.Pic1.Image = tmpBMP
             frmMain.Pic1.Refresh()
+            If oldImage IsNot Nothing AndAlso oldImage IsNot modPlot.savedBMP AndAlso oldImage IsNot modPlot.ViewBMP Then oldImage.Dispose()
             tmpBMP = Nothing
             gr = Nothing
             Exit Sub
@@ -100,8 +103,10 @@ Module modPlotCommandPreview
                 mYpos = Y
             End If
             gr.DrawRectangle(MyPen, mX, mYpos, Math.Abs(X - selCorner.X), Math.Abs(Y - selCorner.Y))
+            oldImage = frmMain.Pic1.Image
             frmMain.Pic1.Image = tmpBMP
             frmMain.Pic1.Refresh()
+            If oldImage IsNot Nothing AndAlso oldImage IsNot modPlot.savedBMP AndAlso oldImage IsNot modPlot.ViewBMP Then oldImage.Dispose()
             tmpBMP = Nothing
             gr = Nothing
             Exit Sub
@@ -1514,9 +1519,12 @@ Module modPlotCommandPreview
                 DrawCrossHair(VP, gr, MouseX, MouseY, snapped)
         End Select
 
-        ' The finished frame replaces the picture box image. Only the local reference is cleared.
+        ' The finished frame replaces the picture box image, and the frame it replaces is disposed
+        ' unless it is the saved view.
+        oldImage = frmMain.Pic1.Image
         frmMain.Pic1.Image = tmpBMP
         frmMain.Pic1.Refresh()
+        If oldImage IsNot Nothing AndAlso oldImage IsNot modPlot.savedBMP AndAlso oldImage IsNot modPlot.ViewBMP Then oldImage.Dispose()
         tmpBMP = Nothing
     End Sub
     ''' <summary>

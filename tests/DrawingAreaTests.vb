@@ -84,8 +84,11 @@ Public Class DrawingAreaTests
         Assert.Equal(Px(4, 3).X, MouseCurrentPixelX)
         Assert.StartsWith(RegionalFormat(MouseCurrentX, "###0.0000") & ",", App.Main.sbarPos.Text)
         Assert.NotSame(savedBMP, App.Main.Pic1.Image)
+        Dim frame As Image = App.Main.Pic1.Image
         ' both values fit in the status bar field
         Mouse("OnMouseMove", Px(-15, -7), MouseButtons.None)
+        ' the frame the next move replaces is disposed: its size can't be read any more
+        Assert.Throws(Of ArgumentException)(Function() frame.Width)
         Assert.EndsWith(RegionalFormat(MouseCurrentY, "###0.0000"), App.Main.sbarPos.Text)
         Assert.InRange(TextRenderer.MeasureText(App.Main.sbarPos.Text, App.Main.sbarPos.Font).Width, 1, App.Main.sbarPos.Width)
     End Sub
