@@ -51,7 +51,8 @@ Module modPlotCommandPreview
             ' Comparisons bind tighter than And, so this reads Button And 1 And (CMDActive = True)
             ' And (command is sketch). True is -1, so the result is non-zero only when the left
             ' button is down. The call runs before any entity or grid snap, so a sketch drag adds
-            ' raw, unsnapped drawing positions.
+            ' raw, unsnapped drawing positions. The copy of savedBMP is not shown on this path.
+            gr.Dispose() : tmpBMP.Dispose()
             modCommands.CMDClick(MouseX, MouseY, 0, False)
             tmpBMP = Nothing
             gr = Nothing
@@ -115,6 +116,8 @@ Module modPlotCommandPreview
         'Panning
         If PanActive And Button > 0 Then
             MouseDragging = True
+            ' The copy of savedBMP is not shown on this path; the view is drawn afresh.
+            gr.Dispose() : tmpBMP.Dispose()
             ' The offset is the whole drag since PanStart, applied to savedVP, not a step since
             ' the last move.
             VP = MoveViewport(VP, X - PanStart.X, Y - PanStart.Y)
