@@ -131,7 +131,7 @@ Module modPlotCommandPreview
         End If
 
         'If we got to here, we have an active command
-        If CMDActive = False Then Exit Sub
+        If CMDActive = False Then gr.Dispose() : tmpBMP.Dispose() : Exit Sub
 
         'Get snapped to point on geometry
         snapped = SnapToEntity(MouseX, MouseY)
@@ -1226,8 +1226,8 @@ Module modPlotCommandPreview
                     HLIndex = FindNearestEntity(gFile, PPt, 0, True)   'get nearest object to prompt correct radius
                     If HLIndex < 1 Then HLIndex = 0
                     ' Exits before the bitmap is assigned, so the previous frame stays on screen
-                    ' while the nearest entity is a point.
-                    If gFile(HLIndex).IsPoint Then Exit Sub
+                    ' while the nearest entity is a point; the unused copy is disposed.
+                    If gFile(HLIndex).IsPoint Then gr.Dispose() : tmpBMP.Dispose() : Exit Sub
                     ' A positive configured distance overrides the mouse distance. Otherwise the
                     ' offset follows the mouse.
                     If CurCFG.OffsetDistance > 0 Then

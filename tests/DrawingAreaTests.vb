@@ -76,6 +76,9 @@ Public Class DrawingAreaTests
     <Fact>
     Public Sub MouseMoveTracksTheCursorAndDrawsTheCommandPreview()
         Fresh()
+        ' with no command, the copy of the view made for a preview is disposed unused
+        Mouse("OnMouseMove", Px(1, 1), MouseButtons.None)
+        Assert.Throws(Of ArgumentException)(Function() tmpBMP.Width)
         App.Main.MnuDrawLine.PerformClick()
         Typed("0,0")
         Mouse("OnMouseMove", Px(4, 3), MouseButtons.None)
