@@ -711,6 +711,8 @@ DXFReadError:
                                     EntA.Center.Y = Val(GrData)
                                 Case 40
                                     EntA.EndPt.X = Val(GrData)
+                                Case 230
+                                    GrCode230 = Val(GrData)
                             End Select
 
                         Case "INSERT"
@@ -868,7 +870,9 @@ DXFReadError:
                 gObj.StartPt.X = ELCenter.X + ELPoint.X
                 gObj.StartPt.Y = ELCenter.Y + ELPoint.Y
                 ' The parameter advances in 3-degree steps, and each point becomes the end of one
-                ' segment and the start of the next.
+                ' segment and the start of the next. An arc that runs through parameter 0 ends
+                ' below its start, so its end is taken one turn on.
+                If ELEnd <= ELStart Then ELEnd += 360
                 For ELStep = ELStart To ELEnd Step 3
                     ELPoint.X = Cos(ELStep * RadCnvt) * ELMajor
                     ELPoint.Y = Sin(ELStep * RadCnvt) * ELMajor * ELRatio

@@ -96,19 +96,29 @@ Public Class FileTests
         Dim f = App.Main
         App.NewDrawing()
         Dim p = App.TempFile("extrusion and block.dxf")
-        ' an arc whose extrusion is -Z, and a unit line block inserted with X scale 2 and rotation 90
+        ' an arc and a circle whose extrusion is -Z, and a unit line block inserted with X scale 2
+        ' and rotation 90
         File.WriteAllLines(p, {"0", "SECTION", "2", "BLOCKS", "0", "BLOCK", "8", "0", "2", "UNIT", "0", "LINE", "8", "0",
                                "10", "0", "20", "0", "11", "1", "21", "0", "0", "ENDBLK", "0", "ENDSEC",
                                "0", "SECTION", "2", "ENTITIES", "0", "ARC", "8", "0", "10", "10", "20", "0", "40", "5",
-                               "50", "0", "51", "90", "230", "-1", "0", "INSERT", "8", "0", "2", "UNIT", "10", "0", "20", "0",
+                               "50", "0", "51", "90", "230", "-1", "0", "CIRCLE", "8", "0", "10", "3", "20", "4", "40", "1", "230", "-1", "0", "INSERT", "8", "0", "2", "UNIT", "10", "0", "20", "0",
                                "41", "2", "42", "1", "50", "90", "0", "ENDSEC", "0", "EOF"})
 
         f.LoadProject(p, "DXF", False)
 
-        ' seen from above, the arc runs clockwise about (-10, 0)
-        Assert.Equal(2, UBound(gFile))
+        ' seen from above, the arc runs clockwise about (-10, 0), and the circle is centred on (-3, 4)
+        Assert.Equal(3, UBound(gFile))
         AssertEntity(gFile(1), entType.CWArc, -15, 0, -10, 5, -10, 0)
-        AssertEntity(gFile(2), entType.Feed, 0, 0, 0, 2, 0, 0)
+        AssertEntity(gFile(2), entType.CWArc, -4, 4, -4, 4, -3, 4)
+        AssertEntity(gFile(3), entType.Feed, 0, 0, 0, 2, 0, 0)
+
+        ' an elliptical arc from parameter 5.5 round through 0 to 0.8 passes the major axis end
+        App.NewDrawing()
+        File.WriteAllLines(p, {"0", "SECTION", "2", "ENTITIES", "0", "ELLIPSE", "8", "0", "10", "0", "20", "0", "11", "10", "21", "0",
+                               "40", "0.5", "41", "5.5", "42", "0.8", "0", "ENDSEC", "0", "EOF"})
+        f.LoadProject(p, "DXF", False)
+        Assert.True(UBound(gFile) > 10, CStr(UBound(gFile)))
+        Assert.Equal(10.0, gFile.Skip(1).Max(Function(e) e.EndPt.X), 2)
     End Sub
 
     <Fact>
