@@ -265,6 +265,8 @@ Partial Public Class frmMain
                 ' end.
                 ReDim Preserve gFile(ifileSize)
                 gFile(ifileSize) = ClipStringToGeometry(strPasted(ii))
+                ' An entity copied from a layer that this drawing lacks goes on the active layer.
+                If gFile(ifileSize).Layer > UBound(DXFLayers) Then gFile(ifileSize).Layer = ActiveLayer
                 gFile(ifileSize).Selected = True         'select each new entity
             End If
         Next ii

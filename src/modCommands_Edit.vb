@@ -1114,9 +1114,9 @@ Module modCommands_Edit
                 If gFile(HLIndex).Type = entType.Point Then Exit Sub
                 ' The first pick stays as the cutting entity because NObjs is not reset, so
                 ' further clicks keep trimming against it. The pick point decides which side is
-                ' removed, and any piece TrimEntity returns is inserted at the trimmed entity's
-                ' index.
-                If TrimEntity(gFile(PObj(1)), gFile(HLIndex), Added, HLPoint) Then InsertEntity(gFile, Added, HLIndex)
+                ' removed, and any piece TrimEntity returns is inserted after the trimmed entity,
+                ' so a cutting entity further on moves up one index.
+                If TrimEntity(gFile(PObj(1)), gFile(HLIndex), Added, HLPoint) Then InsertEntity(gFile, Added, HLIndex) : If PObj(1) > HLIndex Then PObj(1) += 1
                 DrawViewport(VP, frmMain.Pic1, Nothing)
             End If
         End If
@@ -1589,6 +1589,8 @@ Module modCommands_Edit
                         gFile(PObj(1)).StartPt.Y = gFile(PObj(1)).Center.Y
                         gFile(PObj(1)).EndPt = gFile(PObj(1)).StartPt
                     Else
+                        ' An arc of more than half a turn keeps going the long way round.
+                        If ArcIn.SweepAngle > PI Then NewRadius = -NewRadius
                         If modGeometry.GetArcCenterP(ArcIn, NewRadius) Then
 
                             gFile(PObj(1)) = ArcIn
@@ -1612,6 +1614,8 @@ Module modCommands_Edit
                         gFile(PObj(1)).StartPt.Y = gFile(PObj(1)).Center.Y
                         gFile(PObj(1)).EndPt = gFile(PObj(1)).StartPt
                     Else
+                        ' An arc of more than half a turn keeps going the long way round.
+                        If ArcIn.SweepAngle > PI Then NewRadius = -NewRadius
                         If modGeometry.GetArcCenterP(ArcIn, NewRadius) Then
 
                             gFile(PObj(1)) = ArcIn

@@ -62,6 +62,19 @@ Public Class EditCommandTests
         f.tbEditCopy.PerformClick()
         f.tbEditPaste.PerformClick()
         Assert.Equal(5, UBound(gFile))
+        ' a line copied from a second layer pastes into a drawing of one layer on that layer
+        ReDim Preserve DXFLayers(1)
+        DXFLayers(1) = DXFLayers(0)
+        gFile(5).Layer = 1
+        f.tbEditCopy.PerformClick()
+        Start()
+        f.tbEditPaste.PerformClick()
+        Assert.Equal(0, gFile(1).Layer)
+        Start()
+        Square(0, 0, 10)
+        AddLine(0, 0, 10, 0)
+        Baseline()
+        gFile(5).Selected = True
 
         f.MnuEditDelete.PerformClick()
         Assert.Equal(4, UBound(gFile))
@@ -251,6 +264,17 @@ Public Class EditCommandTests
         Typed("L12")
         TerminateCommand(False)
         AssertPt(25, 12, gFile(4).EndPt)
+        ' a circle drawn after two lines trims the middle out of both
+        Start()
+        AddLine(0, 0, 10, 0) : AddLine(0, 5, 10, 5) : Circle(5, 2.5, 4)
+        Baseline()
+        f.MnuToolsTrimEntity.PerformClick()
+        Typed("9,2.5")
+        Typed("5,0")
+        Typed("5,5")
+        TerminateCommand(False)
+        Assert.Equal(5, UBound(gFile))
+        AssertPt(1.8775, 5, gFile(3).EndPt)
 
         ' fillet, chamfer and dogbone of two meeting lines; each adds its entity and trims both
         Dim corners As ToolStripItem() = {f.MnuToolsFilletEntities, f.tbToolsChamfer, f.MnuToolsCreateDogbone}
@@ -307,6 +331,13 @@ Public Class EditCommandTests
         TerminateCommand(False)
         Assert.Equal(4, gFile(1).StartRadius, 6)
         AssertPt(4, 20, gFile(1).EndPt)
+        ' an arc of three quarters of a turn keeps its long way round at the typed radius
+        AddEntity(New GeometryEntity(entType.CCWArc, New dPoint(25, 0), New dPoint(20, -5), New dPoint(20, 0)))
+        f.tbToolsAdjustRadius.PerformClick()
+        Typed("15,0")
+        Typed("R5")
+        TerminateCommand(False)
+        AssertPt(20, 0, gFile(2).Center)
 
         Start()
         AddLine(0, 0, 10, 0) : AddLine(10, 0, 10, 10)
