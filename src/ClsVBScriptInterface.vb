@@ -1101,7 +1101,9 @@ ErrorHandler:
     End Sub
     Public Sub View_Pan(ByVal x1, ByVal y1)
         On Error GoTo ErrorHandler
-        ' The pan offset is measured from PanStart, not from the previous pan position.
+        ' The pan offset is measured from PanStart, not from the previous pan position, and is
+        ' applied to the view as it is now.
+        savedVP = VP
         VP = MoveViewport(VP, x1 - PanStart.X, y1 - PanStart.Y)
         DrawViewport(VP, frmMain.Pic1, Nothing)
         Exit Sub

@@ -111,9 +111,11 @@ Public Class ScriptTests
         w = VP.Width
         ExecuteVBScript("View_ZoomOut 0,0")
         Assert.True(VP.Width > w, w & " -> " & VP.Width)
+        ' the pan moves the view as it is now
         Dim cx As Single = VP.CP.X
+        Dim shift As Double = (5 - PanStart.X) / VP.Scale
         Assert.Empty(Run("View_Pan 5,0"))
-        Assert.NotEqual(cx, VP.CP.X)
+        Assert.Equal(cx - shift, VP.CP.X, 3)
     End Sub
 
     <Fact>
