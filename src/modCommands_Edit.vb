@@ -929,7 +929,8 @@ Module modCommands_Edit
                                 gFile(PObj(2)).StartPt = Pnt2
                             End If
                         End If
-                        Added1.StartPt = gFile(PObj(2)).StartPt
+                        ' When the first entity already took the arc's start, this one gives its end.
+                        If Added1.StartPt = Added.StartPt Then Added1.StartPt = gFile(PObj(2)).StartPt Else Added1.EndPt = gFile(PObj(2)).StartPt
                     Else
                         If Pnt1 <> Added.StartPt Then
                             gFile(PObj(2)).EndPt = Pnt1
@@ -938,7 +939,7 @@ Module modCommands_Edit
                                 gFile(PObj(2)).EndPt = Pnt2
                             End If
                         End If
-                        Added1.EndPt = gFile(PObj(2)).EndPt
+                        If Added1.EndPt = Added.StartPt Then Added1.EndPt = gFile(PObj(2)).EndPt Else Added1.StartPt = gFile(PObj(2)).EndPt
                     End If
                 End If
 

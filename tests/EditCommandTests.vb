@@ -302,6 +302,18 @@ Public Class EditCommandTests
         ' the dogbone arc of radius 1 reaches into the corner along the bisector
         Assert.True(gFile(3).IsArc())
         Assert.Equal(1.0, gFile(3).Center.DistanceTo(New dPoint(10, 0)), 3)
+        ' two lines that both start at the corner: the arc joins their new starts
+        Start()
+        AddLine(10, 0, 0, 0) : AddLine(10, 0, 10, 10)
+        f.MnuToolsCreateDogbone.PerformClick()
+        Typed("5,0")
+        Typed("10,5")
+        MouseCurrentX = 9 : MouseCurrentY = 1
+        Typed("R1")
+        Typed("9,1")
+        TerminateCommand(False)
+        Assert.Equal(gFile(3).StartPt, gFile(1).StartPt)
+        Assert.Equal(gFile(3).EndPt, gFile(2).StartPt)
 
         ' adjust the radius of a circle and an arc; break an arc into lines; move an end point
         Start()
