@@ -843,7 +843,8 @@ DXFReadError:
                 Sres = 25 * LWVCount
                 If KnotNum < 1 Or KnotNum > 5 Then KnotNum = 3
                 ReDim Knots(Segments + KnotNum)
-                SplineKnots(Knots, Segments, KnotNum)
+                ' Both spline calls take the last control index, one less than the count.
+                SplineKnots(Knots, Segments - 1, KnotNum)
                 ReDim Outp(Sres)
                 SplineCurve(DXFSpline, Segments - 1, Knots, KnotNum, Outp, Sres)
                 For i As Integer = 1 To Sres - 1

@@ -119,6 +119,16 @@ Public Class FileTests
         f.LoadProject(p, "DXF", False)
         Assert.True(UBound(gFile) > 10, CStr(UBound(gFile)))
         Assert.Equal(10.0, gFile.Skip(1).Max(Function(e) e.EndPt.X), 2)
+
+        ' a spline over a symmetric control polygon comes out symmetric and ends without a jump
+        App.NewDrawing()
+        File.WriteAllLines(p, {"0", "SECTION", "2", "ENTITIES", "0", "SPLINE", "8", "0", "71", "3", "72", "8", "73", "4",
+                               "10", "0", "20", "0", "10", "0", "20", "10", "10", "10", "20", "10", "10", "10", "20", "0",
+                               "0", "ENDSEC", "0", "EOF"})
+        f.LoadProject(p, "DXF", False)
+        Assert.Equal(99, UBound(gFile))
+        Assert.Equal(10.0, gFile(10).StartPt.X + gFile(90).EndPt.X, 3)
+        Assert.True(gFile(99).Length < 1, CStr(gFile(99).Length))
     End Sub
 
     <Fact>
