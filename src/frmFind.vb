@@ -129,7 +129,8 @@ Public Class frmFind
         Dim WasCaseSensitive As Boolean
 
         RepText = Replace(txtReplace.Text, "^M", vbCrLf, , , vbTextCompare)
-        If iRTB.SelectionLength > 0 Then
+        ' Only a selected match is replaced; other selected text is left as it is.
+        If iRTB.SelectionLength > 0 AndAlso iRTB.SelectedText = Replace(txtFind.Text, "^M", vbLf, , , vbTextCompare) Then
             CurPosn = iRTB.SelectionStart
             If WasCaseSensitive Then
             Else

@@ -177,6 +177,10 @@ Public Class NCProgramTests
         Assert.Equal("G01", Ed.rtPgm.SelectedText)
         Assert.Empty(Boxes(Sub() f.btnReplace.PerformClick()))
         Assert.Equal("G00X1Y1" & vbLf & "G01X2Y1" & vbLf & "G1X2Y2" & vbLf & "G01X1Y2" & vbLf, Ed.rtPgm.Text)
+        ' selected text that is not the search text is left as it is
+        Ed.rtPgm.Select(3, 4)
+        Boxes(Sub() f.btnReplace.PerformClick())
+        Assert.StartsWith("G00X1Y1", Ed.rtPgm.Text)
         Assert.Equal({"Finished"}, Boxes(Sub() f.btnReplaceAll.PerformClick()))
         Assert.DoesNotContain("G01", Ed.rtPgm.Text)
         ' a whole word leaves the longer words that begin with it
