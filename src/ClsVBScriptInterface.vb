@@ -1936,7 +1936,8 @@ ErrorHandler:
 
     Public Sub File_SortList()
         On Error GoTo ErrorHandler
-        SortStringArray(myFileList, True)
+        ' The list starts at index 0, which SortStringArray leaves out, so it is sorted whole.
+        Array.Sort(myFileList, StringComparer.OrdinalIgnoreCase)
         Exit Sub
 ErrorHandler:
     End Sub

@@ -124,6 +124,12 @@ Public Class ScriptTests
         Dim p = App.TempFile("part.snc")
         ExecuteVBScript("SV_ScriptTestMixed = File_GetPath(""" & p & """)" & vbCrLf & "SV_ScriptTestName = File_GetName(""" & p & """)" & vbCrLf &
                         "SV_ScriptTestFree = HDDFreeSpace" & vbCrLf & "SV_ScriptTestCopy = SaveVar(""ScriptTestMixed"")")
+        ' a file list is sorted from its first entry
+        File.WriteAllText(Path.Combine(Path.GetDirectoryName(p), "a.nc"), "")
+        File.WriteAllText(Path.Combine(Path.GetDirectoryName(p), "b.nc"), "")
+        ExecuteVBScript("SV_ScriptTestCount = File_GetList(""" & Path.GetDirectoryName(p) & """, ""*.nc"")" & vbCrLf & "File_List(0) = ""z.nc""" & vbCrLf &
+                        "File_SortList" & vbCrLf & "SV_ScriptTestSorted = File_List(1)")
+        Assert.Equal("z.nc", GetSetting("SketchNC.v1", "Script Variables", "ScriptTestSorted", ""))
         ' the version as the editor's function list names it
         Dim versionName As String = SketchNCFunctionList().First(Function(s) s IsNot Nothing AndAlso s.EndsWith("Version"))
         Assert.Empty(Run("SV_ScriptTestVersion = " & versionName))
@@ -131,7 +137,7 @@ Public Class ScriptTests
         Assert.Equal(Path.GetDirectoryName(p), GetSetting("SketchNC.v1", "Script Variables", "ScriptTestCopy", ""))
         Assert.Equal("part.snc", GetSetting("SketchNC.v1", "Script Variables", "ScriptTestName", ""))
         Assert.True(CDbl(GetSetting("SketchNC.v1", "Script Variables", "ScriptTestFree", "0")) > 0)
-        For Each v In {"ScriptTestMixed", "ScriptTestName", "ScriptTestFree", "ScriptTestCopy", "ScriptTestVersion"}
+        For Each v In {"ScriptTestMixed", "ScriptTestName", "ScriptTestFree", "ScriptTestCopy", "ScriptTestVersion", "ScriptTestSorted", "ScriptTestCount"}
             DeleteSavedVariable(v)
         Next
     End Sub
